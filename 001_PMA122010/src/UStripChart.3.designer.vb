@@ -1,0 +1,50 @@
+Partial Class UStripChart
+    Inherits System.Windows.Forms.UserControl
+
+    Friend WithEvents mnu10hr As ToolStripMenuItem
+    Friend WithEvents mnu_2dBdiv As ToolStripMenuItem
+    Friend WithEvents mnu_5dBdiv As ToolStripMenuItem
+    Friend WithEvents mnu_1dBdiv As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem4 As ToolStripSeparator
+    Friend WithEvents TraceSpeedToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents FastToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents AntiAliasToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents HighQualityToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents mnuTrace1 As ToolStripMenuItem
+    Friend WithEvents mnuShowTrace1 As ToolStripMenuItem
+    Friend WithEvents mnuColorTrace1 As ToolStripMenuItem
+    Friend WithEvents mnuStyleTrace1 As ToolStripMenuItem
+    Friend WithEvents mnuSolidTrace1 As ToolStripMenuItem
+    Friend WithEvents mnuDotTrace1 As ToolStripMenuItem
+    Friend WithEvents mnuDashTrace1 As ToolStripMenuItem
+    Friend WithEvents mnuTrace2 As ToolStripMenuItem
+    Friend WithEvents mnuShowTrace2 As ToolStripMenuItem
+    Friend WithEvents mnuColorTrace2 As ToolStripMenuItem
+    Friend WithEvents mnuStyleTrace2 As ToolStripMenuItem
+    Friend WithEvents mnuSolidTrace2 As ToolStripMenuItem
+    Friend WithEvents mnuDotTrace2 As ToolStripMenuItem
+    Friend WithEvents mnuDashTrace2 As ToolStripMenuItem
+    Friend WithEvents mnuTrace3 As ToolStripMenuItem
+    Friend WithEvents mnuShowTrace3 As ToolStripMenuItem
+    Friend WithEvents mnuColorTrace3 As ToolStripMenuItem
+    Friend WithEvents mnuStyleTrace3 As ToolStripMenuItem
+    Friend WithEvents mnuSolidTrace3 As ToolStripMenuItem
+    Friend WithEvents mnuDotTrace3 As ToolStripMenuItem
+    Friend WithEvents mnuDashTrace3 As ToolStripMenuItem
+    Friend WithEvents mnuTrace4 As ToolStripMenuItem
+    Friend WithEvents mnuShowTrace4 As ToolStripMenuItem
+    Friend WithEvents mnuColorTrace4 As ToolStripMenuItem
+    Friend WithEvents mnuStyleTrace4 As ToolStripMenuItem
+    Friend WithEvents mnuSolidTrace4 As ToolStripMenuItem
+    Friend WithEvents mnuDotTrace4 As ToolStripMenuItem
+    Friend WithEvents mnuDashTrace4 As ToolStripMenuItem
+    Friend WithEvents btnClearData As Button
+    Friend WithEvents ToolStripMenuItem2 As ToolStripSeparator
+    Friend WithEvents mnuShowMarkers4 As ToolStripMenuItem
+    Friend WithEvents mnuMarkersColor4 As ToolStripMenuItem
+    Friend WithEvents mnuMarkersStyle4 As ToolStripMenuItem
+    Friend WithEvents mnuMarkersStyleX4 As ToolStripMenuItem
+    Friend WithEvents mnuMarkersStyleOpen4 As ToolStripMenuItem
+    Friend WithEvents mnuMarkersStyleFilled4 As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem8 As ToolStripSeparator
+End Class

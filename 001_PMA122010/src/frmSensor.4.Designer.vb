@@ -1,0 +1,4 @@
+Partial Class frmSensor
+    Inherits System.Windows.Forms.Form
+
+End Class
