@@ -177,7 +177,7 @@ Public Class COneHalfDeltaMarker
                     Case FILL_OUTLINE_OPTIONS.OUTLINE_ONLY
                         gr.DrawPolygon(outlinePen, myPt)
                 End Select
-            Case DELTA_MARKER_STYLE.Peak
+            Case DELTA_MARKER_STYLE.Delta
                 Dim myPt(2) As PointF
                 ' Triangle: apex at Position, base 3 × HalfYWidth away and 2 × HalfXWidth wide.
                 myPt(0) = New PointF(Me.Position.X - HalfXWidth, Me.Position.Y + 3.0 * HalfYWidth)

@@ -1,0 +1,23 @@
+#!/bin/bash
+# Build everything, run the xunit tests under Mono + Xvfb, end with one line 'N passed, N failed'.
+set -u
+cd "$(dirname "$0")"
+export MONO_IOMAP=all
+dotnet build PowerSensorSuite.slnx -nologo -v q || { echo "0 passed, 1 failed"; exit 1; }
+B=tests/bin/Debug/net48
+log=$(mktemp)
+(cd "$B" && xvfb-run -a -s "-screen 0 1280x1024x24" \
+  mono xunit.console.exe Tests.dll -noappdomain -nologo -nocolor "$@") 2>&1 | tee "$log"
+rc=${PIPESTATUS[0]}
+read -r total failed errors skipped < <(awk '
+  /Total: [0-9]+, Errors: [0-9]+, Failed: [0-9]+, Skipped: [0-9]+/ {
+    for (i = 1; i <= NF; i++) { gsub(",", "", $(i+1));
+      if ($i == "Total:") t += $(i+1); if ($i == "Errors:") e += $(i+1);
+      if ($i == "Failed:") f += $(i+1); if ($i == "Skipped:") s += $(i+1) } n++ }
+  END { if (n) print t+0, f+0, e+0, s+0; else print "-1 0 0 0" }' "$log")
+rm -f "$log"
+if [ "$total" -lt 0 ]; then
+  echo "runner exit code $rc, no summary"; echo "0 passed, 1 failed"; exit 1
+fi
+echo "$((total - failed - skipped)) passed, $((failed + errors)) failed"
+[ "$rc" -eq 0 ] && [ $((failed + errors)) -eq 0 ]
