@@ -7,6 +7,11 @@
    empty: one sensor, SIM001; a value without any serial (",") lists none. A sensor keeps its state per serial
    for the life of the process. Device path: \\?\hid#vid_1a0d&pid_15d8#<serial>#{4d1e55b2-f16f-11cf-88cb-001111000030}.
 
+   Plug and unplug: HIDSENSOR_FILE names a file whose first line takes the place of HIDSENSOR_SERIALS (a missing
+   file counts as empty). A thread of the stand-in reads it every 250 ms; when the list changes, the next enumeration
+   shows it and the thread announces it as Windows does: WM_DEVICECHANGE, wParam DBT_DEVNODES_CHANGED, posted
+   through Mono's own message queue to every top-level window of the program, hidden ones included.
+
    I/O: CreateFile makes a pseudo-terminal, has Mono open its slave (Mono's FileStream accepts only handles that
    Mono opened) and starts a thread that serves the master side as the sensor: one 129-byte input report for each
    129-byte output report, framed as HID_SICL.vb frames them. The thread ends when the program closes its handle;
@@ -32,7 +37,9 @@
 #include <mono/metadata/appdomain.h>
 #include <mono/metadata/class.h>
 #include <mono/metadata/debug-helpers.h>
+#include <mono/metadata/image.h>
 #include <mono/metadata/object.h>
+#include <mono/metadata/threads.h>
 
 #define REPORT 129          /* report ID byte + 128 data bytes, both ways */
 #define CHUNK 121           /* reply bytes per input report */
@@ -580,12 +587,83 @@ void HidD_GetHidGuid(GUID *g)
     errno = 0;
 }
 
+/* the sensor setting: the first line of the file HIDSENSOR_FILE names, else HIDSENSOR_SERIALS; empty: SIM001 */
+static void serial_list(char *list, int size)
+{
+    const char *file = getenv("HIDSENSOR_FILE"), *env = getenv("HIDSENSOR_SERIALS");
+    FILE *f = file && *file ? fopen(file, "r") : NULL;
+    if (f) {
+        if (!fgets(list, size, f)) *list = 0;
+        fclose(f);
+    } else snprintf(list, size, "%s", (file && *file) || !env ? "" : env);
+    list[strcspn(list, "\r\n")] = 0;
+    if (!*list) snprintf(list, size, "%s", DEFAULT_SERIAL);
+}
+
+static MonoObject *call(MonoClass *k, const char *sig, void *self, void **args, MonoObject **exc);
+
+/* WM_DEVICECHANGE (0x219) with DBT_DEVNODES_CHANGED (7), posted with XplatUI.PostMessage to every top-level window
+   (a Hwnd without parent) in System.Windows.Forms' table of windows: it lands in the queue of the window's thread.
+   It runs on a thread of its own that Mono attaches and lets go before it ends: a thread that stays attached, or
+   a Mono thread waiting in native code, holds up the program's exit. */
+static void *announce(void *arg)
+{
+    MonoDomain *dom = mono_get_root_domain();
+    MonoThread *me = mono_thread_attach(dom);
+    MonoImage *swf = mono_image_loaded("System.Windows.Forms");
+    if (!swf) return mono_thread_detach(me), NULL;
+    MonoClass *hc = mono_class_from_name(swf, "System.Windows.Forms", "Hwnd");
+    MonoClass *xp = mono_class_from_name(swf, "System.Windows.Forms", "XplatUI");
+    MonoClass *ht = mono_class_from_name(mono_get_corlib(), "System.Collections", "Hashtable");
+    MonoClass *al = mono_class_from_name(mono_get_corlib(), "System.Collections", "ArrayList");
+    MonoObject *windows, *exc = NULL, *list = mono_object_new(dom, al);
+    mono_field_static_get_value(mono_class_vtable(dom, hc), mono_class_get_field_from_name(hc, "windows"), &windows);
+    mono_monitor_enter(windows);
+    void *values[] = {call(ht, ":get_Values()", windows, NULL, &exc)};
+    call(al, ":.ctor(System.Collections.ICollection)", list, values, &exc);
+    mono_monitor_exit(windows);
+    MonoArray *all = (MonoArray *)call(al, ":ToArray()", list, NULL, &exc);
+    for (uintptr_t i = 0; all && i < mono_array_length(all); i++) {
+        MonoObject *w = mono_array_get(all, MonoObject *, i), *parent;
+        intptr_t h, wparam = 7, lparam = 0;
+        int32_t msg = 0x219, dup = 0;
+        for (uintptr_t j = 0; j < i; j++) dup |= mono_array_get(all, MonoObject *, j) == w;   /* whole and client window */
+        mono_field_get_value(w, mono_class_get_field_from_name(hc, "parent"), &parent);
+        mono_field_get_value(w, mono_class_get_field_from_name(hc, "handle"), &h);
+        void *args[] = {&h, &msg, &wparam, &lparam};
+        if (!dup && !parent) call(xp, ":PostMessage(intptr,System.Windows.Forms.Msg,intptr,intptr)", NULL, args, &exc);
+    }
+    mono_thread_detach(me);
+    return NULL;
+}
+
+static void spawn(void *(*run)(void *))
+{
+    pthread_t t;
+    pthread_create(&t, NULL, run, NULL);
+    pthread_detach(t);
+}
+
+static void *watch(void *arg)
+{
+    char seen[1024], now[1024];
+    serial_list(seen, sizeof seen);
+    for (;; usleep(250000)) {
+        serial_list(now, sizeof now);
+        if (strcmp(now, seen)) strcpy(seen, now), spawn(announce);
+    }
+    return NULL;
+}
+
+static void start_watch(void) { spawn(watch); }
+
 intptr_t SetupDiGetClassDevs(const GUID *g, intptr_t enumerator, intptr_t parent, int32_t flags)
 {
-    const char *env = getenv("HIDSENSOR_SERIALS");
+    static pthread_once_t watching = PTHREAD_ONCE_INIT;
     char list[1024], *save;
     devset *d = calloc(1, sizeof *d);
-    snprintf(list, sizeof list, "%s", env && *env ? env : DEFAULT_SERIAL);
+    if (getenv("HIDSENSOR_FILE")) pthread_once(&watching, start_watch);
+    serial_list(list, sizeof list);
     pthread_mutex_lock(&reg_mu);
     for (int i = 0; i < nsensors; i++) sensors[i]->present = 0;
     for (char *p = strtok_r(list, ", ", &save); p; p = strtok_r(NULL, ", ", &save)) {

@@ -588,7 +588,11 @@ Public Class HID_SICL
         'start processing by finding devices in the device info list
 
         FindHIDDevices()
+        ' iclose disposes the shared form; WM_DEVICECHANGE reaches it only through a window made on
+        ' the thread that pumps its messages, the program's STA UI thread (no reader thread).
+        If callBackFrm.IsDisposed Then callBackFrm = New frmCallBack
         callBackFrm.HID_SICL_PARENT = Me
+        If Threading.Thread.CurrentThread.GetApartmentState() = Threading.ApartmentState.STA Then RegisterForDeviceNotifications("", callBackFrm.Handle, HIDGUID, deviceNotificationHandle)
         InitHasBeenCalled = True
         Return True
     End Function
