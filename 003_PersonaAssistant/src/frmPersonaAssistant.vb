@@ -547,7 +547,12 @@ Public Class frmPersonaAssistant
 
         ' The relative name is resolved against the current directory and opened with the program
         ' associated with PDF files.
-        System.Diagnostics.Process.Start("PersonaAssistant.pdf")
+        If Environment.OSVersion.Platform = PlatformID.Unix Then
+            ' Mono's shell execute does not pass documents to the desktop's opener: name it.
+            System.Diagnostics.Process.Start("xdg-open", "PersonaAssistant.pdf")
+        Else
+            System.Diagnostics.Process.Start("PersonaAssistant.pdf")
+        End If
 
     End Sub
 
