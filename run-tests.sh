@@ -6,7 +6,7 @@ export MONO_IOMAP=all
 dotnet build PowerSensorSuite.slnx -nologo -v q || { echo "0 passed, 1 failed"; exit 1; }
 B=tests/bin/Debug/net48
 log=$(mktemp)
-(cd "$B" && xvfb-run -a -s "-screen 0 1280x1024x24" \
+(cd "$B" && xvfb-run -a -n $((100 + $$ % 800)) -s "-screen 0 1280x1024x24" \
   mono xunit.console.exe Tests.dll -noappdomain -nologo -nocolor "$@") 2>&1 | tee "$log"
 rc=${PIPESTATUS[0]}
 read -r total failed errors skipped < <(awk '
