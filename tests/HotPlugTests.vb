@@ -2,6 +2,7 @@ Imports System.Threading
 Imports System.Windows.Forms
 Imports Xunit
 Imports SICL = HID_SICL.HID_SICL
+Imports Persona_Assistant
 
 ''' <summary>
 ''' Plugging in and unplugging a sensor while a program runs: the stand-in (stubs/hidsensor) reads its sensor list from
@@ -60,6 +61,18 @@ Public Class HotPlugTests
                        hid.irefresh()
                        Assert.Equal(1, hid.idevcount())
                        hid.iclose()
+                   End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub PersonaAssistant_ListFollowsTheSensors()
+        OnUiThread(Sub()
+                       Dim f As New frmPersonaAssistant()
+                       f.Show()
+                       Assert.Equal(2, f.cboDeviceList.Items.Count)
+                       Assert.True(Plug("A10002", Function() f.cboDeviceList.Items.Count = 1))
+                       Assert.StartsWith("1, A10002, 0, ", CStr(f.cboDeviceList.Items(0)))
+                       f.Close()
                    End Sub)
     End Sub
 End Class

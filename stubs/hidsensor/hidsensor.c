@@ -8,9 +8,10 @@
    for the life of the process. Device path: \\?\hid#vid_1a0d&pid_15d8#<serial>#{4d1e55b2-f16f-11cf-88cb-001111000030}.
 
    Plug and unplug: HIDSENSOR_FILE names a file whose first line takes the place of HIDSENSOR_SERIALS (a missing
-   file counts as empty). A thread of the stand-in reads it every 250 ms; when the list changes, the next enumeration
-   shows it and the thread announces it as Windows does: WM_DEVICECHANGE, wParam DBT_DEVNODES_CHANGED, posted
-   through Mono's own message queue to every top-level window of the program, hidden ones included.
+   file counts as empty). A thread of the stand-in looks at it every 250 ms; once it was written, the next
+   enumeration shows the list and the thread announces the change as Windows does: WM_DEVICECHANGE, wParam
+   DBT_DEVNODES_CHANGED, posted through Mono's own message queue to every top-level window of the program,
+   hidden ones included.
 
    I/O: CreateFile makes a pseudo-terminal, has Mono open its slave (Mono's FileStream accepts only handles that
    Mono opened) and starts a thread that serves the master side as the sensor: one 129-byte input report for each
@@ -31,6 +32,7 @@
 #include <string.h>
 #include <strings.h>
 #include <sys/ioctl.h>
+#include <sys/stat.h>
 #include <termios.h>
 #include <time.h>
 #include <unistd.h>
@@ -627,7 +629,7 @@ static void *announce(void *arg)
         MonoObject *w = mono_array_get(all, MonoObject *, i), *parent;
         intptr_t h, wparam = 7, lparam = 0;
         int32_t msg = 0x219, dup = 0;
-        for (uintptr_t j = 0; j < i; j++) dup |= mono_array_get(all, MonoObject *, j) == w;   /* whole and client window */
+        for (uintptr_t j = 0; j < i; j++) dup |= mono_array_get(all, MonoObject *, j) == w;  /* whole, client window */
         mono_field_get_value(w, mono_class_get_field_from_name(hc, "parent"), &parent);
         mono_field_get_value(w, mono_class_get_field_from_name(hc, "handle"), &h);
         void *args[] = {&h, &msg, &wparam, &lparam};
@@ -644,18 +646,33 @@ static void spawn(void *(*run)(void *))
     pthread_detach(t);
 }
 
+/* the setting with its file's modification time: a write is a change even when a list comes back within one poll */
+static void stamp(char *out, int size)
+{
+    struct stat st = {0};
+    const char *file = getenv("HIDSENSOR_FILE");
+    serial_list(out, size);
+    if (file) stat(file, &st);
+    snprintf(out + strlen(out), size - strlen(out), "@%ld.%09ld", (long)st.st_mtim.tv_sec, st.st_mtim.tv_nsec);
+}
+
+static char seen[1100];                                  /* stamped at the first enumeration, before the watch starts */
+
 static void *watch(void *arg)
 {
-    char seen[1024], now[1024];
-    serial_list(seen, sizeof seen);
+    char now[1100];
     for (;; usleep(250000)) {
-        serial_list(now, sizeof now);
+        stamp(now, sizeof now);
         if (strcmp(now, seen)) strcpy(seen, now), spawn(announce);
     }
     return NULL;
 }
 
-static void start_watch(void) { spawn(watch); }
+static void start_watch(void)
+{
+    stamp(seen, sizeof seen);
+    spawn(watch);
+}
 
 intptr_t SetupDiGetClassDevs(const GUID *g, intptr_t enumerator, intptr_t parent, int32_t flags)
 {
