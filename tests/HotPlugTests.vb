@@ -64,15 +64,20 @@ Public Class HotPlugTests
                    End Sub)
     End Sub
 
-    <Fact>
-    Public Sub PersonaAssistant_ListFollowsTheSensors()
+    ' Starts a program's main form on the UI thread, unplugs A10001 and waits for the form's sensor list to follow.
+    Private Sub ListFollowsTheSensors(Of T As Form)(start As Func(Of T), items As Func(Of T, IList))
         OnUiThread(Sub()
-                       Dim f As New frmPersonaAssistant()
+                       Dim f As T = start()
                        f.Show()
-                       Assert.Equal(2, f.cboDeviceList.Items.Count)
-                       Assert.True(Plug("A10002", Function() f.cboDeviceList.Items.Count = 1))
-                       Assert.StartsWith("1, A10002, 0, ", CStr(f.cboDeviceList.Items(0)))
+                       Assert.Equal(2, items(f).Count)
+                       Assert.True(Plug("A10002", Function() items(f).Count = 1))
+                       Assert.StartsWith("1, A10002, 0, ", CStr(items(f)(0)))
                        f.Close()
                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub PersonaAssistant_ListFollowsTheSensors()
+        ListFollowsTheSensors(Function() New frmPersonaAssistant(), Function(f) f.cboDeviceList.Items)
     End Sub
 End Class
