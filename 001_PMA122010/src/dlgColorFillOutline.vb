@@ -19,17 +19,17 @@ Public Class dlgColorFillOutline
     Public Property FillAndOutline() As XYGraphLib.FILL_OUTLINE_OPTIONS
         Get
             If rbFillOnly.Checked Then
-                Return XYGraphLib.FILL_OUTLINE_OPTIONS.Fill_On_Outline_Off
+                Return XYGraphLib.FILL_OUTLINE_OPTIONS.FILL_ONLY
             ElseIf rbOutlineOnly.Checked Then
-                Return XYGraphLib.FILL_OUTLINE_OPTIONS.Fill_Off_Outline_On
+                Return XYGraphLib.FILL_OUTLINE_OPTIONS.OUTLINE_ONLY
             End If
-            Return XYGraphLib.FILL_OUTLINE_OPTIONS.Fill_On_Outline_On
+            Return XYGraphLib.FILL_OUTLINE_OPTIONS.FILL_AND_OUTLINE
         End Get
         Set(ByVal Value As XYGraphLib.FILL_OUTLINE_OPTIONS)
             Select Case Value
-                Case XYGraphLib.FILL_OUTLINE_OPTIONS.Fill_On_Outline_Off
+                Case XYGraphLib.FILL_OUTLINE_OPTIONS.FILL_ONLY
                     rbFillOnly.Checked = True
-                Case XYGraphLib.FILL_OUTLINE_OPTIONS.Fill_Off_Outline_On
+                Case XYGraphLib.FILL_OUTLINE_OPTIONS.OUTLINE_ONLY
                     rbOutlineOnly.Checked = True
                 Case Else
                     rbFillAndOutline.Checked = True
