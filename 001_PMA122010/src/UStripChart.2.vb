@@ -161,9 +161,6 @@ Partial Public Class UStripChart
     Private _title As String = "Unnamed Strip Chart"
     Private _optPreferredSize As Size = New Size(600, 400)
 
-    Private Const GRAPH_DEFAULT_LEFT As Single = -10.0
-    Private Const GRAPH_DEFAULT_TOP As Single = 10.0
-    Private Const MAX_SPAN As Single = 36000 '10 hours
 
     ''' <summary>
     ''' Object to lock in paint functionality.

@@ -50,7 +50,7 @@ Partial Public Class UStripChart
                     ' this paint is skipped.
                     CType(Parent, frmStripChart).expnlAppearance.Expanded = My.Settings.STRIP_CHART_APPEARANCE_SETTINGS_EXPANDED
                     CType(Parent, frmStripChart).ExpandablePanel2.Expanded = My.Settings.STRIP_CHART_PRINT_AND_FILE_EXPANDED
-                    CtlBackGroundColor = My.Settings.STRIP_CHART_BACKGROUND
+                    ControlInterface.CtlBackGroundColor = My.Settings.STRIP_CHART_BACKGROUND
 
                     ' Start the timer to initialize scrolling of time marker
                     _GUIUpdateTimer.AutoReset = True

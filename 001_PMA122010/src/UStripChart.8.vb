@@ -18,12 +18,11 @@ Partial Public Class UStripChart
     End Enum
 #End Region
 #Region "Event Declarations"
-    Public Delegate Sub SetText(ByVal s As String)
     Private Delegate Sub gpDel(ByVal sender As Object, ByVal e As ElapsedEventArgs)
     Public Delegate Sub SetMarkerStyleDelegate(ByVal idx As Long, ByVal mkrStyle As MARKER_STYLE)
     Public Delegate Sub SetToDefaultsEventHandler()
     Public Delegate Sub SelectedTraceChangedEventHandler(ByVal selTrace As TRACES)
-    Friend Delegate Sub ZoomChangeEventHandler(ByVal seconds As Integer)
+    Public Delegate Sub ZoomChangeEventHandler(ByVal seconds As Integer)
 #End Region
 #Region "Strip Chart Menu Item Click Handlers"
 

@@ -71,7 +71,6 @@ Partial Public Class UStripChart
 #End Region
 
 #Region "Variables and Properties"
-    Private _trace() As PointF
     ''' <summary>
     ''' Stopwatch reads a monotonic counter, so elapsed times are unaffected by changes to the
     ''' system clock, unlike values taken from Date.Now.

@@ -572,6 +572,7 @@ Partial Class frmMain
         '
         Me.imgList.ImageStream = CType(resources.GetObject("imgList.ImageStream"), System.Windows.Forms.ImageListStreamer)
         Me.imgList.TransparentColor = System.Drawing.Color.Transparent
+        Me.imgList.Images.AddRange(New System.Drawing.Image() {New System.Drawing.Bitmap(16, 16), New System.Drawing.Bitmap(16, 16)}) 'blank arrows: the resx holds no ImageStream (Mono cannot write one)
         Me.imgList.Images.SetKeyName(0, "LeftArrow")
         Me.imgList.Images.SetKeyName(1, "RightArrow")
         '

@@ -79,6 +79,9 @@ Partial Public Class frmSensor
         PAUSED
         DISCONNECTED
         RECONNECTING
+        BASIC_MODE = NML
+        NORMAL = NML
+        UNKNOWN = MODE_IS_UNKNOWN
     End Enum
 
     Private Sub SetupButtons()
@@ -505,7 +508,7 @@ Partial Public Class frmSensor
         If _restartNMLMeasurements Then mnuTSContinuous.PerformClick()
     End Sub
 
-    Friend Delegate Sub DeviceChangeEventHandler()
+    Public Delegate Sub DeviceChangeEventHandler()
 
     Public Delegate Sub MeasurementLoopEventHandler()
     Public Delegate Sub MeasurementLoopRestartEventHandler(ByVal sender As Object, ByVal e As EventArgs)
@@ -521,7 +524,7 @@ Partial Public Class frmSensor
     Public Delegate Function delMeasurementLatency() As Integer
 
     Private Delegate Sub StateChangeDelegate()
-    Private Delegate Sub StateTransitionManagerEvent_0EventHandler()
+    Public Delegate Sub StateTransitionManagerEvent_0EventHandler()
     Public Delegate Sub delStdEvent(ByVal obj As Object, ByVal e As EventArgs)
 
     Private be As Boolean

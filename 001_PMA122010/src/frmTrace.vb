@@ -312,14 +312,14 @@ Public Class frmTrace
 
     Private Sub xyDisplay_TriggerRefEnabledChagned(ByVal name As TRIGGER_REF_UPDATE_ITEMS, ByVal enabled As System.Boolean, ByVal pos As System.Drawing.PointF) Handles xyDisplay.TriggerRefEnabledChagned
         If enabled Then
-            If name = TRIGGER_REF_UPDATE_ITEMS.TRIGGER_LEVEL Then
+            If name = TRIGGER_REF_UPDATE_ITEMS.TRIGGER Then
                 dgMarkersEtc.Rows(DATA_ROWS.TRIGGER).Cells(DATA_COLUMNS.ENABLED).Value = Not xyDisplay._propObj.TriggerLevelEnabled
             Else
                 dgMarkersEtc.Rows(DATA_ROWS.REF_1).Cells(DATA_COLUMNS.ENABLED).Value = Not xyDisplay._propObj.TriggerLevelEnabled
             End If
         Else
             ' A disabled line clears only its value cell. The check box is left as it is.
-            If name = TRIGGER_REF_UPDATE_ITEMS.TRIGGER_LEVEL Then
+            If name = TRIGGER_REF_UPDATE_ITEMS.TRIGGER Then
                 dgMarkersEtc.Rows(DATA_ROWS.TRIGGER).Cells(DATA_COLUMNS.VALUE).Value = "- - -.- - -"
             Else
                 dgMarkersEtc.Rows(DATA_ROWS.REF_1).Cells(DATA_COLUMNS.VALUE).Value = "- - -.- - -"
@@ -328,10 +328,10 @@ Public Class frmTrace
     End Sub
 
     ''' <summary>
-    ''' Any item other than TRIGGER_LEVEL is treated as the reference line.
+    ''' Any item other than TRIGGER is treated as the reference line.
     ''' </summary>
     Private Sub xyDisplay_TriggerRefChanged(ByVal name As TRIGGER_REF_UPDATE_ITEMS, ByVal value As System.Single) Handles xyDisplay.TriggerRefChanged
-        If name = TRIGGER_REF_UPDATE_ITEMS.TRIGGER_LEVEL Then
+        If name = TRIGGER_REF_UPDATE_ITEMS.TRIGGER Then
             dgMarkersEtc.Rows(DATA_ROWS.TRIGGER).Cells(DATA_COLUMNS.VALUE).Value = Power2String(value)
         Else
             dgMarkersEtc.Rows(DATA_ROWS.REF_1).Cells(DATA_COLUMNS.VALUE).Value = Power2String(value)
@@ -394,23 +394,23 @@ Public Class frmTrace
     Private Sub XyGraph_Display1_MarkerChanged(ByVal item As XYGraphLib.MARKER_UPDATE_ITEMS, ByVal val As System.Drawing.PointF) Handles xyDisplay.MarkerChanged
 
         Select Case item
-            Case MARKER_UPDATE_ITEMS.MARKER1
+            Case MARKER_UPDATE_ITEMS.MARKER_1
                 dgMarkersEtc.Rows(DATA_ROWS.MKR_1).Cells(DATA_COLUMNS.VALUE).Value = val.ToString
                 dgMarkersEtc.Rows(DATA_ROWS.MKR_1).Cells(DATA_COLUMNS.VALUE).Value = Time2String(val.X) & ", " & _
                  Power2String(val.Y)
-            Case MARKER_UPDATE_ITEMS.MARKER2
+            Case MARKER_UPDATE_ITEMS.MARKER_2
                 dgMarkersEtc.Rows(DATA_ROWS.MKR_2).Cells(DATA_COLUMNS.VALUE).Value = val.ToString
                 dgMarkersEtc.Rows(DATA_ROWS.MKR_2).Cells(DATA_COLUMNS.VALUE).Value = Time2String(val.X) & ", " & _
                  Power2String(val.Y)
-            Case MARKER_UPDATE_ITEMS.MARKER3
+            Case MARKER_UPDATE_ITEMS.MARKER_3
                 dgMarkersEtc.Rows(DATA_ROWS.MKR_3).Cells(DATA_COLUMNS.VALUE).Value = val.ToString
                 dgMarkersEtc.Rows(DATA_ROWS.MKR_3).Cells(DATA_COLUMNS.VALUE).Value = Time2String(val.X) & ", " & _
                  Power2String(val.Y)
-            Case MARKER_UPDATE_ITEMS.MARKER4
+            Case MARKER_UPDATE_ITEMS.MARKER_4
                 dgMarkersEtc.Rows(DATA_ROWS.MKR_4).Cells(DATA_COLUMNS.VALUE).Value = val.ToString
                 dgMarkersEtc.Rows(DATA_ROWS.MKR_4).Cells(DATA_COLUMNS.VALUE).Value = Time2String(val.X) & ", " & _
                  Power2String(val.Y)
-            Case MARKER_UPDATE_ITEMS.MARKER5
+            Case MARKER_UPDATE_ITEMS.MARKER_5
                 dgMarkersEtc.Rows(DATA_ROWS.MKR_5).Cells(DATA_COLUMNS.VALUE).Value = val.ToString
                 dgMarkersEtc.Rows(DATA_ROWS.MKR_5).Cells(DATA_COLUMNS.VALUE).Value = Time2String(val.X) & ", " & _
                  Power2String(val.Y)

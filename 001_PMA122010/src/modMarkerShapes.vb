@@ -93,8 +93,8 @@ Module modMarkerShapes
                 ' The fill is drawn before the outline so the black outline sits on top of the
                 ' colour. The rectangle covers 3 to 47 on both axes. An option value other than
                 ' these three fails both tests and draws nothing.
-                If mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.Fill_On_Outline_On Or
-                   mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.Fill_On_Outline_Off Then
+                If mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.FILL_AND_OUTLINE Or
+                   mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.FILL_ONLY Then
                     'Draw the shape with the marker's curre Color Allow a 3 pixel margin
 
 
@@ -109,8 +109,8 @@ Module modMarkerShapes
                 End If
 
                 'Draw the shape outline.
-                If mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.Fill_On_Outline_On Or
-                   mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.Fill_Off_Outline_On Then
+                If mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.FILL_AND_OUTLINE Or
+                   mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.OUTLINE_ONLY Then
                     'Draw the shape with a thick BLACK pen. Allow a 3 pixel margin
                     currPen = New Pen(Brushes.Black, 2)
 
@@ -135,8 +135,8 @@ Module modMarkerShapes
 
                 ' Same fill-then-outline order as the box. The ellipse is inscribed in the same
                 ' 44-pixel square, so the result is a circle 44 pixels across.
-                If mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.Fill_On_Outline_On Or
-                   mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.Fill_On_Outline_Off Then
+                If mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.FILL_AND_OUTLINE Or
+                   mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.FILL_ONLY Then
                     gr.FillEllipse(currColor,
                                    New Rectangle(
                                         New Point(0 + 3, 0 + 3),
@@ -144,8 +144,8 @@ Module modMarkerShapes
 
                 End If
 
-                If mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.Fill_On_Outline_On Or
-                   mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.Fill_Off_Outline_On Then
+                If mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.FILL_AND_OUTLINE Or
+                   mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.OUTLINE_ONLY Then
                     currPen = New Pen(Brushes.Black, 2.0F)
 
                     gr.DrawEllipse(currPen,
@@ -176,14 +176,14 @@ Module modMarkerShapes
                 gPath.AddLine(0 + 3, 24, 0 + 3, 0 + 3)
 
                 'Fill the shape with the object's SolidBrush.
-                If mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.Fill_On_Outline_On Or
-                   mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.Fill_On_Outline_Off Then
+                If mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.FILL_AND_OUTLINE Or
+                   mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.FILL_ONLY Then
                     gr.FillPath(currColor, gPath)
                 End If
 
                 'Draw the shape outline.
-                If mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.Fill_On_Outline_On Or
-                   mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.Fill_Off_Outline_On Then
+                If mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.FILL_AND_OUTLINE Or
+                   mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.OUTLINE_ONLY Then
                     'Draw the shape with a thick BLACK pen. Allow a 3 pixel margin
                     currPen = New Pen(Brushes.Black, 2)
 
@@ -208,14 +208,14 @@ Module modMarkerShapes
 
 
                 'Fill the shape with the object's SolidBrush.
-                If mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.Fill_On_Outline_On Or
-                   mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.Fill_On_Outline_Off Then
+                If mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.FILL_AND_OUTLINE Or
+                   mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.FILL_ONLY Then
                     gr.FillPath(currColor, gPath)
                 End If
 
                 'Draw the shape outline.
-                If mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.Fill_On_Outline_On Or
-                   mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.Fill_Off_Outline_On Then
+                If mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.FILL_AND_OUTLINE Or
+                   mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.OUTLINE_ONLY Then
                     'Draw the shape with a thick BLACK pen. Allow a 3 pixel margin
                     currPen = New Pen(Brushes.Black, 2)
 
@@ -271,14 +271,14 @@ Module modMarkerShapes
                 gPath.AddLine(24, 44, 0 + 3, 0 + 8)
 
                 'Fill the shape with the object's SolidBrush.
-                If dMkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.Fill_On_Outline_On Or
-                   dMkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.Fill_On_Outline_Off Then
+                If dMkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.FILL_AND_OUTLINE Or
+                   dMkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.FILL_ONLY Then
                     gr.FillPath(currColor, gPath)
                 End If
 
                 'Draw the shape outline.
-                If dMkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.Fill_On_Outline_On Or
-                   dMkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.Fill_Off_Outline_On Then
+                If dMkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.FILL_AND_OUTLINE Or
+                   dMkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.OUTLINE_ONLY Then
                     'Draw the shape with a thick BLACK pen. Allow a 3 pixel margin
                     currPen = New Pen(Brushes.Black, 2)
 
@@ -301,14 +301,14 @@ Module modMarkerShapes
                 gPath.AddLine(24, 44, 0 + 3, 24)
 
                 'Fill the shape with the object's SolidBrush.
-                If dMkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.Fill_On_Outline_On Or
-                   dMkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.Fill_On_Outline_Off Then
+                If dMkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.FILL_AND_OUTLINE Or
+                   dMkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.FILL_ONLY Then
                     gr.FillPath(currColor, gPath)
                 End If
 
                 'Draw the shape outline.
-                If dMkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.Fill_On_Outline_On Or
-                   dMkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.Fill_Off_Outline_On Then
+                If dMkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.FILL_AND_OUTLINE Or
+                   dMkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.OUTLINE_ONLY Then
                     'Draw the shape with a thick BLACK pen. Allow a 3 pixel margin
                     currPen = New Pen(Brushes.Black, 2)
 
@@ -341,12 +341,12 @@ Module modMarkerShapes
         ' The brush and pen are created before this test and disposed after it, so every option
         ' value, including one that draws nothing, releases them.
         Select Case gateSide.FillAndOutlineMarker
-            Case FILL_OUTLINE_OPTIONS.Fill_On_Outline_On    'Fill and outline the gate marker
+            Case FILL_OUTLINE_OPTIONS.FILL_AND_OUTLINE    'Fill and outline the gate marker
                 gr.FillPath(currColor, gPath)
                 gr.DrawPath(currPen, gPath)
-            Case FILL_OUTLINE_OPTIONS.Fill_On_Outline_Off   'Fill, but don't outline
+            Case FILL_OUTLINE_OPTIONS.FILL_ONLY   'Fill, but don't outline
                 gr.FillPath(currColor, gPath)
-            Case FILL_OUTLINE_OPTIONS.Fill_Off_Outline_On   'Just draw the outline
+            Case FILL_OUTLINE_OPTIONS.OUTLINE_ONLY   'Just draw the outline
                 gr.DrawPath(currPen, gPath)
         End Select
 
@@ -367,12 +367,12 @@ Module modMarkerShapes
         gPath.AddLines({New Point(0 + 0, 45 \ 3), New Point(33, 45 \ 3), New Point(39, 24), New Point(33, 33), New Point(0, 33), New Point(0, 45 \ 3)})
 
         Select Case trg.FillAndOutlineMarker
-            Case FILL_OUTLINE_OPTIONS.Fill_On_Outline_On    'Fill and outline the trigger marker
+            Case FILL_OUTLINE_OPTIONS.FILL_AND_OUTLINE    'Fill and outline the trigger marker
                 gr.FillPath(currColor, gPath)
                 gr.DrawPath(currPen, gPath)
-            Case FILL_OUTLINE_OPTIONS.Fill_On_Outline_Off   'Fill, but don't outline
+            Case FILL_OUTLINE_OPTIONS.FILL_ONLY   'Fill, but don't outline
                 gr.FillPath(currColor, gPath)
-            Case FILL_OUTLINE_OPTIONS.Fill_Off_Outline_On   'Just draw the outline
+            Case FILL_OUTLINE_OPTIONS.OUTLINE_ONLY   'Just draw the outline
                 gr.DrawPath(currPen, gPath)
         End Select
 
@@ -388,14 +388,14 @@ Module modMarkerShapes
         Dim currPen = New Pen(Brushes.Black, 2)
 
         Select Case rl.FillAndOutlineMarker
-            Case FILL_OUTLINE_OPTIONS.Fill_On_Outline_On    'Fill and outline the reference line marker
+            Case FILL_OUTLINE_OPTIONS.FILL_AND_OUTLINE    'Fill and outline the reference line marker
                 ' The rectangle spans x 0 to 20 and y 5 to 43, so this symbol sits at the left of
                 ' the cell rather than centred.
                 gr.FillRectangle(currColor, New Rectangle(0, 5, 20, 38))
                 gr.DrawRectangle(currPen, New Rectangle(0, 5, 20, 38))
-            Case FILL_OUTLINE_OPTIONS.Fill_On_Outline_Off   'Fill, but don't outline
+            Case FILL_OUTLINE_OPTIONS.FILL_ONLY   'Fill, but don't outline
                 gr.FillRectangle(currColor, New Rectangle(0, 5, 20, 38))
-            Case FILL_OUTLINE_OPTIONS.Fill_Off_Outline_On   'Just draw the outline
+            Case FILL_OUTLINE_OPTIONS.OUTLINE_ONLY   'Just draw the outline
                 gr.DrawRectangle(currPen, New Rectangle(0, 5, 20, 38))
         End Select
 
@@ -609,7 +609,7 @@ Module modMarkerShapes
         'Use the current MarkerColor to define a COneHalfDeltaMarker.
         mkr = New XYGraphLib.COneHalfDeltaMarker(
             0,
-            XYGraphLib.DELTA_MARKER_HALF.Half1,
+            XYGraphLib.DELTA_MARKER_HALF.Marker_A,
             DELTA_MARKER_STYLE.Delta,
             clr)
 
@@ -632,7 +632,7 @@ Module modMarkerShapes
         'Use the current MarkerColor to define a COneHalfDeltaMarker.
         mkr = New XYGraphLib.COneHalfDeltaMarker(
             0,
-            XYGraphLib.DELTA_MARKER_HALF.Half1,
+            XYGraphLib.DELTA_MARKER_HALF.Marker_A,
             DELTA_MARKER_STYLE.Diamond,
             clr)
 

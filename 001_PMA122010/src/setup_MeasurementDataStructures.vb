@@ -220,6 +220,14 @@ Public Enum Mode_Attributes As UInt32
     TRACE_MEASUREMENT_r = 8192
 End Enum
 
+''' <summary>
+''' The mode sets that ModesAttr tags CSensorState's properties with.
+''' </summary>
+Public Enum ModeFlags As UInt32
+    selLB4010A = Mode_Attributes.NML_rw Or Mode_Attributes.UOP_r Or Mode_Attributes.RECORDER_OUT_r
+    UOP = Mode_Attributes.NML_r Or Mode_Attributes.UOP_r Or Mode_Attributes.RECORDER_OUT_r
+End Enum
+
 Public Enum THREADING_MODEL
     THREADED = 0
     UNTHREADED_PSEUDO = 1

@@ -10,6 +10,7 @@ Imports System.ComponentModel
 <DescriptionAttribute("Markers are movable graphical objects associated with a trace. They are used to identify the x (time) and y (power) coordinates of a point within a trace. They can be moved by grabbing and dragging marker or the middle 80% of the vertical line with the mouse."),
     TypeConverter(GetType(CMarkerConverter))>
 Public Class CMarker
+    Public Const M1 As Integer = 0, M2 As Integer = 1, M3 As Integer = 2, M4 As Integer = 3, M5 As Integer = 4 ' indices into XYGraph._simpleMarkers
     ''' <summary>
     ''' Raised on every assignment to Enabled, even when the value does not change. It carries
     ''' the position after any default placement.

@@ -331,6 +331,7 @@ Public Class CDeltaMarker
     ''' setters below rely on this.
     ''' </summary>
     Public _deltaMarkers(1) As COneHalfDeltaMarker
+    Public Const DMA As Integer = 0, DMB As Integer = 1
     Private mkrStyle As DELTA_MARKER_STYLE = DELTA_MARKER_STYLE.Diamond
     Private mkrSize As MARKER_SIZE = MARKER_SIZE.Medium
     Private mkrColor As System.Drawing.Color

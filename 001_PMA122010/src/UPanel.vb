@@ -1,6 +1,6 @@
 Imports System.Windows.Forms
 
-Public Class CDoubleBufferPanel
+Public Class UPanel
     Inherits Panel
     Public Sub New()
         DoubleBuffered = True
