@@ -180,7 +180,7 @@ Public Class CustomProgressBar
         '
         SyncLock _slRunning
             '
-            If Thread.VolatileRead(_running) = True Then
+            If _running = True Then
                 '
                 Thread.VolatileWrite(Value, n)
                 RaiseEvent Update(Me, New CustomProgressBarEventArgs(CInt(100.0 * (CDbl(Value / MyBase.Maximum))), False))

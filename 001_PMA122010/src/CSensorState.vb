@@ -131,35 +131,35 @@ Public Class CSensorState
 
     ''' <summary>
     ''' This switches the grid's ReadOnly flag on five properties at run time. True locks them and
-    ''' False unlocks them. It writes the private isReadOnly field of the ReadOnlyAttribute that
+    ''' False unlocks them. It writes the private flag field of the ReadOnlyAttribute that
     ''' TypeDescriptor returns for the type, so the change is not tied to this one object.
     ''' </summary>
     Private Sub UpdateReadOnlyStates(stat As Boolean)
 
         ' Property names are looked up as strings. If UOPLatency_sec, FDOEditor, FDOEnabled,
         ' SelectedFDOTable or MLPEnabled is renamed without updating these strings, the lookup
-        ' returns Nothing and the next member access throws NullReferenceException. If the
-        ' framework field is not named isReadOnly, GetField returns Nothing and SetValue throws in
-        ' the same way.
+        ' returns Nothing and the next member access throws NullReferenceException. The flag is the
+        ' attribute's only private instance field (isReadOnly in .NET, a property's backing field in
+        ' Mono).
         Dim attrL As System.ComponentModel.ReadOnlyAttribute = System.ComponentModel.TypeDescriptor.GetProperties(Me.GetType)("UOPLatency_sec").Attributes(GetType(System.ComponentModel.ReadOnlyAttribute))
 
-        attrL.GetType.GetField("isReadOnly", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(attrL, stat)
+        attrL.GetType.GetFields(BindingFlags.NonPublic Or BindingFlags.Instance)(0).SetValue(attrL, stat)
 
         attrL = System.ComponentModel.TypeDescriptor.GetProperties(Me.GetType)("FDOEditor").Attributes(GetType(System.ComponentModel.ReadOnlyAttribute))
 
-        attrL.GetType.GetField("isReadOnly", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(attrL, stat)
+        attrL.GetType.GetFields(BindingFlags.NonPublic Or BindingFlags.Instance)(0).SetValue(attrL, stat)
 
         attrL = System.ComponentModel.TypeDescriptor.GetProperties(Me.GetType)("FDOEnabled").Attributes(GetType(System.ComponentModel.ReadOnlyAttribute))
 
-        attrL.GetType.GetField("isReadOnly", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(attrL, stat)
+        attrL.GetType.GetFields(BindingFlags.NonPublic Or BindingFlags.Instance)(0).SetValue(attrL, stat)
 
         attrL = System.ComponentModel.TypeDescriptor.GetProperties(Me.GetType)("SelectedFDOTable").Attributes(GetType(System.ComponentModel.ReadOnlyAttribute))
 
-        attrL.GetType.GetField("isReadOnly", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(attrL, stat)
+        attrL.GetType.GetFields(BindingFlags.NonPublic Or BindingFlags.Instance)(0).SetValue(attrL, stat)
 
         attrL = System.ComponentModel.TypeDescriptor.GetProperties(Me.GetType)("MLPEnabled").Attributes(GetType(System.ComponentModel.ReadOnlyAttribute))
 
-        attrL.GetType.GetField("isReadOnly", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(attrL, stat)
+        attrL.GetType.GetFields(BindingFlags.NonPublic Or BindingFlags.Instance)(0).SetValue(attrL, stat)
 
     End Sub
 

@@ -145,9 +145,10 @@ Public Class C_iWrite_iRead
         Dim ActualTransferCount As Integer = 0
 
         Try
-            ' _wr is written by SendCommand on the caller's thread, so it is read with
-            ' VolatileRead here.
-            If Thread.VolatileRead(_wr) = WRCONTROL.WR_QUIT Then
+            ' _wr is written by SendCommand on the caller's thread before this thread starts.
+            ' (Thread.VolatileRead took a boxed copy here, no more than a plain read, and Mono's JIT
+            ' cannot compile it.)
+            If _wr = WRCONTROL.WR_QUIT Then
                 GoTo SenderExit
             End If
             If _devPath = Nothing Then
@@ -159,7 +160,7 @@ Public Class C_iWrite_iRead
 
             blnReadCmd = False
 
-            If Thread.VolatileRead(_wr) = WRCONTROL.WRITE_ONLY Or Thread.VolatileRead(_wr) = WRCONTROL.WRITE_THEN_READ Then
+            If _wr = WRCONTROL.WRITE_ONLY Or _wr = WRCONTROL.WRITE_THEN_READ Then
                 If IsNothing(_cmd) Then
                     Throw New Exception("C_iWrite_iRead - Command cannot be a null string")
                 End If
@@ -170,7 +171,7 @@ Public Class C_iWrite_iRead
             End If
 
             If blnReadCmd Then
-                Select Case Thread.VolatileRead(_wr)
+                Select Case _wr
                     Case WRCONTROL.WRITE_ONLY
                         If blnLogCmds Then
                             If Not IsNothing(frmCmdLog) Then
@@ -241,12 +242,12 @@ SenderExit:
         _thWkr.Start()
         Try
             If _thWkr.Join(tmo) Then
-                If Thread.VolatileRead(_wr) <> WRCONTROL.WR_ABORT Then
+                If _wr <> WRCONTROL.WR_ABORT Then
                     RaiseEvent ReadReturn(_rtnStruct)
                 Else
                     ' On abort the reported type is forced to ABORT, whatever the worker stored.
                     _rtnStruct.rtnType = RETURN_TYPES.ABORT
-                    RaiseEvent ReadReturn(Thread.VolatileRead(_rtnStruct))
+                    RaiseEvent ReadReturn(_rtnStruct)
                 End If
             Else
                 ' On timeout, ABORT and DCL are sent so the device drops the pending reply. A
@@ -256,14 +257,14 @@ SenderExit:
                 SendAbortDCL()
                 returnStruct.Reset()
                 returnStruct.rtnType = RETURN_TYPES.TIMEDOUT
-                RaiseEvent ReadReturn(Thread.VolatileRead(returnStruct))
+                RaiseEvent ReadReturn(returnStruct)
             End If
         Catch ex As Exception
             Dim returnStruct As ReturnStruct = Nothing
             SendAbortDCL()
             returnStruct.Reset()
             returnStruct.rtnType = RETURN_TYPES.TIMEDOUT
-            RaiseEvent ReadReturn(Thread.VolatileRead(returnStruct))
+            RaiseEvent ReadReturn(returnStruct)
         End Try
 
 
