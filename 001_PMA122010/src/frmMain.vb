@@ -750,7 +750,7 @@ Public Class frmMain
                         ' This SetText replaces the CSV text set just above, so the clipboard ends
                         ' with the labelled multi-line form.
                         System.Windows.Forms.Clipboard.SetText("Node: " + node.Text + vbCrLf + "    " + _
-                                      "Index: " + node.Nodes(1).Text + vbCrLf + "    " + "SN: " + node.Nodes(2).Text _
+                                      "Index: " + node.Nodes(0).Text + vbCrLf + "    " + "SN: " + node.Nodes(1).Text _
                                       + vbCrLf + "    " + "Path: " + node.Nodes(3).Text)
                     Else
                         System.Windows.Forms.Clipboard.Clear()
