@@ -898,7 +898,7 @@ Public Class frmMain
                 If node.Nodes(3).Text = frmSimSensor.SIM_SNSR_PATH Then
                     Dim selectedSensors As New frmSimSensor
                     selectedSensors.MdiParent = Me
-                    selectedSensors.SetSN(tvDeviceList.SelectedNode.Text)
+                    selectedSensors.SetSN(node.Nodes(1).Text)
                     node.Tag = selectedSensors._snsrState
                     selectedSensors.SensorIdentity = node
                     selectedSensors.StartPosition = FormStartPosition.WindowsDefaultLocation
