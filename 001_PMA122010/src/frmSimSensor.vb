@@ -385,9 +385,6 @@ AFTER_DIGIT_RESOLUTION:
     logString.Append(devSN & vbTab)
     logString.Append(Now.ToShortDateString() & vbTab)
     logString.Append(Now.ToString("H:mm:ss") & decSeparator & Now.Millisecond.ToString("D3") & vbTab)
-    If _snsrState.Units = MEAS_UNITS.W Then
-      value = 10.0 * Math.Log10(value / (1 / 1000))
-    End If
     logString.Append(FormatNumber(value, 5, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault))
     logDataIndex += 1
     Return logString.ToString
@@ -592,7 +589,7 @@ AFTER_DIGIT_RESOLUTION:
           Case MEAS_UNITS.dBm
             lblMinMaxHold.Text = String.Format("{0,8}", minMaxHoldValue.ToString("F3")) & " dBm"
           Case MEAS_UNITS.W
-            lblMinMaxHold.Text = ConvertWatts2PrefixedWatts_String(minMaxHoldValue, 3)
+            lblMinMaxHold.Text = ConvertWatts2PrefixedWatts_String(1.0 / 1000.0 * 10 ^ (minMaxHoldValue / 10.0), 3)
         End Select
       End If
       ' Refresh paints synchronously, so the reading is on screen before the next tick.
