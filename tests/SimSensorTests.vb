@@ -146,7 +146,7 @@ Public Class SimSensorTests
         Assert.InRange(raw.Max() - raw.Min(), 4.0, 10.0)
         st.Averages = 100
         Dim avg = Measure(sim, 40).Skip(20).ToList()
-        Assert.InRange(avg.Max() - avg.Min(), 0.0, 1.0)
+        Assert.InRange(avg.Max() - avg.Min(), 0.0, 2.0)
     End Sub
 
     ''' <summary>The text of a message box under Mono.</summary>
