@@ -312,19 +312,22 @@ Public Class SimSensorTests
     End Sub
 
     <Fact>
-    Public Sub SendTo_NewLoggerMeterAndDerivedMeasurements()
+    Public Sub SendTo_NewLoggerMeterStripChartAndDerivedMeasurements()
         sim._snsrState.Pk2PkSignalNoise = 0
         sim._snsrState.SimulatedPower = -20
         sim.LoggerToolStripMenuItem.PerformClick()
         sim.MeterToolStripMenuItem.PerformClick()
+        sim.StripChartToolStripMenuItem.PerformClick()
         sim.MeasurementToolStripMenuItem1.PerformClick()
         Dim logger = main.MdiChildren.OfType(Of frmLogger).Single()
         Dim meter = main.MdiChildren.OfType(Of frmMeter).Single()
+        Dim chart = main.MdiChildren.OfType(Of frmStripChart).Single()
         Dim derived = main.MdiChildren.OfType(Of frmMeasurement).Single()
         Assert.EndsWith("]: " & sim.SN, logger.Text)
         Assert.EndsWith("]: " & sim.SN, meter.Text)
+        Assert.EndsWith("]: " & sim.SN, chart.Text)
         Assert.EndsWith("]: Unassigned, Unassigned", derived.Text)
-        PumpUntil(Function() logger.lv.Items.Count >= 2)
+        PumpUntil(Function() logger.lv.Items.Count >= 2 AndAlso chart.UStripChart1._traces.Length > 0)
         Assert.InRange(logger.lv.Items.Count, 2, 10)
         Assert.Equal(-20.0, CDbl(logger.lv.Items(0).Tag), 2)
         Assert.Equal(-20.0, meter.Gauge1.Value, 1)
@@ -333,6 +336,7 @@ Public Class SimSensorTests
         sim._snsrState.Gain2Correction = 1.5
         sim._snsrState.Gain2CorrectionState = True
         Assert.Equal({-72.0F, 38.0F}, {meter.Gauge1.MinValue, meter.Gauge1.MaxValue})
+        Assert.InRange(chart.UStripChart1._traces.Single(Function(t) t._SN = sim.SN)._trace.Length, 2, 10)
     End Sub
 
     <Fact>
