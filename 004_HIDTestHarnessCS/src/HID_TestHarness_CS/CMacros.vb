@@ -12,9 +12,9 @@ Public Class CMacros
     Public Declare Function GetPrivateProfileString Lib "kernel32.dll" Alias "GetPrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As System.Text.StringBuilder, ByVal nSize As Integer, ByVal lpFileName As String) As Integer
 
     Private Declare Function WritePrivateProfileString Lib "kernel32.dll" _
-        Alias "WritePrivateProfileStringA" (ByVal lpApplicationName As String, _
-            ByVal lpKeyName As String, ByVal lpString As String, _
-            ByVal lpFileName As String) As Integer
+        Alias "WritePrivateProfileStringA" (<MarshalAs(UnmanagedType.LPStr)> ByVal lpApplicationName As String, _
+            <MarshalAs(UnmanagedType.LPStr)> ByVal lpKeyName As String, <MarshalAs(UnmanagedType.LPStr)> ByVal lpString As String, _
+            <MarshalAs(UnmanagedType.LPStr)> ByVal lpFileName As String) As Integer
 
     Private Declare Function GetPrivateProfileInt Lib "kernel32.dll" _
         Alias "GetPrivateProfileIntA" (ByVal lpApplicationName As String, _
