@@ -1,0 +1,64 @@
+Imports System.Reflection
+
+''' <summary>
+''' Drives the programs' forms as a user would: keys go through the control's own OnKeyDown, the
+''' message loop runs while waiting, and modal windows (MessageBox, InputBox, dialogs) are answered.
+''' </summary>
+Friend Module FormDriver
+    Private ReadOnly answers As New Queue(Of Action(Of Form))
+    Private answered As Form
+    Private WithEvents tmr As Timer
+
+    ''' <summary>Starts answering on this thread (timers belong to their thread), with no answer left over.</summary>
+    Sub Watch()
+        tmr?.Dispose()
+        answers.Clear()
+        answered = Nothing
+        tmr = New Timer With {.Interval = 20}
+        tmr.Start()
+    End Sub
+
+    Sub Key(target As Object, k As Keys)
+        target.GetType().GetMethod("OnKeyDown", BindingFlags.Instance Or BindingFlags.NonPublic, Nothing, {GetType(KeyEventArgs)}, Nothing).Invoke(target, {New KeyEventArgs(k)})
+    End Sub
+
+    ''' <summary>Runs the message loop until done() holds or ms pass; returns done().</summary>
+    Function Wait(done As Func(Of Boolean), Optional ms As Integer = 5000) As Boolean
+        Dim sw = Stopwatch.StartNew()
+        While Not done() AndAlso sw.ElapsedMilliseconds < ms
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        End While
+        Return done()
+    End Function
+
+    ''' <summary>Queues the answer to the next modal window: its first text box gets text, look sees it, the button captioned caption is clicked.</summary>
+    Sub Answer(caption As String, Optional text As String = Nothing, Optional look As Action(Of Form) = Nothing)
+        answers.Enqueue(Sub(f)
+                            If text IsNot Nothing Then All(f).OfType(Of TextBox)().First().Text = text
+                            look?.Invoke(f)
+                            All(f).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = caption).PerformClick()
+                        End Sub)
+    End Sub
+
+    Function Unanswered() As Integer
+        Return answers.Count
+    End Function
+
+    Private Function All(c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(All(x)))
+    End Function
+
+    Private Sub tmr_Tick(sender As Object, e As EventArgs) Handles tmr.Tick
+        If answered IsNot Nothing AndAlso answered.Visible Then Exit Sub
+        answered = Nothing
+        Dim f = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(x) x.Modal AndAlso x.Visible)
+        If f Is Nothing Then Exit Sub
+        answered = f
+        If answers.Count = 0 Then
+            f.Close()               ' a window no test expected: the test goes on (and fails) instead of hanging
+        Else
+            answers.Dequeue()(f)
+        End If
+    End Sub
+End Module
