@@ -8,6 +8,15 @@ Friend Module FormDriver
     Private ReadOnly answers As New Queue(Of Action(Of Form))
     Private answered As Form
     Private WithEvents tmr As Timer
+    Private runs As Integer
+
+    ''' <summary>Sensors of this test's own: the stand-in keeps each sensor's state, unread replies too, for the whole run.</summary>
+    Function NewSensors(n As Integer) As String()
+        runs += 1
+        Dim serials = Enumerable.Range(1, n).Select(Function(i) $"T{runs:000}{i:00}").ToArray()
+        Environment.SetEnvironmentVariable("HIDSENSOR_SERIALS", String.Join(",", serials))
+        Return serials
+    End Function
 
     ''' <summary>Starts answering on this thread (timers belong to their thread), with no answer left over.</summary>
     Sub Watch()
@@ -22,10 +31,16 @@ Friend Module FormDriver
         target.GetType().GetMethod("OnKeyDown", BindingFlags.Instance Or BindingFlags.NonPublic, Nothing, {GetType(KeyEventArgs)}, Nothing).Invoke(target, {New KeyEventArgs(k)})
     End Sub
 
-    ''' <summary>Runs the message loop until done() holds or ms pass; returns done().</summary>
+    ''' <summary>
+    ''' The form's time-out worker: it ticks and ends through the message loop, and xunit waits for it
+    ''' after each test, so a test that starts a read waits for it here.
+    ''' </summary>
+    Friend Busy As Func(Of Boolean)
+
+    ''' <summary>Runs the message loop until done() holds and the worker rests, or ms pass; returns done().</summary>
     Function Wait(done As Func(Of Boolean), Optional ms As Integer = 5000) As Boolean
         Dim sw = Stopwatch.StartNew()
-        While Not done() AndAlso sw.ElapsedMilliseconds < ms
+        While (Not done() OrElse Busy()) AndAlso sw.ElapsedMilliseconds < ms
             Application.DoEvents()
             Threading.Thread.Sleep(10)
         End While
@@ -45,16 +60,21 @@ Friend Module FormDriver
         Return answers.Count
     End Function
 
+    Private Sub Hidden(sender As Object, e As EventArgs)
+        RemoveHandler CType(sender, Form).VisibleChanged, AddressOf Hidden
+        answered = Nothing
+    End Sub
+
     Private Function All(c As Control) As IEnumerable(Of Control)
         Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(All(x)))
     End Function
 
     Private Sub tmr_Tick(sender As Object, e As EventArgs) Handles tmr.Tick
-        If answered IsNot Nothing AndAlso answered.Visible Then Exit Sub
-        answered = Nothing
+        If answered IsNot Nothing Then Exit Sub
         Dim f = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(x) x.Modal AndAlso x.Visible)
         If f Is Nothing Then Exit Sub
-        answered = f
+        answered = f                ' until it hides: a dialog may be shown again at once (macro steps)
+        AddHandler f.VisibleChanged, AddressOf Hidden
         If answers.Count = 0 Then
             f.Close()               ' a window no test expected: the test goes on (and fails) instead of hanging
         Else

@@ -1,34 +1,49 @@
 Imports Xunit
 Imports HID_TestHarness_CS
 
-''' <summary>004: the main form as the program starts it (its Default instance), on two emulated sensors.</summary>
+''' <summary>004: the jobs of HarnessJobs, and those only 004 has, on its main form's Default instance.</summary>
 Public Class HarnessCSTests
-    Implements IDisposable
+    Inherits HarnessJobs
 
-    Private ReadOnly f As frmTestHarness
-    Private ReadOnly dir As String = Application.UserAppDataPath
+    Protected Overrides Function MainForm() As Form
+        Dim form = frmTestHarness.Default
+        Busy = Function() form.bkTMOWkr IsNot Nothing AndAlso form.bkTMOWkr.IsBusy()
+        Return form
+    End Function
 
-    Public Sub New()
-        Environment.SetEnvironmentVariable("HIDSENSOR_SERIALS", "A10001,A10002")
-        For Each n In {"MACROS.INI", "MACROS_BAK.INI", "MACROS_BAK2.INI"}
-            IO.File.Delete(IO.Path.Combine(dir, n))
-        Next
-        Watch()
-        f = frmTestHarness.Default
-        f.Show()
-        Application.DoEvents()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        f.Close()
-    End Sub
+    Private ReadOnly Property h As frmTestHarness
+        Get
+            Return CType(f, frmTestHarness)
+        End Get
+    End Property
 
     Private Sub AddMacro(name As String, log As String)
-        f.txtFormattedBuffer.Text = log
-        f.txtFormattedBuffer.SelectAll()
+        h.txtFormattedBuffer.Text = log
+        h.txtFormattedBuffer.SelectAll()
         Answer("OK", name)
         Answer("Yes")
-        f.CreateMacro(Nothing, EventArgs.Empty)
+        h.CreateMacro(Nothing, EventArgs.Empty)
+    End Sub
+
+    <Fact>
+    Public Sub DeviceList_RefreshSelectCopy()
+        Assert.Equal(2, h.cboDeviceList.Items.Count)
+        Dim more = NewSensors(3)
+        h.cmdRefreshList.PerformClick()
+        h.cboDeviceList.SelectedIndex = 2
+        Assert.Equal(3, h.devIdx)
+        Assert.Contains("#" & more(2) & "#", h.devPath)
+        Key(h.cboDeviceList, Keys.Control Or Keys.C)
+        Assert.Equal(String.Join(vbCrLf, h.cboDeviceList.Items.Cast(Of String)()) & vbCrLf, Clipboard.GetText())
+    End Sub
+
+    <Fact>
+    Public Sub TimeOut_WatchdogEndsRead()
+        h.cboDeviceList.SelectedIndex = 0
+        h.mnuTMO_1s.PerformClick()
+        Assert.Equal(("1000 ms", 1000), (h.lblTMO.Text, h.ireadTh.tmo_ms))
+        Send("TRAC:DATA? XRES", "← read timed out")
+        Send("*IDN?", "← STANDIN")
     End Sub
 
     <Fact>
@@ -36,14 +51,14 @@ Public Class HarnessCSTests
         AddMacro("M1", "0000001 → *IDN?" & vbCrLf & "0000002 ← X" & vbCrLf & "0000003 → SYST:ERR?" & vbCrLf)
         AddMacro("M2", "0000004 → DCL" & vbCrLf)
         AddMacro("M3", "0000005 → *RST" & vbCrLf)
-        Assert.Equal({"M1", "M2", "M3"}, f.cboMacros.Items.Cast(Of String)())
+        Assert.Equal({"M1", "M2", "M3"}, h.cboMacros.Items.Cast(Of String)())
         Assert.True(IO.File.Exists(IO.Path.Combine(dir, "MACROS_BAK2.INI")))
-        Assert.Equal({"*IDN?", "SYST:ERR?"}, f.macroManager.GetMacro("M1").cmds)
+        Assert.Equal({"*IDN?", "SYST:ERR?"}, h.macroManager.GetMacro("M1").cmds)
 
-        f.cboMacros.SelectedIndex = 0
-        Assert.Equal("#M1#", f.cboCmdAndParameters.Text)
-        f.cmdDeleteMacro.PerformClick()
-        Assert.Equal({"M2", "M3"}, f.cboMacros.Items.Cast(Of String)())
+        h.cboMacros.SelectedIndex = 0
+        Assert.Equal("#M1#", h.cboCmdAndParameters.Text)
+        h.cmdDeleteMacro.PerformClick()
+        Assert.Equal({"M2", "M3"}, h.cboMacros.Items.Cast(Of String)())
         Dim reloaded As New CMacros
         reloaded.LoadMacros()
         Assert.Equal({"M2", "M3"}, reloaded.MarcoNames())
@@ -62,33 +77,28 @@ Public Class HarnessCSTests
     End Sub
 
     <Fact>
-    Public Sub FontSize_StepsWithinBounds()
-        For i = 1 To 15
-            f.cmdIncreaseFontSize_Click(Nothing, EventArgs.Empty)
-        Next
-        Assert.Equal(20, f.txtFormattedBuffer.Font.SizeInPoints)
-        f.cmdDecreaseFontSize_Click(Nothing, EventArgs.Empty)
-        Assert.Equal(19, f.txtUnformattedBuffer.Font.SizeInPoints)
-    End Sub
-
-    <Fact>
-    Public Sub About_ShowsDriver()
-        Dim text As String = Nothing
-        Answer("OK", look:=Sub(a) text = CType(a, frmAbout).TextBoxDescription.Text)
-        f.ToolStripButton1_Click(Nothing, EventArgs.Empty)
-        Assert.Contains("Driver Version: " & f.ifcSICL.ibver(), text)
+    Public Sub Macros_RunAndRepeat()
+        h.cboDeviceList.SelectedIndex = 0
+        AddMacro("Q", "0000001 → *IDN?" & vbCrLf & "0000002 → FREQ?" & vbCrLf)
+        h.cboMacros.SelectedIndex = 0
+        h.cmdSendCmd.PerformClick()
+        Assert.Contains("← STANDIN", Log())
+        Assert.Contains("← 1000000000" & vbCrLf & "-------   End Macro [#Q#]", Log())
+        h.udRepeatCnt.Value = 3
+        Key(h.cboCmdAndParameters, Keys.Control Or Keys.T)
+        Assert.Equal(4, Count("End Macro [#Q#]"))
+        Assert.Contains("#Q# was repeated 3 times", Log())
     End Sub
 
     <Fact>
     Public Sub CommandPicker_FiltersAndDrops()
-        f.txtSelectedCommand.Text = "freq:cw:st"
-        Assert.True(f.cmdList.Visible)
-        Assert.All(f.cmdList.Items.Cast(Of String)(), Sub(c) Assert.Contains("FREQ:CW:ST", c))
-        f.cmdList.SelectedIndex = 1
-        Key(f.cmdList, Keys.Enter)
-        Assert.Equal(f.txtSelectedCommand.Text, f.cboCmdAndParameters.Text)
-        f.txtSelectedCommand.Text = ""
-        f.btnDropCommandList.PerformClick()
-        Assert.Equal(1080, f.cmdList.Items.Count)
+        h.txtSelectedCommand.Text = "freq:cw:st"
+        Assert.True(h.cmdList.Visible)
+        Assert.All(h.cmdList.Items.Cast(Of String)(), Sub(c) Assert.Contains("FREQ:CW:ST", c))
+        h.cmdList.SelectedIndex = 1
+        Key(h.cmdList, Keys.Enter)
+        Assert.Equal(h.txtSelectedCommand.Text, h.cboCmdAndParameters.Text)
+        h.btnDropCommandList.PerformClick()
+        Assert.Equal(1080, h.cmdList.Items.Count)
     End Sub
 End Class
