@@ -25,8 +25,7 @@ Public Class frmMacroManager
     End Sub
 
     ''' <summary>
-    ''' One value of the file, "" when the section or key is missing. Values longer than 500
-    ''' characters are cut, as in the macro loader.
+    ''' One value of the file, "" when the section or key is missing; read into 500 characters.
     ''' </summary>
     Private Function ReadEntry(ByVal section As String, ByVal key As String, ByVal fileName As String) As String
         Dim s As New System.Text.StringBuilder(500)

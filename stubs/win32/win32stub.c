@@ -59,10 +59,9 @@ static int same(const char *s, const char *e, const char *name)
     return (size_t)(e - s) == strlen(name) && strncasecmp(s, name, e - s) == 0;
 }
 
-/* Finds section `sec` and, if key is not NULL, its `key` in the file text.
-   sec_end = offset just after the section's last non-blank line (where a new key goes),
-   line..line_end = the key's line, key..key_end and val..val_end = its trimmed name and value. Returns 1 if the section
-   (key NULL) or the key was found. */
+/* Finds section `sec` and its `key` in the file text: has_sec, sec_end = offset just after the
+   section's last non-blank line (where a new key goes), line..line_end = the key's line,
+   key..key_end and val..val_end = its trimmed name and value. Returns 1 if the key was found. */
 typedef struct { long sec_end, line, line_end; const char *key, *key_end, *val, *val_end; int has_sec; } hit_t;
 
 static int find(const char *text, const char *sec, const char *key, hit_t *h)
@@ -90,7 +89,7 @@ static int find(const char *text, const char *sec, const char *key, hit_t *h)
         if (!in) continue;
         h->sec_end = p - text;
         const char *eq = memchr(s, '=', e - s);
-        if (!key || !eq) continue;
+        if (!eq) continue;
         const char *ks = s, *ke = eq, *vs = eq + 1, *ve = e;
         trim(&ks, &ke);
         trim(&vs, &ve);
@@ -99,7 +98,7 @@ static int find(const char *text, const char *sec, const char *key, hit_t *h)
             h->key = ks; h->key_end = ke; h->val = vs; h->val_end = ve;
         }
     }
-    return key ? h->line_end != 0 : h->has_sec;
+    return h->line_end != 0;
 }
 
 /* ---- kernel32 ---- */
