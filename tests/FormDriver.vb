@@ -8,13 +8,21 @@ Friend Module FormDriver
     Private ReadOnly answers As New Queue(Of Action(Of Form))
     Private answered As Form
     Private WithEvents tmr As Timer
-    Private runs As Integer
 
-    ''' <summary>Sensors of this test's own: the stand-in keeps each sensor's state, unread replies too, for the whole run.</summary>
+    ''' <summary>
+    ''' Lists n emulated sensors (H00001, H00002, …), each back at power-on with no reply or error
+    ''' waiting: the stand-in keeps a sensor's state for the whole run.
+    ''' </summary>
     Function NewSensors(n As Integer) As String()
-        runs += 1
-        Dim serials = Enumerable.Range(1, n).Select(Function(i) $"T{runs:000}{i:00}").ToArray()
+        Dim serials = Enumerable.Range(1, n).Select(Function(i) "H0000" & i).ToArray()
         Environment.SetEnvironmentVariable("HIDSENSOR_SERIALS", String.Join(",", serials))
+        Dim sicl As New HID_SICL.HID_SICL.HID_SICL
+        sicl.iinit()
+        For i = 1 To sicl.idevcount()
+            Dim serial As String = Nothing, addr As Integer, path As String = Nothing, sent As Integer
+            sicl.idevinfo(i, serial, addr, path)
+            sicl.iwrite_path(path, "DCL;*RST;*CLS", 13, 0, sent)
+        Next
         Return serials
     End Function
 

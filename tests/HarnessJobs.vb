@@ -4,7 +4,7 @@ Imports Xunit
 ''' <summary>
 ''' 004 and 005 are one program in two versions: the jobs both do the same way run here once for each
 ''' program's main form. The derived classes start the form as their program does and hold the jobs
-''' that differ. Each test gets two emulated sensors of its own.
+''' that differ. Each test starts with two emulated sensors at power-on.
 ''' </summary>
 Public MustInherit Class HarnessJobs
     Implements IDisposable
@@ -32,6 +32,7 @@ Public MustInherit Class HarnessJobs
 
     Public Sub Dispose() Implements IDisposable.Dispose
         f.Close()
+        Environment.SetEnvironmentVariable("HIDSENSOR_SERIALS", Nothing)
     End Sub
 
     ''' <summary>A control or component of the form by name (004 declares them as fields, 005 WithEvents).</summary>
