@@ -646,13 +646,16 @@ static void spawn(void *(*run)(void *))
     pthread_detach(t);
 }
 
-/* the setting with its file's modification time: a write is a change even when a list comes back within one poll */
+/* the file's list with its modification time, so that a write is a change even when a list comes back within one
+   poll; empty while HIDSENSOR_FILE is unset (a change of HIDSENSOR_SERIALS is not announced) */
 static void stamp(char *out, int size)
 {
     struct stat st = {0};
     const char *file = getenv("HIDSENSOR_FILE");
+    *out = 0;
+    if (!file) return;
     serial_list(out, size);
-    if (file) stat(file, &st);
+    stat(file, &st);
     snprintf(out + strlen(out), size - strlen(out), "@%ld.%09ld", (long)st.st_mtim.tv_sec, st.st_mtim.tv_nsec);
 }
 
@@ -663,7 +666,7 @@ static void *watch(void *arg)
     char now[1100];
     for (;; usleep(250000)) {
         stamp(now, sizeof now);
-        if (strcmp(now, seen)) strcpy(seen, now), spawn(announce);
+        if (*now && strcmp(now, seen)) strcpy(seen, now), spawn(announce);
     }
     return NULL;
 }
