@@ -6,9 +6,15 @@ export MONO_IOMAP=all
 dotnet build PowerSensorSuite.slnx -nologo -v q || { echo "0 passed, 1 failed"; exit 1; }
 B=tests/bin/Debug/net48
 log=$(mktemp)
-(cd "$B" && xvfb-run -a -n $((100 + $$ % 800)) -s "-screen 0 1280x1024x24" \
-  mono xunit.console.exe Tests.dll -noappdomain -nologo -nocolor "$@") 2>&1 | tee "$log"
+# An Xvfb server of our own: -displayfd makes it take a free display number and tell us which
+xf=$(mktemp)
+Xvfb -displayfd 3 -screen 0 1280x1024x24 -nolisten tcp 3>"$xf" 2>/dev/null &
+xpid=$!
+for _ in $(seq 100); do [ -s "$xf" ] && break; sleep 0.1; done
+export DISPLAY=":$(head -1 "$xf")"
+(cd "$B" && mono xunit.console.exe Tests.dll -noappdomain -nologo -nocolor "$@") 2>&1 | tee "$log"
 rc=${PIPESTATUS[0]}
+kill $xpid 2>/dev/null; rm -f "$xf"
 read -r total failed errors skipped < <(awk '
   /Total: [0-9]+, Errors: [0-9]+, Failed: [0-9]+, Skipped: [0-9]+/ {
     for (i = 1; i <= NF; i++) { gsub(",", "", $(i+1));

@@ -35,6 +35,12 @@ Friend Module FormDriver
         tmr.Start()
     End Sub
 
+    ''' <summary>Stops answering, so that other tests' modal windows are left to them.</summary>
+    Sub Unwatch()
+        tmr?.Dispose()
+        tmr = Nothing
+    End Sub
+
     Sub Key(target As Object, k As Keys)
         target.GetType().GetMethod("OnKeyDown", BindingFlags.Instance Or BindingFlags.NonPublic, Nothing, {GetType(KeyEventArgs)}, Nothing).Invoke(target, {New KeyEventArgs(k)})
     End Sub

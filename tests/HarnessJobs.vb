@@ -32,6 +32,7 @@ Public MustInherit Class HarnessJobs
 
     Public Sub Dispose() Implements IDisposable.Dispose
         f.Close()
+        Unwatch()
         Environment.SetEnvironmentVariable("HIDSENSOR_SERIALS", Nothing)
     End Sub
 
