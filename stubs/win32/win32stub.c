@@ -12,6 +12,9 @@
    No caller enumerates (NULL section/key on read) or deletes (NULL key/value on write): those
    forms are not provided. The all-NULL write (flush the cache) has nothing to flush here.
 
+   user32 HideCaret (001 UStripChart, frmStripChart: the reference-level box): there is no
+   system caret to hide under Mono's WinForms, so it does nothing and returns success (non-zero).
+
    Build: gcc -shared -fPIC -O2 -o libwin32stub.so win32stub.c */
 #include <ctype.h>
 #include <errno.h>
@@ -175,4 +178,12 @@ int32_t WritePrivateProfileStringA(const char *section, const char *key, const c
     free(add);
     errno = ok ? 0 : 5;                              /* ERROR_ACCESS_DENIED */
     return ok;
+}
+
+/* ---- user32 ---- */
+
+int32_t HideCaret(int32_t hwnd)
+{
+    (void)hwnd;
+    return 1;
 }
