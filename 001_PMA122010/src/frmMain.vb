@@ -1478,7 +1478,6 @@ Public Class frmMain
         'make the sensor visible via the treeview
         Dim simSensor As New frmSimSensor
         simSensor.MdiParent = Me
-        simSensor.Show()
 
         Dim nd0 As CustomTreeNode
         nd0 = New CustomTreeNode(SENSOR_NAME_PREFIX + simSensor.SetSN())
@@ -1489,6 +1488,8 @@ Public Class frmMain
         nd0.Nodes.Add(simSensor.SetSN).ToolTipText = Globals.NODE_STRINGS(1)
         nd0.Nodes.Add((0).ToString()).ToolTipText = Globals.NODE_STRINGS(2)
         nd0.Nodes.Add(simSensor.devPath).ToolTipText = Globals.NODE_STRINGS(3)
+        ' Shown (raised inside Show under Mono) needs the serial from SetSN and clears devPath
+        simSensor.Show()
 
     End Sub
 
