@@ -345,13 +345,13 @@ Public Class frmLogger
 #Region "Edit Menu"
 
     ''' <summary>
-    ''' lv needs focus to receive the keystrokes that extend the selection from the first row.
+    ''' Every row is selected, in place of keystrokes (Shift+End) that Mono's ListView does not extend.
     ''' </summary>
     Private Sub cmdSelectAll_Click(sender As System.Object, e As System.EventArgs) Handles SelectAllToolStripMenuItem.Click
         If lv.Items.Count > 0 Then
             lv.Focus()
             lv.Items(0).Selected = True
-            SendKeys.Send("CTRL+SHIFT+{END}")
+            For Each li As ListViewItem In lv.Items : li.Selected = True : Next
 
         End If
 

@@ -287,7 +287,7 @@ Public Class frmMeasurementLogger
         End If
         lv.Focus()
         lv.Items.Item(0).Selected = True
-        SendKeys.Send("CTRL+SHIFT+{END}")
+        For Each li As ListViewItem In lv.Items : li.Selected = True : Next
     End Sub
 
     Private Sub cmdDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdDelete.Click, DeleteToolStripMenuItem.Click

@@ -1,0 +1,183 @@
+Imports System.IO
+Imports Xunit
+Imports PMA_12_2010
+
+''' <summary>
+''' 001's windows that show readings (logger, strip chart, analog meter, derived measurements), opened
+''' as the program opens them: from frmMain (its default instance) on two emulated sensors of their own,
+''' fed by a sensor window or a simulated sensor, or offline.
+''' </summary>
+Public Class ReadingWindowsTests
+    Implements IDisposable
+
+    Private ReadOnly main As frmMain
+    Private ReadOnly dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "rw" & Guid.NewGuid().ToString("N"))).FullName
+
+    Public Sub New()
+        Environment.SetEnvironmentVariable("HIDSENSOR_SERIALS", "C10001,C10002")
+        PMA_12_2010.My.Settings.SensorSelectionBypass = False
+        PMA_12_2010.My.Settings.MAIN_SUPRESS_STARTUP_NOTICES = True
+        Watch()
+        Answer("OK")                        ' the start-up sensor selection: none picked
+        main = PMA_12_2010.My.MyProject.Forms.frmMain
+        main.Show()
+        Assert.True(Wait(Function() Unanswered() = 0))
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        main.Close()
+        Application.DoEvents()
+        Directory.Delete(dir, True)
+        Environment.SetEnvironmentVariable("HIDSENSOR_SERIALS", Nothing)
+    End Sub
+
+    Private Function Child(Of T As Form)() As T
+        Return main.MdiChildren.OfType(Of T)().LastOrDefault()
+    End Function
+
+    ''' <summary>A simulated sensor from the tree's Open/Close menu.</summary>
+    Private Function SimSensor() As frmSimSensor
+        main.SimulatedSensorToolStripMenuItem.PerformClick()
+        Dim s = Child(Of frmSimSensor)()
+        Assert.True(Wait(Function() s.tmrSimGen.Enabled))
+        Return s
+    End Function
+
+    ''' <summary>Opens the window from the tree's Open/Close menu with no sensor selected, answering "unassigned?" with Yes.</summary>
+    Private Function Unassigned(Of T As Form)(item As ToolStripMenuItem) As T
+        main.tvDeviceList.SelectedNode = Nothing
+        Answer("Yes")
+        item.PerformClick()
+        Return Child(Of T)()
+    End Function
+
+    ''' <summary>Answers the next file dialog with this path.</summary>
+    Private Sub AnswerFile(caption As String, file As String)
+        Answer(caption, look:=Sub(d) d.Controls.Cast(Of Control)().Where(Function(c) c.GetType() Is GetType(ComboBox)).OrderBy(Function(c) c.Top).First().Text = file)
+    End Sub
+
+    ''' <summary>Answers the next message box with the button captioned caption; the result gives its text.</summary>
+    Private Function AnswerBox(caption As String) As Func(Of String)
+        Dim text As String = Nothing
+        Answer(caption, look:=Sub(b) text = CStr(b.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(b)))
+        Return Function() text
+    End Function
+
+    Private Function Rows(lv As ListView) As String()
+        Return lv.Items.Cast(Of ListViewItem)().Select(Function(i) String.Join("|", i.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(x) x.Text))).ToArray()
+    End Function
+
+    ''' <summary>A log file as the program writes it, with rows "index,SN,dBm" of today.</summary>
+    Private Function LogFile(ParamArray rows() As String) As String
+        Dim file = Path.Combine(dir, "in.txt")
+        Dim today = Now.ToShortDateString
+        IO.File.WriteAllLines(file, {"PMA-12 Log" & vbTab & "1.1", "LANG 1.1:" & Threading.Thread.CurrentThread.CurrentCulture.Name}.Concat(
+            rows.Select(Function(r, i) r.Split(","c)(0) & vbTab & r.Split(","c)(1) & vbTab & today & vbTab & "9:05:0" & i & ".042" & vbTab & r.Split(","c)(2) & vbTab)))
+        Return file
+    End Function
+
+    ''' <summary>File > Open of this file; the result gives the text of the message box that follows, if any.</summary>
+    Private Function OpenLog(l As frmLogger, file As String, Optional boxFollows As Boolean = False) As Func(Of String)
+        If l.lv.Items.Count > 0 Then Answer("Yes")
+        AnswerFile("Open", file)
+        Dim shown = If(boxFollows, AnswerBox("OK"), Nothing)
+        l.OpenToolStripMenuItem.PerformClick()
+        Return shown
+    End Function
+
+    <Fact>
+    Public Sub Logger_RowsArrive_PauseBuffers_ResumeAddsOrDropsThem()
+        Dim s = SimSensor()
+        s.LoggerToolStripMenuItem.PerformClick()
+        Dim l = Child(Of frmLogger)()
+        Assert.True(Wait(Function() l.lv.Items.Count >= 3))
+        Assert.Equal({"0000001", s.devSN}, {l.lv.Items(0).Text, l.lv.Items(0).SubItems(1).Text})
+        l.cmdPause.PerformClick()
+        Wait(Function() False, 300)
+        Dim n = l.lv.Items.Count
+        Wait(Function() False, 500)
+        Assert.Equal(n, l.lv.Items.Count)
+        l.cmdPause.PerformClick()
+        Assert.InRange(l.lv.Items.Count, n + 2, n + 20)
+        Assert.Equal(l.lv.Items.Count.ToString("0000000"), l.lv.Items(l.lv.Items.Count - 1).Text)
+
+        l.AddBufferedDataToolStripMenuItem.PerformClick()
+        l.cmdPause.PerformClick()
+        Wait(Function() False, 300)
+        n = l.lv.Items.Count
+        Wait(Function() False, 500)
+        l.cmdPause.PerformClick()
+        Assert.Equal(n, l.lv.Items.Count)
+        Assert.True(Wait(Function() l.lv.Items.Count > n))
+        Assert.Equal((n + 1).ToString("0000000"), l.lv.Items(n).Text)
+    End Sub
+
+    <Fact>
+    Public Sub Logger_Offline_OpenSaveAndExit()
+        Dim l = Unassigned(Of frmLogger)(main.TabularListToolStripMenuItem)
+        Assert.True(l.OpenToolStripMenuItem.Enabled)
+        Dim shown = OpenLog(l, LogFile("0000005,C10001,-20.5", "0000003,C10001,-1", "0000007,C10002,3.25", "0000008,C1,0"), True)
+        Assert.Contains("did not match", shown())
+        Assert.Equal({"0000005", "0000007"}, l.lv.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text))
+        Assert.Equal("3.25", l.lv.Items(1).SubItems(4).Text)
+
+        Dim saved = Path.Combine(dir, "out.txt")
+        AnswerFile("Save", saved)
+        l.SaveToolStripMenuItem.PerformClick()
+        Dim lines = IO.File.ReadAllLines(saved)
+        Assert.Equal("PMA-12 Log" & vbTab & "1.1", lines(0))
+        Assert.Equal(Rows(l.lv).Select(Function(r) r.Replace("|", vbTab) & vbTab), lines.Skip(2))
+
+        l.ExitToolStripMenuItem.PerformClick()
+        Assert.True(l.IsDisposed)
+    End Sub
+
+    <Fact>
+    Public Sub Logger_SelectCopyCutDeleteUnselect()
+        Dim l = Unassigned(Of frmLogger)(main.TabularListToolStripMenuItem)
+        OpenLog(l, LogFile("1,C10001,-1", "2,C10001,-2", "3,C10001,-3", "4,C10001,-4"))
+        l.SelectAllToolStripMenuItem.PerformClick()
+        Assert.Equal(4, l.lv.SelectedItems.Count)
+        l.UnselectAllToolStripMenuItem.PerformClick()
+        Assert.Equal(0, l.lv.SelectedItems.Count)
+        l.lv.Items(1).Selected = True
+        l.CopyToolStripMenuItem.PerformClick()
+        Assert.Equal(Rows(l.lv)(1).Replace("|", vbTab) & vbTab & Environment.NewLine, Clipboard.GetText())
+        l.lv.Items(2).Selected = True
+        l.ctxCut.PerformClick()
+        Assert.Equal({"0000001", "0000004"}, l.lv.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text))
+        Assert.Equal(2, Clipboard.GetText().Split({Environment.NewLine}, StringSplitOptions.RemoveEmptyEntries).Length)
+        l.lv.Items(0).Selected = True
+        l.DeleteToolStripMenuItem.PerformClick()
+        Assert.Equal({"0000004"}, l.lv.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text))
+    End Sub
+
+    <Fact>
+    Public Sub Logger_AverageMaximumMinimumAndSelect_InEachUnit()
+        Dim l = Unassigned(Of frmLogger)(main.TabularListToolStripMenuItem)
+        OpenLog(l, LogFile("1,C10001,0", "2,C10001,10", "3,C10001,-10"))
+        Dim box = AnswerBox("OK")
+        l.ctxAverage.PerformClick()
+        Assert.Equal("Average power = 5.682 dBm", box())
+        box = AnswerBox("OK")
+        l.ctxMax.PerformClick()
+        Assert.Equal("Maximum power = 10.000 dBm", box())
+        box = AnswerBox("OK")
+        l.ctxMinimum.PerformClick()
+        Assert.Equal("Minimum power = -10.000 dBm", box())
+        l.ctxSelectMaximum.PerformClick()
+        Assert.Equal({"0000002"}, l.lv.SelectedItems.Cast(Of ListViewItem)().Select(Function(i) i.Text))
+        l.ctxSelectMinimum.PerformClick()
+        Assert.Equal({"0000003"}, l.lv.SelectedItems.Cast(Of ListViewItem)().Select(Function(i) i.Text))
+
+        l.WToolStripMenuItem_Eng.PerformClick()
+        Assert.Equal({"1.0000e-03", "10.0000e-03", "100.0000e-06"}, l.lv.Items.Cast(Of ListViewItem)().Select(Function(i) i.SubItems(4).Text))
+        box = AnswerBox("OK")
+        l.ctxMax.PerformClick()
+        Assert.Equal("Maximum power = 10.000e-03 W", box())
+        l.WToolStripMenuItem_Sci.PerformClick()
+        Assert.Equal("1.00000e-2", l.lv.Items(1).SubItems(4).Text)
+        l.DBmToolStripMenuItem.PerformClick()
+        Assert.Equal("10.000", l.lv.Items(1).SubItems(4).Text)
+    End Sub
+End Class
