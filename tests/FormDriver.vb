@@ -32,12 +32,12 @@ Friend Module FormDriver
         Return done()
     End Function
 
-    ''' <summary>Queues the answer to the next modal window: its first text box gets text, look sees it, the button captioned caption is clicked.</summary>
+    ''' <summary>Queues the answer to the next modal window: its first text box gets text, look sees it, the button captioned caption (if any) is clicked.</summary>
     Sub Answer(caption As String, Optional text As String = Nothing, Optional look As Action(Of Form) = Nothing)
         answers.Enqueue(Sub(f)
                             If text IsNot Nothing Then All(f).OfType(Of TextBox)().First().Text = text
                             look?.Invoke(f)
-                            All(f).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = caption).PerformClick()
+                            If caption IsNot Nothing Then All(f).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = caption).PerformClick()
                         End Sub)
     End Sub
 
@@ -50,10 +50,9 @@ Friend Module FormDriver
     End Function
 
     Private Sub tmr_Tick(sender As Object, e As EventArgs) Handles tmr.Tick
-        If answered IsNot Nothing AndAlso answered.Visible Then Exit Sub
-        answered = Nothing
+        If answered IsNot Nothing AndAlso Not answered.Visible Then answered = Nothing
         Dim f = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(x) x.Modal AndAlso x.Visible)
-        If f Is Nothing Then Exit Sub
+        If f Is Nothing OrElse f Is answered Then Exit Sub     ' a window opened over an answered one is answered too
         answered = f
         If answers.Count = 0 Then
             f.Close()               ' a window no test expected: the test goes on (and fails) instead of hanging

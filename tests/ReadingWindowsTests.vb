@@ -56,11 +56,36 @@ Public Class ReadingWindowsTests
         Answer(caption, look:=Sub(d) d.Controls.Cast(Of Control)().Where(Function(c) c.GetType() Is GetType(ComboBox)).OrderBy(Function(c) c.Top).First().Text = file)
     End Sub
 
+    Private Function BoxText(b As Form) As String
+        Return CStr(b.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(b))
+    End Function
+
     ''' <summary>Answers the next message box with the button captioned caption; the result gives its text.</summary>
     Private Function AnswerBox(caption As String) As Func(Of String)
         Dim text As String = Nothing
-        Answer(caption, look:=Sub(b) text = CStr(b.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(b)))
+        Answer(caption, look:=Sub(b) text = BoxText(b))
         Return Function() text
+    End Function
+
+    ''' <summary>
+    ''' Runs click, which opens a print preview of a document; Mono's preview finds no printer and says so in a
+    ''' box over it, in either order. Both are closed; the result is the box's text (Nothing without a document).
+    ''' </summary>
+    Private Function PreviewError(click As Action) As String
+        Dim text As String = Nothing, doc As Object = Nothing
+        For i = 1 To 3
+            Answer(Nothing, look:=Sub(w)
+                                      If TypeOf w Is PrintPreviewDialog Then
+                                          doc = CType(w, PrintPreviewDialog).Document
+                                          If text IsNot Nothing Then w.Close()
+                                      Else
+                                          text = BoxText(w) : w.Close()
+                                      End If
+                                  End Sub)
+        Next
+        click()
+        Watch()
+        Return If(doc Is Nothing, Nothing, text)
     End Function
 
     Private Function Rows(lv As ListView) As String()
@@ -179,5 +204,36 @@ Public Class ReadingWindowsTests
         Assert.Equal("1.00000e-2", l.lv.Items(1).SubItems(4).Text)
         l.DBmToolStripMenuItem.PerformClick()
         Assert.Equal("10.000", l.lv.Items(1).SubItems(4).Text)
+    End Sub
+
+    <Fact>
+    Public Sub Logger_PrintAndPreview_GoAsFarAsThePrinter()
+        Dim l = Unassigned(Of frmLogger)(main.TabularListToolStripMenuItem)
+        OpenLog(l, LogFile("1,C10001,-1"))
+        Dim box = AnswerBox("OK")
+        l.PrintToolStripMenuItem.PerformClick()
+        Assert.Equal("No printers are installed.", box())       ' Mono's PrintDocument.Print here: no printer
+        Assert.Equal("No printers are installed.", PreviewError(AddressOf l.PrintPreviewToolStripMenuItem.PerformClick))
+    End Sub
+
+    <Fact>
+    Public Sub Logger_FontsAndShowMostRecent()
+        Dim s = SimSensor()
+        s.MsToolStripMenuItem.PerformClick()
+        s.LoggerToolStripMenuItem.PerformClick()
+        Dim l = Child(Of frmLogger)()
+        l.ShowMostRecendToolStripMenuItem.PerformClick()
+        Assert.True(Wait(Function() l.lv.Items.Count > 60))
+        Assert.True(Wait(Function() l.lv.TopItem IsNot Nothing AndAlso l.lv.TopItem.Index > 0))
+        l.cmdPause.PerformClick()
+        l.VariablePitchToolStripMenuItem.PerformClick()
+        Assert.Equal("Microsoft Sans Serif", l.lv.Font.OriginalFontName)
+        l.FixedPitchToolStripMenuItem.PerformClick()
+        Assert.Equal("Consolas", l.lv.Font.OriginalFontName)
+        l.dlgFont.Font = New Font(FontFamily.GenericSansSerif, 14)
+        Answer("OK")
+        l.FontTypeToolStripMenuItem.PerformClick()
+        Assert.Equal(14, l.lv.Font.Size)
+        Assert.False(l.FixedPitchToolStripMenuItem.Checked Or l.VariablePitchToolStripMenuItem.Checked)
     End Sub
 End Class
