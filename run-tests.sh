@@ -3,6 +3,9 @@
 set -u
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
+export CUPS_SERVER=/nonexistent  # no printer, as on CI, even where the machine has one (print jobs stop at "No printers are installed.")
+# user settings of this run only: under -noappdomain they belong to xunit.console.exe, so every checkout would share one file
+data=$(mktemp -d); export XDG_DATA_HOME=$data
 dotnet build PowerSensorSuite.slnx -nologo -v q || { echo "0 passed, 1 failed"; exit 1; }
 B=tests/bin/Debug/net48
 log=$(mktemp)
@@ -15,7 +18,7 @@ read -r total failed errors skipped < <(awk '
       if ($i == "Total:") t += $(i+1); if ($i == "Errors:") e += $(i+1);
       if ($i == "Failed:") f += $(i+1); if ($i == "Skipped:") s += $(i+1) } n++ }
   END { if (n) print t+0, f+0, e+0, s+0; else print "-1 0 0 0" }' "$log")
-rm -f "$log"
+rm -rf "$log" "$data"
 if [ "$total" -lt 0 ]; then
   echo "runner exit code $rc, no summary"; echo "0 passed, 1 failed"; exit 1
 fi
