@@ -236,4 +236,110 @@ Public Class ReadingWindowsTests
         Assert.Equal(14, l.lv.Font.Size)
         Assert.False(l.FixedPitchToolStripMenuItem.Checked Or l.VariablePitchToolStripMenuItem.Checked)
     End Sub
+
+    ''' <summary>Raises a control's own event handler as the user's action would (e.g. OnDropDownClosed).</summary>
+    Private Sub Raise(target As Control, onEvent As String)
+        target.GetType().GetMethod(onEvent, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic, Nothing, {GetType(EventArgs)}, Nothing).Invoke(target, {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>Opens the side panel (the splitter) and its "Print and file" panel, as the user does to reach their buttons.</summary>
+    Private Function SidePanel(c As frmStripChart) As frmStripChart
+        Raise(c.ExpandableSplitter1, "OnClick")
+        c.ExpandablePanel2.Expanded = True
+        Return c
+    End Function
+
+    Private Function StripChartFile() As String
+        Dim file = Path.Combine(dir, "chart.txt")
+        IO.File.WriteAllLines(file, {"PMA-12 Strip Chart 1.1", "LANG 1.1:" & Threading.Thread.CurrentThread.CurrentCulture.Name,
+            "SN: C10001", "Start: 9:5:07.25", "0" & vbTab & "0" & vbTab & "-20.000", "1" & vbTab & "0.5" & vbTab & "-19.500", "2" & vbTab & "1" & vbTab & "-19.000", "", "",
+            "SN: 999042", "Start: 9:5:07.25", "0" & vbTab & "0" & vbTab & "-30.000", "1" & vbTab & "1" & vbTab & "-31.000", "", ""})
+        Return file
+    End Function
+
+    <Fact>
+    Public Sub StripChart_TracesArriveFromUpToFourSources()
+        Dim sims = Enumerable.Range(0, 5).Select(Function(i) SimSensor()).ToArray()
+        sims(0).StripChartToolStripMenuItem.PerformClick()
+        Dim c = Child(Of frmStripChart)()
+        For i = 1 To 3                                          ' Send to > Existing..., the chart picked
+            Answer("OK", look:=Sub(d)
+                                   Dim lst = CType(d, dlgSelectMeasurementSinks).lstSinks
+                                   lst.SetItemChecked(lst.Items.IndexOf(c.Text), True)
+                               End Sub)
+            sims(i).ExistingWindowToolStripMenuItem.PerformClick()
+            Assert.True(Wait(Function() c.UStripChart1._traces.Length = i + 1))
+        Next
+        sims(4).ExistingWindowToolStripMenuItem.PerformClick()  ' the full chart is not offered: no dialog at all
+        Assert.True(Wait(Function() c.UStripChart1._traces.All(Function(t) t._trace.Length > 2)))
+        Assert.Equal(sims.Take(4).Select(Function(s) s.devSN), c.UStripChart1._traces.Select(Function(t) t._SN))
+        Assert.Equal(4, c.Sources().Count)
+    End Sub
+
+    <Fact>
+    Public Sub StripChart_Offline_OpenSaveCopyClear()
+        Dim c = SidePanel(Unassigned(Of frmStripChart)(main.StripChartToolStripMenuItem))
+        Dim u = c.UStripChart1
+        AnswerFile("Open", StripChartFile())
+        c.cmdOpenFile.PerformClick()
+        Assert.Equal({"FIL001", "FIL042"}, u._traces.Select(Function(t) t._SN))
+        Assert.Equal({-20.0F, -19.5F, -19.0F}, u._traces(0)._trace.Select(Function(p) p.Y))
+
+        Dim saved = Path.Combine(dir, "saved.txt")
+        AnswerFile("Save", saved)
+        c.cmdSaveDataToFile.PerformClick()
+        Dim lines = IO.File.ReadAllLines(saved)
+        Assert.Equal({"PMA-12 Strip Chart 1.1", "SN: FIL001", "Start: 9:5:07.25", "0" & vbTab & "0" & vbTab & "-20.000"}, {lines(0), lines(2), lines(3), lines(4)})
+        Assert.Contains("SN: FIL042", lines)
+
+        Clipboard.Clear()
+        c.cmdCopyTraceData2Clipboard.PerformClick()
+        Assert.True(Wait(Function() Clipboard.GetText().Contains("SN: FIL042")))
+        Assert.Contains("2" & vbTab & "1" & vbTab & "-19.000", Clipboard.GetText())
+
+        Answer("Yes")
+        c.cmdClearTraceData.PerformClick()
+        Assert.Null(u._traces)
+    End Sub
+
+    <Fact>
+    Public Sub StripChart_SaveImageAndPrint()
+        Dim s = SimSensor()
+        s.StripChartToolStripMenuItem.PerformClick()
+        Dim c = SidePanel(Child(Of frmStripChart)())
+        Dim gif = Path.Combine(dir, "chart.gif")
+        AnswerFile("Save", gif)
+        c.cmdSaveImageToFile.PerformClick()
+        Using img = Image.FromFile(gif)
+            Assert.Equal(Imaging.ImageFormat.Gif.Guid, img.RawFormat.Guid)
+            Assert.Equal(c.UStripChart1.Size, img.Size)
+        End Using
+        Assert.False(c.TopMost)
+        c.chkUseDefaultPrintColors.Checked = False
+        Assert.Throws(Of Printing.InvalidPrinterException)(Sub() c.cmdPrintImage.PerformClick())   ' Mono has no printer here
+    End Sub
+
+    <Fact>
+    Public Sub StripChart_SpanVerticalResolutionPauseAndReferenceLevel()
+        Dim c = SidePanel(Unassigned(Of frmStripChart)(main.StripChartToolStripMenuItem))
+        Dim u = c.UStripChart1
+        c.cboSpan.SelectedIndex = 2
+        Raise(c.cboSpan, "OnDropDownClosed")
+        Assert.Equal(u._standardSpans(2), CInt(u.udWidthN.Value))
+        c.cboVerticalResolution.SelectedIndex = 0
+        Raise(c.cboVerticalResolution, "OnDropDownClosed")
+        Assert.Equal(10 * CSng(c.cboVerticalResolution.Items(0)), u.udHeightN.Value)
+        Dim paused = Function() CBool(GetType(UStripChart).GetField("_panAndZoomMode", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(u))
+        Assert.True(paused())                                   ' an unassigned chart opens paused
+        c.rbAutoScroll.PerformClick()
+        Assert.False(paused())
+        c.rbPause.PerformClick()
+        Assert.True(paused())
+
+        Answer("OK", look:=Sub(d) CType(d, dlgSetStripChartRefLevel).RefLevel_dBm = 5.5D)
+        c.cmdSetRefLevel.PerformClick()
+        Assert.Equal(5.5D, u.udRefLevel.Value)
+        Assert.StartsWith("5.5", u.lbl20dBm.Text)
+        Assert.StartsWith((5.5 - u.udHeightN.Value).ToString("##0.0"), u.lbl_80dBm.Text)
+    End Sub
 End Class
