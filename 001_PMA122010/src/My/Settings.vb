@@ -1,18 +1,16 @@
 Namespace My
-
     Partial Friend NotInheritable Class MySettings
 
         ''' <summary>
-        ''' Mono's Save writes a setting that was never read in this run as an empty value, which later reads
-        ''' back as "" (a strip chart opened after such a save fails on CInt(STRIP_CHART_MARKER1_TYPE) and
-        ''' gets empty colours). Reading every setting first saves its stored or default value instead.
+        ''' Mono's settings provider saves an empty value for every setting still at its default, which
+        ''' the next start reads back as "" or Color.Empty. Assigned to itself, each value is saved as
+        ''' it is.
         ''' </summary>
         Private Sub MySettings_SettingsSaving(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles Me.SettingsSaving
-            For Each p As System.Configuration.SettingsProperty In Properties
-                Dim value As Object = Me(p.Name)
+            For Each v As System.Configuration.SettingsPropertyValue In PropertyValues
+                v.PropertyValue = v.PropertyValue
             Next
         End Sub
 
     End Class
-
 End Namespace
