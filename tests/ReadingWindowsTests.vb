@@ -27,6 +27,7 @@ Public Class ReadingWindowsTests
     Public Sub Dispose() Implements IDisposable.Dispose
         main.Close()
         Application.DoEvents()
+        Unwatch()
         Directory.Delete(dir, True)
         Environment.SetEnvironmentVariable("HIDSENSOR_SERIALS", Nothing)
     End Sub
