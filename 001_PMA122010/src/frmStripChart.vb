@@ -165,10 +165,11 @@ Public Class frmStripChart
         UStripChart1.ClickTheDefaultToolStripMenuItem()
     End Sub
 
-    Private Sub frmStripChart_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+    Private Sub pgAppearance_SelectedObjectsChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles pgAppearance.SelectedObjectsChanged
 
         ' This adds a "Defaults" button to the PropertyGrid's own ToolStrip. Because d is
-        ' WithEvents, only the last button created is wired to d_Click.
+        ' WithEvents, only the last button created is wired to d_Click. Mono's PropertyGrid
+        ' rebuilds that ToolStrip on every Refresh and raises this event again afterwards.
         For Each ctl As Control In pgAppearance.Controls
             If (TypeOf ctl Is ToolStrip) Then
                 Dim t As ToolStrip = DirectCast(ctl, ToolStrip)
@@ -178,7 +179,9 @@ Public Class frmStripChart
                 t.Items.Add(d)
             End If
         Next
+    End Sub
 
+    Private Sub frmStripChart_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
 
         SetText()
         UStripChart1.MDIParent = MdiParent
