@@ -123,8 +123,9 @@ Partial Public Class UStripChart
             ' CDate(Nothing) gives DateTime.MinValue.
             _startTime = CDate(Nothing)
 
-            ' With _traces set to Nothing, both copy routines produce no trace blocks.
-            _traces = Nothing
+            ' No traces, as in a new chart, so the menus and Defaults that look at the traces still
+            ' work, and both copy routines produce no trace blocks.
+            _traces = {}
             _traceAvailable = False
             pbGraph.Refresh()
         End SyncLock
