@@ -300,7 +300,7 @@ Public Class ReadingWindowsTests
 
         Answer("Yes")
         c.cmdClearTraceData.PerformClick()
-        Assert.Null(u._traces)
+        Assert.Empty(u._traces)
     End Sub
 
     <Fact>
@@ -342,5 +342,82 @@ Public Class ReadingWindowsTests
         Assert.Equal(5.5D, u.udRefLevel.Value)
         Assert.StartsWith("5.5", u.lbl20dBm.Text)
         Assert.StartsWith((5.5 - u.udHeightN.Value).ToString("##0.0"), u.lbl_80dBm.Text)
+    End Sub
+
+    ''' <summary>Picks this colour in the next colour dialog.</summary>
+    Private Sub AnswerColor(u As UStripChart, c As Color)
+        u.dlgColor.Color = c
+        Answer("OK")
+    End Sub
+
+    <Fact>
+    Public Sub StripChart_GraphMenuAndAppearanceGrid_DefaultsRestore()
+        Dim c = Unassigned(Of frmStripChart)(main.StripChartToolStripMenuItem)
+        Dim u = c.UStripChart1
+        SidePanel(c)
+        AnswerFile("Open", StripChartFile())
+        c.cmdOpenFile.PerformClick()
+        AnswerColor(u, Color.Navy)
+        u.BackgroundColorToolStripMenuItem.PerformClick()
+        Assert.Equal(Color.Navy.ToArgb(), u.pbGraph.BackColor.ToArgb())
+        Assert.Equal(Color.Navy.ToArgb(), PMA_12_2010.My.Settings.STRIP_CHART_BACKGROUND.ToArgb())
+        AnswerColor(u, Color.Red)
+        u.GridColorToolStripMenuItem.PerformClick()
+        Assert.Equal(Color.Red.ToArgb(), u.ControlInterface.CtlGridColor.ToArgb())
+        u.GridVisibleToolStripMenuItem.PerformClick()
+        u.GridOnTopToolStripMenuItem.PerformClick()
+        Assert.Equal({Not u.GridVisibleToolStripMenuItem.Checked, u.GridOnTopToolStripMenuItem.Checked},
+                     {PMA_12_2010.My.Settings.STRIP_CHART_SHOW_GRID Xor True, PMA_12_2010.My.Settings.STRIP_CHART_GRID_ON_TOP})
+        AnswerColor(u, Color.Lime)
+        u.TextColorToolStripMenuItem.PerformClick()
+        Assert.Equal(Color.Lime.ToArgb(), u.pbGraph.ForeColor.ToArgb())
+        u.HighQualityToolStripMenuItem.PerformClick()
+        Assert.Equal(Drawing2D.SmoothingMode.HighQuality, PMA_12_2010.My.Settings.STRIP_CHART_TRACE_SMOOTHING)
+
+        AnswerColor(u, Color.White)
+        u.mnuColorTrace2.PerformClick()
+        u.mnuDashTrace2.PerformClick()
+        u.mnuShowTrace2.PerformClick()
+        AnswerColor(u, Color.Orange)
+        u.mnuMarkersColor2.PerformClick()
+        u.mnuMarkersStyleFilled2.PerformClick()
+        u.mnuShowMarkers2.PerformClick()
+        Dim t = u._traces(1)
+        Assert.Equal({Color.White.ToArgb(), Color.Orange.ToArgb()}, {t._traceColor.ToArgb(), t._markerColor.ToArgb()})
+        Assert.Equal({TRACE_STYLE.DASH.ToString(), UStripChart.MARKER_STYLE.FILLED_RECT.ToString()}, {t._traceStyle.ToString(), t._markerStyle.ToString()})
+        Assert.Equal({Not u.mnuShowTrace2.Checked, u.mnuShowMarkers2.Checked}, {t._traceVisible Xor True, t._markerVisible})
+
+        Dim grid = c.pgAppearance.SelectedObject                ' what the appearance grid edits
+        Assert.Same(u.ControlInterface, grid)
+        ComponentModel.TypeDescriptor.GetProperties(grid)("CtlGridColor").SetValue(grid, Color.Blue)
+        Assert.Equal(Color.Blue.ToArgb(), PMA_12_2010.My.Settings.STRIP_CHART_GRID_COLOR.ToArgb())
+        Dim defaults = Function() c.pgAppearance.Controls.OfType(Of ToolStrip)().SelectMany(Function(s) s.Items.OfType(Of ToolStripButton)()).Last(Function(b) b.Text = "Defaults")
+        defaults().PerformClick()
+        Assert.Equal(u.DEFAULT_GRAPH_BACKGROUND_COLOR.ToArgb(), u.pbGraph.BackColor.ToArgb())
+        Assert.Equal(u.DEFAULT_GRAPH_GRID_COLOR.ToArgb(), u.ControlInterface.CtlGridColor.ToArgb())
+        Assert.Equal(u.DEFAULT_TR2_COLOR.ToArgb(), u._traces(1)._traceColor.ToArgb())
+
+        Assert.False(c.pnlProperties.Visible)                   ' Defaults also closes the side panel
+        SidePanel(c)
+        Answer("Yes")
+        c.cmdClearTraceData.PerformClick()
+        Assert.Empty(u._traces)
+        defaults().PerformClick()                               ' also on a cleared chart
+        u.mnuShowTrace1.PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub StripChart_SidePanelsExpandAndCollapse_SavedInSettings()
+        Dim c = Unassigned(Of frmStripChart)(main.StripChartToolStripMenuItem)
+        Raise(c.ExpandableSplitter1, "OnClick")
+        Assert.True(c.pnlProperties.Visible)
+        Assert.True(PMA_12_2010.My.Settings.STRIP_CHART_SIDE_PANEL_EXPANDED)
+        c.expnlAppearance.Expanded = True
+        c.ExpandablePanel2.Expanded = True
+        Assert.Equal({True, True}, {PMA_12_2010.My.Settings.STRIP_CHART_APPEARANCE_SETTINGS_EXPANDED, PMA_12_2010.My.Settings.STRIP_CHART_PRINT_AND_FILE_EXPANDED})
+        c.ExpandablePanel2.Expanded = False
+        Assert.False(PMA_12_2010.My.Settings.STRIP_CHART_PRINT_AND_FILE_EXPANDED)
+        c.UStripChart1.ShowHideSidePanelToolStripMenuItem.PerformClick()     ' the graph's menu
+        Assert.False(c.pnlProperties.Visible)
     End Sub
 End Class
