@@ -254,7 +254,7 @@ Public Class frmMeter
             Me.Width = CInt(Me.Width - Me.ClientRectangle.Width + Me.Gauge1.Height * 2.0)
         Else
             'adjust height so  that the width determines the size
-            Me.Height = CInt(Me.Height - Me.ClientRectangle.Height + Me.Gauge1.Width / 2)
+            Me.Height = CInt(Me.Height - Me.ClientRectangle.Height + Me.Gauge1.Width / 2 + Me.ToolStrip1.Height)
         End If
         ' Shrinking first makes the next assignment a real size change, so Layout still runs
         ' when the final size equals the old one.
