@@ -420,4 +420,52 @@ Public Class ReadingWindowsTests
         c.UStripChart1.ShowHideSidePanelToolStripMenuItem.PerformClick()     ' the graph's menu
         Assert.False(c.pnlProperties.Visible)
     End Sub
+
+    <Fact>
+    Public Sub Meter_NeedleFollowsSimulatedSensor_DampingOptimisedSizeOffset()
+        Dim s = SimSensor()
+        s._snsrState.Pk2PkSignalNoise = 0
+        s._snsrState.SimulatedPower = -30
+        s.MeterToolStripMenuItem.PerformClick()
+        Dim m = Child(Of frmMeter)()
+        Dim near = Function(dBm As Single) Math.Abs(m.Gauge1.Value - dBm) < 0.01
+        Assert.True(Wait(Function() near(-30)))
+        m.OffToolStripMenuItem.PerformClick()
+        Assert.Equal({"Damping: Off", frmMeter.SMOOTHING_RATE.OFF.ToString()}, {m.mnuSmoothing.Text, m.SmoothingRate.ToString()})
+        s._snsrState.SimulatedPower = -10
+        Assert.True(Wait(Function() near(-10), 1000))
+        m.HighToolStripMenuItem.PerformClick()
+        s._snsrState.SimulatedPower = -40
+        Assert.True(Wait(Function() m.Gauge1.Value < -10.5))
+        Wait(Function() False, 200)
+        Assert.InRange(m.Gauge1.Value, -35, -10.5)              ' high damping: still far from -40
+        For Each item In {m.LowToolStripMenuItem, m.NormalToolStripMenuItem}
+            item.PerformClick()
+            Assert.Equal(CInt(item.Tag), CInt(m.SmoothingRate))
+        Next
+
+        m.Size = New Size(420, 260)                             ' resized by the user, then Opt Size: a half circle twice as wide as high
+        m.ToolStripButton1.PerformClick()
+        Assert.InRange(m.Gauge1.Width - 2 * m.Gauge1.Height, -2, 2)
+
+        s._snsrState.Gain2Correction = 2.3                      ' the sensor's total offset shifts the scale
+        s._snsrState.Gain2CorrectionState = True
+        Assert.Equal({-77.0F, 33.0F}, {m.Gauge1.MinValue, m.Gauge1.MaxValue})
+    End Sub
+
+    <Fact>
+    Public Sub EmulatedSensor_FeedsTheMeterAndStripChartItOpens_AndALogger()
+        main.tvDeviceList.SelectedNode = main.tvDeviceList.Nodes(1)
+        main.OpenSelectedSensorToolStripMenuItem.PerformClick()  ' waits for its start-up, which opens a meter and a strip chart
+        Dim s = Child(Of frmSensor)()
+        Dim m = Child(Of frmMeter)(), c = Child(Of frmStripChart)()
+        Assert.Equal({"C10002", "C10002"}, {m.MS(1).SN, CType(c.Sources()(1), IMeasurementSource).SN})
+        Assert.True(Wait(Function() Math.Abs(m.Gauge1.Value + 20) < 1))   ' the emulated sensor reads about -20 dBm
+        Assert.True(Wait(Function() c.UStripChart1._traces.Length = 1 AndAlso c.UStripChart1._traces(0)._trace.Length > 2))
+        Assert.InRange(c.UStripChart1._traces(0)._trace.Last().Y, -21, -19)
+        s.LoggerToolStripMenuItem.PerformClick()
+        Dim l = Child(Of frmLogger)()
+        Assert.True(Wait(Function() l.lv.Items.Count >= 2))
+        Assert.Equal("C10002", l.lv.Items(0).SubItems(1).Text)
+    End Sub
 End Class
