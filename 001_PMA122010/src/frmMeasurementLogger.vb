@@ -566,7 +566,7 @@ Public Class frmMeasurementLogger
                                         ' Check for a good title...
                                         didNoItem = didNoItem And IsNumeric(words(0))
                                         didNoItem = didNoItem And IsNumeric(words(1).Trim)
-                                        didNoItem = didNoItem And frmMeasurement.measurementDescriptions.Contains(words(2).Trim)
+                                        didNoItem = didNoItem And [Enum].GetNames(GetType(TypesOfMeasurements)).Contains(words(2).Trim)
                                         ' Both sensor names must be exactly six characters long.
                                         didNoItem = didNoItem And words(3).Trim.Length = 6
                                         didNoItem = didNoItem And words(4).Trim.Length = 6
