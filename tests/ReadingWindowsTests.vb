@@ -25,6 +25,9 @@ Public Class ReadingWindowsTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        For Each w In main.MdiChildren
+            w.Close()                                           ' a measurement logger closed before left main.Close() without effect under Mono
+        Next
         main.Close()
         Application.DoEvents()
         Unwatch()
@@ -70,7 +73,7 @@ Public Class ReadingWindowsTests
 
     ''' <summary>
     ''' Runs click, which opens a print preview of a document; Mono's preview finds no printer and says so in a
-    ''' box over it, in either order. Both are closed; the result is the box's text (Nothing without a document).
+    ''' box over it, in either order. All are closed; the result is the box's text (Nothing without a document).
     ''' </summary>
     Private Function PreviewError(click As Action) As String
         Dim text As String = Nothing, doc As Object = Nothing
@@ -86,6 +89,9 @@ Public Class ReadingWindowsTests
         Next
         click()
         Watch()
+        For Each status In Application.OpenForms.Cast(Of Form)().Where(Function(w) w.GetType().Name = "PrintingDialog").ToArray()
+            status.Close()                                      ' Mono leaves its "Printing" window open after the failure
+        Next
         Return If(doc Is Nothing, Nothing, text)
     End Function
 
@@ -227,15 +233,20 @@ Public Class ReadingWindowsTests
         Assert.True(Wait(Function() l.lv.Items.Count > 60))
         Assert.True(Wait(Function() l.lv.TopItem IsNot Nothing AndAlso l.lv.TopItem.Index > 0))
         l.cmdPause.PerformClick()
-        l.VariablePitchToolStripMenuItem.PerformClick()
-        Assert.Equal("Microsoft Sans Serif", l.lv.Font.OriginalFontName)
-        l.FixedPitchToolStripMenuItem.PerformClick()
-        Assert.Equal("Consolas", l.lv.Font.OriginalFontName)
-        l.dlgFont.Font = New Font(FontFamily.GenericSansSerif, 14)
+        Fonts(l.lv, l.FixedPitchToolStripMenuItem, l.VariablePitchToolStripMenuItem, l.FontTypeToolStripMenuItem, l.dlgFont)
+    End Sub
+
+    ''' <summary>A logger's Font menu: fixed and variable pitch, then a font picked in the font dialog.</summary>
+    Private Sub Fonts(lv As ListView, fixedPitch As ToolStripMenuItem, variablePitch As ToolStripMenuItem, fontType As ToolStripMenuItem, dlg As FontDialog)
+        variablePitch.PerformClick()
+        Assert.Equal("Microsoft Sans Serif", lv.Font.OriginalFontName)
+        fixedPitch.PerformClick()
+        Assert.Equal("Consolas", lv.Font.OriginalFontName)
+        dlg.Font = New Font(FontFamily.GenericSansSerif, 14)
         Answer("OK")
-        l.FontTypeToolStripMenuItem.PerformClick()
-        Assert.Equal(14, l.lv.Font.Size)
-        Assert.False(l.FixedPitchToolStripMenuItem.Checked Or l.VariablePitchToolStripMenuItem.Checked)
+        fontType.PerformClick()
+        Assert.Equal(14, lv.Font.Size)
+        Assert.False(fixedPitch.Checked Or variablePitch.Checked)
     End Sub
 
     ''' <summary>Raises a control's own event handler as the user's action would (e.g. OnDropDownClosed).</summary>
@@ -467,5 +478,136 @@ Public Class ReadingWindowsTests
         Dim l = Child(Of frmLogger)()
         Assert.True(Wait(Function() l.lv.Items.Count >= 2))
         Assert.Equal("C10002", l.lv.Items(0).SubItems(1).Text)
+    End Sub
+
+    ''' <summary>A simulated sensor reading dBm without noise.</summary>
+    Private Function SimSensor(dBm As Double) As frmSimSensor
+        Dim s = SimSensor()
+        s._snsrState.Pk2PkSignalNoise = 0
+        s._snsrState.SimulatedPower = dBm
+        Return s
+    End Function
+
+    ''' <summary>Setup > Select Sensor (Incident or Refl/Thru): the sensor of this serial picked in the dialog.</summary>
+    Private Sub PickSensor(item As ToolStripMenuItem, sn As String)
+        Answer("OK", look:=Sub(d) CType(d, dlgSensorSelection).lvSensors.Items.Cast(Of ListViewItem)().Single(Function(i) CStr(i.Tag) = sn).Selected = True)
+        item.PerformClick()
+    End Sub
+
+    ''' <summary>The next result of the window, in the type the menu item picks.</summary>
+    Private Function Result(d As frmMeasurement, type As ToolStripMenuItem) As Double
+        type.PerformClick()
+        Dim got As Double = Double.NaN
+        Dim h As IMeasurementWindow.NewDataEventHandler = Sub(w, t, inc, refl, v, i) If t = CInt(type.Tag) Then got = v
+        AddHandler d.NewData1, h
+        Assert.True(Wait(Function() Not Double.IsNaN(got)))
+        RemoveHandler d.NewData1, h
+        Return got
+    End Function
+
+    <Fact>
+    Public Sub DerivedMeasurements_SourcesPickedThroughSetup_EachTypeComputed()
+        main.tvDeviceList.SelectedNode = main.tvDeviceList.Nodes(0)
+        main.OpenSelectedSensorToolStripMenuItem.PerformClick()  ' emulated C10001 at about -20 dBm: incident
+        Dim refl = SimSensor(-30)                               ' reflected
+        refl.MeasurementToolStripMenuItem1.PerformClick()
+        Dim d = Child(Of frmMeasurement)()
+        Assert.False(d.mnuSetup.Enabled)
+        d.ReturnLossToolStripMenuItem.PerformClick()
+        PickSensor(d.mnuIncidentSensor, "C10001")
+        PickSensor(d.mnuReflectedSensor, refl.devSN)
+        Assert.EndsWith(": C10001, " & refl.devSN, d.Text)
+        Assert.Equal({"C10001", refl.devSN}, {d.lblIncidentSensor.Text, d.lblReflectedSensor.Text})
+        Dim db = Result(d, d.ReturnLossToolStripMenuItem)        ' incident minus reflected, in dB
+        Assert.InRange(db, 9.8, 10.2)
+        Dim gamma = Math.Sqrt(10 ^ (-db / 10))
+        Assert.Equal(gamma, Result(d, d.VSWRToolStripMenuItem), 2)
+        Assert.Equal((1 + gamma) / (1 - gamma), Result(d, d.VSWRToolStripMenuItem1), 1)
+        Assert.Equal(-10 * Math.Log10(1 - gamma * gamma), Result(d, d.MismatchLossToolStripMenuItem), 1)
+        Assert.InRange(Result(d, d.GainToolStripMenuItem), -10.2, -9.8)
+        Assert.InRange(Result(d, d.LossToolStripMenuItem), 9.8, 10.2)
+        Assert.Equal("Loss: ", d.ToolStripLabel2.Text)
+
+        refl._snsrState.SimulatedPower = 0                      ' reflected above incident: no reflection coefficient
+        d.VSWRToolStripMenuItem.PerformClick()
+        Dim shown = GetType(frmMeasurement).GetField("strToPost", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+        Assert.True(Wait(Function() CStr(shown.GetValue(d)) = "---.---"))
+    End Sub
+
+    ''' <summary>Log Data of a derived-measurement window giving the return loss between two simulated sensors (10 dB).</summary>
+    Private Function MeasurementLogger() As frmMeasurementLogger
+        Dim inc = SimSensor(-10), refl = SimSensor(-20)
+        inc.MeasurementToolStripMenuItem1.PerformClick()
+        Dim d = Child(Of frmMeasurement)()
+        d.ReturnLossToolStripMenuItem.PerformClick()
+        PickSensor(d.mnuIncidentSensor, inc.devSN)
+        PickSensor(d.mnuReflectedSensor, refl.devSN)
+        d.ToolStripButton1.PerformClick()
+        Dim ml = Child(Of frmMeasurementLogger)()
+        Assert.True(Wait(Function() ml.lv.Items.Count >= 3))
+        Dim row = ml.lv.Items(2).SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(x) x.Text).ToArray()
+        Assert.Equal({"0000003", "RTN_LOSS", inc.devSN, refl.devSN}, {row(0), row(2), row(3), row(4)})
+        Assert.InRange(CDbl(row(1)), 9.99, 10.01)
+        Return ml
+    End Function
+
+    <Fact>
+    Public Sub MeasurementLogger_RowsPauseShowMostRecentAndEditRows()
+        Dim ml = MeasurementLogger()
+        ml.ShowMostRecentToolStripMenuItem.PerformClick()
+        Assert.True(Wait(Function() ml.lv.TopItem IsNot Nothing AndAlso ml.lv.TopItem.Index > 0, 15000))
+        ml.cmdPause.PerformClick()
+        Wait(Function() False, 600)
+        Dim n = ml.lv.Items.Count
+        Wait(Function() False, 300)
+        Assert.Equal(n, ml.lv.Items.Count)
+        ml.cmdPause.PerformClick()                              ' resume: the buffered rows follow
+        Assert.True(ml.lv.Items.Count > n)
+        Assert.Equal(ml.lv.Items.Count.ToString("0000000"), ml.lv.Items(ml.lv.Items.Count - 1).Text)
+
+        ml.cmdPause.PerformClick()
+        Wait(Function() False, 600)
+        n = ml.lv.Items.Count
+        ml.SelectAllToolStripMenuItem.PerformClick()
+        Assert.Equal(n, ml.lv.SelectedItems.Count)
+        ml.CopyToolStripMenuItem.PerformClick()
+        Assert.Equal(n, Clipboard.GetText().Split({Environment.NewLine}, StringSplitOptions.RemoveEmptyEntries).Length)
+        ml.UnselectAllToolStripMenuItem.PerformClick()
+        Assert.Equal(0, ml.lv.SelectedItems.Count)
+        ml.lv.Items(1).Selected = True
+        ml.CutToolStripMenuItem.PerformClick()
+        Assert.StartsWith(Rows(ml.lv)(0).Replace("|", vbTab).Replace("0000001", "0000002").Split(vbTab)(0), Clipboard.GetText())
+        ml.lv.Items(0).Selected = True
+        ml.DeleteToolStripMenuItem.PerformClick()
+        Assert.Equal(n - 2, ml.lv.Items.Count)
+        Assert.Equal("0000003", ml.lv.Items(0).Text)
+    End Sub
+
+    <Fact>
+    Public Sub MeasurementLogger_SaveOpenPrintFontsExit()
+        Dim ml = MeasurementLogger()
+        ml.cmdPause.PerformClick()
+        Wait(Function() False, 600)
+        Dim saved = Path.Combine(dir, "meas.txt")
+        AnswerFile("Save", saved)
+        ml.SaveToolStripMenuItem.PerformClick()
+        Dim lines = IO.File.ReadAllLines(saved)
+        Assert.Equal("PMA-12 Measurement Log 1.1", lines(0))
+        Assert.Equal(Rows(ml.lv).Select(Function(r) r.Replace("|", vbTab) & vbTab), lines.Skip(2))
+
+        Dim before = Rows(ml.lv)
+        Answer("Yes")                                           ' current data will be lost
+        AnswerFile("Open", saved)
+        ml.OpenToolStripMenuItem.PerformClick()
+        Assert.Equal(before, Rows(ml.lv))
+
+        Dim box = AnswerBox("OK")
+        ml.PrintToolStripMenuItem.PerformClick()
+        Assert.Equal("No printers are installed.", box())
+        Assert.Equal("No printers are installed.", PreviewError(AddressOf ml.PrintPreviewToolStripMenuItem.PerformClick))
+
+        Fonts(ml.lv, ml.FixedPitchToolStripMenuItem, ml.VariablePitchToolStripMenuItem, ml.FontTypeToolStripMenuItem, ml.dlgFont)
+        ml.ExitToolStripMenuItem.PerformClick()
+        Assert.True(ml.IsDisposed)
     End Sub
 End Class
