@@ -132,7 +132,7 @@ Partial Public Class UStripChart
     Friend _showTrace As Boolean = DEFAULT_SHOW_TRACE
     Friend _traceLineStyle As Drawing2D.DashStyle = Drawing2D.DashStyle.Solid
     Private __traceColor1 As Color = Color.Yellow
-    Private __traceVisible1 As Boolean = DEFAULT_SHOW_MARKERS
+    Private __traceVisible1 As Boolean = DEFAULT_SHOW_TRACE
     Friend _traceLineStyle1 As Drawing2D.DashStyle = Drawing2D.DashStyle.Solid
     Private __traceColor2 As Color = Color.Red
     Friend _traceVisible2 As Boolean = DEFAULT_SHOW_TRACE
