@@ -10,7 +10,7 @@ Imports PMA_12_2010
 Public Class ReadingWindowsTests
     Implements IDisposable
 
-    Private ReadOnly main As frmMain
+    Private main As frmMain
     Private ReadOnly dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "rw" & Guid.NewGuid().ToString("N"))).FullName
 
     Public Sub New()
@@ -465,19 +465,28 @@ Public Class ReadingWindowsTests
     End Sub
 
     <Fact>
-    Public Sub EmulatedSensor_FeedsTheMeterAndStripChartItOpens_AndALogger()
-        main.tvDeviceList.SelectedNode = main.tvDeviceList.Nodes(1)
-        main.OpenSelectedSensorToolStripMenuItem.PerformClick()  ' waits for its start-up, which opens a meter and a strip chart
-        Dim s = Child(Of frmSensor)()
-        Dim m = Child(Of frmMeter)(), c = Child(Of frmStripChart)()
-        Assert.Equal({"C10002", "C10002"}, {m.MS(1).SN, CType(c.Sources()(1), IMeasurementSource).SN})
-        Assert.True(Wait(Function() Math.Abs(m.Gauge1.Value + 20) < 1))   ' the emulated sensor reads about -20 dBm
-        Assert.True(Wait(Function() c.UStripChart1._traces.Length = 1 AndAlso c.UStripChart1._traces(0)._trace.Length > 2))
-        Assert.InRange(c.UStripChart1._traces(0)._trace.Last().Y, -21, -19)
-        s.LoggerToolStripMenuItem.PerformClick()
+    Public Sub EmulatedSensors_FeedTheMetersAndStripChartsTheirStartUpOpens_AndALogger()
+        main.Close()                                            ' started again with both sensors picked
+        Answer("OK", look:=Sub(d)
+                               For Each i As ListViewItem In CType(d, dlgSensorSelection).lvSensors.Items
+                                   i.Checked = True
+                               Next
+                           End Sub)
+        main = PMA_12_2010.My.MyProject.Forms.frmMain
+        main.Show()                                             ' each sensor window opens a meter and a strip chart
+        Assert.True(Wait(Function() main.MdiChildren.OfType(Of frmStripChart)().Count = 2, 15000))
+        For Each sn In {"C10001", "C10002"}
+            Dim m = main.MdiChildren.OfType(Of frmMeter)().Single(Function(x) x.MS.Contains(sn))
+            Dim u = main.MdiChildren.OfType(Of frmStripChart)().Single(Function(x) x.Sources().Contains(sn)).UStripChart1
+            Assert.True(Wait(Function() Math.Abs(m.Gauge1.Value + 20) < 1))   ' the emulated sensors read about -20 dBm
+            Assert.True(Wait(Function() u._traces.Length = 1 AndAlso u._traces(0)._trace.Length > 2))
+            Assert.InRange(u._traces(0)._trace.Last().Y, -21, -19)
+            Assert.True(u._traces(0)._traceVisible)             ' drawn, also when the first reading came before the chart's Load
+        Next
+        main.MdiChildren.OfType(Of frmSensor)().Last().LoggerToolStripMenuItem.PerformClick()
         Dim l = Child(Of frmLogger)()
         Assert.True(Wait(Function() l.lv.Items.Count >= 2))
-        Assert.Equal("C10002", l.lv.Items(0).SubItems(1).Text)
+        Assert.StartsWith("C1000", l.lv.Items(0).SubItems(1).Text)
     End Sub
 
     ''' <summary>A simulated sensor reading dBm without noise.</summary>
