@@ -35,7 +35,7 @@ Friend Module FormDriver
         tmr.Start()
     End Sub
 
-    ''' <summary>Stops answering, so that other tests' modal windows are left to them.</summary>
+    ''' <summary>Stops answering, so the tests that follow on this thread handle their windows themselves.</summary>
     Sub Unwatch()
         tmr?.Dispose()
         tmr = Nothing
@@ -54,19 +54,19 @@ Friend Module FormDriver
     ''' <summary>Runs the message loop until done() holds and the worker rests, or ms pass; returns done().</summary>
     Function Wait(done As Func(Of Boolean), Optional ms As Integer = 5000) As Boolean
         Dim sw = Stopwatch.StartNew()
-        While (Not done() OrElse Busy()) AndAlso sw.ElapsedMilliseconds < ms
+        While (Not done() OrElse (Busy IsNot Nothing AndAlso Busy())) AndAlso sw.ElapsedMilliseconds < ms
             Application.DoEvents()
             Threading.Thread.Sleep(10)
         End While
         Return done()
     End Function
 
-    ''' <summary>Queues the answer to the next modal window: its first text box gets text, look sees it, the button captioned caption is clicked.</summary>
+    ''' <summary>Queues the answer to the next modal window: its first text box gets text, look sees it, the button captioned caption (if any) is clicked.</summary>
     Sub Answer(caption As String, Optional text As String = Nothing, Optional look As Action(Of Form) = Nothing)
         answers.Enqueue(Sub(f)
                             If text IsNot Nothing Then All(f).OfType(Of TextBox)().First().Text = text
                             look?.Invoke(f)
-                            All(f).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = caption).PerformClick()
+                            If caption IsNot Nothing Then All(f).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = caption).PerformClick()
                         End Sub)
     End Sub
 
@@ -84,9 +84,8 @@ Friend Module FormDriver
     End Function
 
     Private Sub tmr_Tick(sender As Object, e As EventArgs) Handles tmr.Tick
-        If answered IsNot Nothing Then Exit Sub
         Dim f = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(x) x.Modal AndAlso x.Visible)
-        If f Is Nothing Then Exit Sub
+        If f Is Nothing OrElse f Is answered Then Exit Sub     ' a window opened over an answered one is answered too
         answered = f                ' until it hides: a dialog may be shown again at once (macro steps)
         AddHandler f.VisibleChanged, AddressOf Hidden
         If answers.Count = 0 Then

@@ -287,7 +287,7 @@ Public Class frmMeasurementLogger
         End If
         lv.Focus()
         lv.Items.Item(0).Selected = True
-        SendKeys.Send("CTRL+SHIFT+{END}")
+        For Each li As ListViewItem In lv.Items : li.Selected = True : Next
     End Sub
 
     Private Sub cmdDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdDelete.Click, DeleteToolStripMenuItem.Click
@@ -566,7 +566,7 @@ Public Class frmMeasurementLogger
                                         ' Check for a good title...
                                         didNoItem = didNoItem And IsNumeric(words(0))
                                         didNoItem = didNoItem And IsNumeric(words(1).Trim)
-                                        didNoItem = didNoItem And frmMeasurement.measurementDescriptions.Contains(words(2).Trim)
+                                        didNoItem = didNoItem And [Enum].GetNames(GetType(TypesOfMeasurements)).Contains(words(2).Trim)
                                         ' Both sensor names must be exactly six characters long.
                                         didNoItem = didNoItem And words(3).Trim.Length = 6
                                         didNoItem = didNoItem And words(4).Trim.Length = 6
