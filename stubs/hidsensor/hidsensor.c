@@ -11,7 +11,8 @@
    Mono opened) and starts a thread that serves the master side as the sensor: one 129-byte input report for each
    129-byte output report, framed as HID_SICL.vb frames them. The thread ends when the program closes its handle;
    the sensor's lock serialises all handles of one sensor, and its replies wait in one queue per sensor (a reader
-   takes the reply to its own thread's query first).
+   takes the reply to its own thread's query first). No external trigger ever comes: a reading asked for while the
+   trigger source is EXT holds its read until DCL or ABORT, or until another source takes it.
    Strings arrive and leave as UTF-8; errors go out through errno as Windows codes (SetLastError). */
 #define _GNU_SOURCE
 #include <ctype.h>
@@ -94,6 +95,8 @@ typedef struct {
     time_t uop_start, uop_stop;         /* unattended log: start (0 = none), stop (0 = running) */
     unsigned seed;
     int blinks;
+    int waiting;                        /* a reading waits for an external trigger, which never comes */
+    pthread_t waiter;                   /* the thread that asked for it */
 } sensor;
 
 static sensor *sensors[MAXSENS];
@@ -336,6 +339,8 @@ static int query(sensor *s, const char *h, char **v, int nv, buf *out)
     for (size_t i = 0; i < sizeof fixed / sizeof fixed[0]; i++)
         if (!strcmp(h, fixed[i].hdr)) return say(out, "%s", fixed[i].text), 1;
     if (!strcmp(h, "*IDN")) say(out, "%s,%s,%s,%s", s->man, s->mod, s->sn, s->fw);
+    else if ((!strcmp(h, "FETC") || !strcmp(h, "READ")) && !strcmp(val(s, "TRIG:SOUR"), "EXT"))
+        s->waiting = 1, s->waiter = out->tag;
     else if (!strcmp(h, "FETC") || !strcmp(h, "READ")) reading(s, out);
     else if (!strcmp(h, "TRAC:DATA")) trace(s, out, nv ? v[0] : NULL);
     else if (!strcmp(h, "SYST:ERR") && !s->nerr) say(out, "+0,\"No error\"");
@@ -390,6 +395,7 @@ static int command(sensor *s, const char *h, char **v, int nv)
     int r = nv ? atoi(v[nv - 1]) : -1;
     if (!strcmp(h, "DCL") || !strcmp(h, "ABOR") || !strcmp(h, "DIAG:BOOT:COLD")) {
         while (s->nq) free(s->q[--s->nq].d);
+        s->waiting = 0;
         if (h[0] == 'D' && h[1] == 'I') s->nerr = 0;   /* a cold boot also empties the error queue */
     } else if (!strcmp(h, "*CLS")) s->nerr = 0;
     else if (!strcmp(h, "*RST") || !strcmp(h, "SYST:PRES")) defaults(s);
@@ -451,6 +457,10 @@ static void exec1(sensor *s, char *cmd, buf *out)
     else if (k >= 0) {
         e = !nv ? -109 : !strcmp(h, "CORR:CSET2:SEL") && !table_named(s, v[0]) ? -256 : store(s, k, v[0]);
         if (!e && !strcmp(h, "UOP:ACT")) uop_act(s, s->val[k]);
+        if (!e && !strcmp(h, "TRIG:SOUR") && s->waiting && strcmp(s->val[k], "EXT")) {   /* triggered now */
+            buf b = {0, 0, 0, s->waiter};
+            reading(s, &b), push(s, b), s->waiting = 0;
+        }
     } else e = q ? (query(s, h, v, nv, out) ? 0 : -113) : command(s, h, v, nv);
     if (e) error(s, e);
 }
@@ -511,8 +521,14 @@ static void *serve(void *arg)
         int n = in[3] >= '0' && in[3] <= '9' ? in[3] - '0' : 0;
         if (n == 1 && in[4] == '0') {
             if (in[2] == '%') {
+                int waited = 0;
+                for (; s->waiting && pthread_equal(s->waiter, c->owner); waited = 1) {   /* until DCL, ABORT or a trigger */
+                    pthread_mutex_unlock(&s->mu);
+                    usleep(10000);
+                    pthread_mutex_lock(&s->mu);
+                }
                 free(cur.d), cur = pop(s, c->owner), off = 0;
-                if (!cur.n) error(s, -420);
+                if (!cur.n && !waited) error(s, -420);
             }
             int len = cur.n - off < CHUNK ? cur.n - off : CHUNK;
             frame(s, rep, cur.d + off, len, off + len < cur.n);
