@@ -343,7 +343,7 @@ Partial Public Class frmSensor
             ' Otherwise it is only kept in _logComment.
             If (Not mnuTSContinuous.Checked) And mnuTSSingle.Checked Then
                 If (Not IsNothing((logStream))) And (logData = True) Then
-                    logStream.WriteLine(DataLogString(_logComment))
+                    logStream.WriteLine(_logComment)
                     ' Flush puts the comment in the file immediately instead of leaving it in the
                     ' writer's buffer.
                     logStream.Flush()
