@@ -205,9 +205,11 @@ Public Class frmCommandLog
         lv.Focus()
         If lv.Items.Count = 0 Then Return
         lv.Items(0).Selected = True
-        ' Extends the selection from the first row to the last; this needs the list to have focus
-        ' first.
-        SendKeys.Send("CTRL+SHIFT+{END}")
+        ' Extends the selection from the first row to the last. (Keys sent with SendKeys reach only the
+        ' active window, which Mono without a window manager does not have.)
+        For Each itm As ListViewItem In lv.Items
+            itm.Selected = True
+        Next
     End Sub
 
     Private Sub UnselectAllToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UnselectAllToolStripMenuItem.Click
