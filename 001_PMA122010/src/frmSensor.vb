@@ -433,7 +433,9 @@ Partial Public Class frmSensor
     Friend SetupForSingleMeasurements As delSetupForSingleMeasurements = _
         Sub()
             ' This sets menu checks and calls Refresh, so it has to run on the thread that owns
-            ' the form's controls.
+            ' the form's controls. The continuous loop's next tick is called off, or it would still
+            ' take a reading in single mode, in step with whatever the caller sends next.
+            measLatencyTimer.Stop()
             _snsr.SendAbortDCL()
             ClearMeasuredValue.Invoke()             'Clear out the old reading before taking measurements
 
