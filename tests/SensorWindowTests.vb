@@ -517,6 +517,12 @@ Public Class SensorWindowTests
                                                         End Sub)
                 d.cmdRename.PerformClick()
                 steps.Add(renamed().ToString & " " & d.lstTables.Items(0).ToString & " " & Ask(s, "MEM:CAT:TABL?").Contains("""MY_TABLE,TABL,6"""))
+                ' another table: the pasted (unsaved) points are saved first when asked
+                Dim save = AnswerBox("Save Table", DialogResult.Yes)
+                d.lstTables.SelectedIndex = 1
+                steps.Add(save().ToString & " " & rows())
+                d.lstTables.SelectedIndex = 0
+                steps.Add(rows())
                 d.cmdClear.PerformClick()
                 steps.Add(d.lvFreqOffset.Items.Count & " " & Ask(s, "MEM:TABL:FREQ:POIN?"))
                 d.lstTables.SelectedIndex = 1
@@ -532,6 +538,8 @@ Public Class SensorWindowTests
                           "2000000000/150.000/1.761|2000000000" & vbTab & "150.000" & vbTab & "1.761",
                           "True 199.5",
                           "True MY_TABLE True",
+                          "True ",
+                          "2000000000/150.000/1.761",
                           "0 0"}, steps)
             Assert.True(s.mnuTSContinuous.Checked)
             Assert.InRange(NextReading(s), -21.0, -19.0)
