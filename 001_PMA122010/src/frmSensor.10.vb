@@ -344,6 +344,7 @@ Partial Public Class frmSensor
             If (Not mnuTSContinuous.Checked) And mnuTSSingle.Checked Then
                 If (Not IsNothing((logStream))) And (logData = True) Then
                     logStream.WriteLine(_logComment)
+                    _logComment = Nothing
                     ' Flush puts the comment in the file immediately instead of leaving it in the
                     ' writer's buffer.
                     logStream.Flush()
