@@ -16,6 +16,9 @@ Public Class HotPlugTests
     Public Sub New()
         IO.File.WriteAllText(file, "A10001,A10002")
         Environment.SetEnvironmentVariable("HIDSENSOR_FILE", file)
+        ' 002's shared form new, as at a program's start: another test's program (frmMain on the test thread) gave the
+        ' old one its window on a thread that no longer pumps, so no WM_DEVICECHANGE posted to it would be handled
+        Global.HID_SICL.modGlobal.callBackFrm = New Global.HID_SICL.frmCallBack()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
