@@ -530,9 +530,11 @@ Public Class ReadingWindowsTests
         Dim db = Result(d, d.ReturnLossToolStripMenuItem)        ' incident minus reflected, in dB
         Assert.InRange(db, 9.8, 10.2)
         Dim gamma = Math.Sqrt(10 ^ (-db / 10))
-        Assert.Equal(gamma, Result(d, d.VSWRToolStripMenuItem), 2)
-        Assert.Equal((1 + gamma) / (1 - gamma), Result(d, d.VSWRToolStripMenuItem1), 1)
-        Assert.Equal(-10 * Math.Log10(1 - gamma * gamma), Result(d, d.MismatchLossToolStripMenuItem), 1)
+        ' each type from a later reading: the emulated noise moves them a little, so each is compared within a tolerance
+        Assert.InRange(Result(d, d.VSWRToolStripMenuItem), gamma - 0.01, gamma + 0.01)
+        Dim vswr = (1 + gamma) / (1 - gamma), mismatch = -10 * Math.Log10(1 - gamma * gamma)
+        Assert.InRange(Result(d, d.VSWRToolStripMenuItem1), vswr - 0.05, vswr + 0.05)
+        Assert.InRange(Result(d, d.MismatchLossToolStripMenuItem), mismatch - 0.05, mismatch + 0.05)
         Assert.InRange(Result(d, d.GainToolStripMenuItem), -10.2, -9.8)
         Assert.InRange(Result(d, d.LossToolStripMenuItem), 9.8, 10.2)
         Assert.Equal("Loss: ", d.ToolStripLabel2.Text)
