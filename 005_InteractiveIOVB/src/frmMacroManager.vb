@@ -5,18 +5,15 @@
 ''' </summary>
 Public Class frmMacroManager
 
-    Private Const MACROS_HEADER As String = "MACROS"
-    Private Const MACRO_CNT As String = "CNT"
-
     Private Sub frmMacroManager_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         Dim fileName As String = frmTestHarness.PrependPath(frmTestHarness.MACROS_FILE_NAME)
 
         tvMacros.Nodes.Clear()
-        For i As Integer = 1 To CInt(Val(ReadEntry(MACROS_HEADER, MACRO_CNT, fileName)))
-            Dim macroName As String = ReadEntry(MACROS_HEADER, i.ToString, fileName)
+        For i As Integer = 1 To CInt(Val(ReadEntry(frmTestHarness.MACROS_HEADER, frmTestHarness.MACRO_CNT, fileName)))
+            Dim macroName As String = ReadEntry(frmTestHarness.MACROS_HEADER, i.ToString, fileName)
             Dim macroNode As TreeNode = tvMacros.Nodes.Add(macroName)
-            For j As Integer = 1 To CInt(Val(ReadEntry(macroName, MACRO_CNT, fileName)))
+            For j As Integer = 1 To CInt(Val(ReadEntry(macroName, frmTestHarness.MACRO_CNT, fileName)))
                 macroNode.Nodes.Add(ReadEntry(macroName, j.ToString, fileName))
             Next
         Next

@@ -13,12 +13,12 @@ Public Class frmTestHarness
     ''' </summary>
     Public bkTMOWkr As BackgroundTimeOutWorker
 
-    Private Const MACROS_HEADER As String = "MACROS"
+    Friend Const MACROS_HEADER As String = "MACROS"
     ''' <summary>
     ''' UpdateMacroList finds count lines with Contains. A macro command containing "CNT" is
     ''' therefore read back as a count line, not as a command.
     ''' </summary>
-    Private Const MACRO_CNT As String = "CNT"
+    Friend Const MACRO_CNT As String = "CNT"
     Public Declare Function GetPrivateProfileString Lib "kernel32.dll" Alias "GetPrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As System.Text.StringBuilder, ByVal nSize As Int32, ByVal lpFileName As String) As Int32
     ''' <summary>
     ''' The "A" entry point converts strings to the system ANSI code page. Macro names and commands
