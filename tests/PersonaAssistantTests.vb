@@ -38,18 +38,7 @@ Public Class PersonaAssistantTests
 
     ''' <summary>Answers the message box titled caption that the next click opens (it is modal); the result tells whether one came.</summary>
     Private Function Answer(caption As String, result As DialogResult) As Func(Of Boolean)
-        Dim seen As Boolean = False
-        Dim t As New Timer With {.Interval = 50}
-        AddHandler t.Tick, Sub()
-                               For Each box As Form In Application.OpenForms.Cast(Of Form).ToArray()
-                                   If box IsNot f AndAlso box.Text = caption Then seen = True : t.Stop() : box.DialogResult = result
-                               Next
-                           End Sub
-        t.Start()
-        Return Function()
-                   t.Dispose()
-                   Return seen
-               End Function
+        Return SensorWindowTests.Answer(Function(box) box IsNot f AndAlso box.Text = caption, Sub(box) box.DialogResult = result)
     End Function
 
     <Fact>
