@@ -15,7 +15,9 @@ Xvfb -displayfd 3 -screen 0 1280x1024x24 -nolisten tcp 3>"$xf" 2>/dev/null &
 xpid=$!
 for _ in $(seq 100); do [ -s "$xf" ] && break; sleep 0.1; done
 export DISPLAY=":$(head -1 "$xf")"
-(cd "$B" && timeout -k 10 1200 mono xunit.console.exe Tests.dll -noappdomain -nologo -nocolor "$@") 2>&1 | tee "$log"
+# libgdiplus prints a line for each GdipTransformPoints call it lacks; they would hide the test output
+(cd "$B" && timeout -k 10 1200 mono xunit.console.exe Tests.dll -noappdomain -nologo -nocolor "$@") 2>&1 |
+  sed -u 's/NOT IMPLEMENTED YET:GdipTransformPoints ([^)]*)//g; /^$/d' | tee "$log"
 rc=${PIPESTATUS[0]}
 kill $xpid 2>/dev/null; rm -f "$xf"
 read -r total failed errors skipped < <(awk '
@@ -24,6 +26,7 @@ read -r total failed errors skipped < <(awk '
       if ($i == "Total:") t += $(i+1); if ($i == "Errors:") e += $(i+1);
       if ($i == "Failed:") f += $(i+1); if ($i == "Skipped:") s += $(i+1) } n++ }
   END { if (n) print t+0, f+0, e+0, s+0; else print "-1 0 0 0" }' "$log")
+grep -q '\[FAIL\]' "$log" && { echo "=== failed tests ==="; grep -A12 '\[FAIL\]' "$log"; }
 rm -rf "$log" "$data"
 # a reader thread of 001 still waiting on a closed window can keep the runner from exiting after its summary
 if [ "$rc" -eq 124 ] && [ "$total" -ge 0 ]; then echo "runner stopped after its summary (it did not exit)"; rc=0; fi
