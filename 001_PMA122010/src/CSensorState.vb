@@ -934,7 +934,7 @@ Public Class CSensorState
         End Set
     End Property
 
-    <Category("Sense"), Browsable(True), DisplayName("Correction (dB)"), ModesAttr(ModeFlags.selLB4010A), [ReadOnly](False), Bindable(False), DesignOnly(False), Description("The correction (in dB) applied to the measured signal. If MLP is selected 5.719dB will be applied. The allowable range is -100dB to +100dB." & vbCrLf & vbCrLf & "SICL = CORR:GAIN2 value")> _
+    <Category("Sense"), Browsable(True), System.ComponentModel.Editor(GetType(GainCorrection2PropertyEditor), GetType(System.Drawing.Design.UITypeEditor)), DisplayName("Correction (dB)"), ModesAttr(ModeFlags.selLB4010A), [ReadOnly](False), Bindable(False), DesignOnly(False), Description("The correction (in dB) applied to the measured signal. If MLP is selected 5.719dB will be applied. The allowable range is -100dB to +100dB." & vbCrLf & vbCrLf & "SICL = CORR:GAIN2 value")> _
     Public Overridable Property Gain2Correction() As Double
         Get
             Return _gain2Corr
