@@ -287,7 +287,7 @@ Partial Public Class UStripChart
         Me.cboScrolling.SelectedIndex = 1
         ClearTraceData()
 
-        Dim data() As String = strData.Split(vbCr)
+        Dim data() As String = strData.Split(vbCrLf.ToCharArray, StringSplitOptions.RemoveEmptyEntries)
         Dim minStartTime As Single = 100000000.0F
         Dim maxStartTime As Single = -100000000.0F
         Dim line As String = data(0) 'file header

@@ -789,16 +789,16 @@ bye:
 
     Friend Sub OpenUsingData(ByVal strData As String)
         Dim missedLines As Integer = 0
-        ' String.Split takes a Char array, so vbCrLf converts to its first character and only CR
-        ' splits the text. Each later line keeps a leading LF, which the Trim calls below remove.
-        Dim strSplitData() As String = strData.Split(vbCrLf)
+        ' Lines end in CR LF, or in LF alone where AppendLine writes that (Mono on Linux): both
+        ' characters split the text, and the empty pieces between them are dropped.
+        Dim strSplitData() As String = strData.Split(vbCrLf.ToCharArray, StringSplitOptions.RemoveEmptyEntries)
         lv.Items.Clear()
         displayUnits = MEAS_UNITS.dBm
         'Assumes strData contents are actually LISTERN file contents
 
         If strData.Length > 0 Then
 
-            strSplitData = strData.Split(vbCrLf)
+            strSplitData = strData.Split(vbCrLf.ToCharArray, StringSplitOptions.RemoveEmptyEntries)
             If strSplitData(0).Contains(FILE_TYPE_NAME_1) And strSplitData(0).Contains(FILE_TYPE_VERSION_1) Then
                 If strSplitData.Length > 1 Then
                     'read data...
