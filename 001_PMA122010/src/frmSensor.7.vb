@@ -326,7 +326,7 @@ Partial Public Class frmSensor
                         End If
                         rtn = _snsr.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, "SENS:CORR:MLP:INP:STAT?")
                         strVal = rtn.rtnData
-                        _snsrState.MLPEnabled = CBool(IIf(strVal.Trim("""").Trim.Contains("0"), False, True))
+                        _snsrState._MLPEnabled = CBool(IIf(strVal.Trim("""").Trim.Contains("0"), False, True))
                     Catch ex As Exception
                     End Try
                 End If
