@@ -20,6 +20,7 @@ Partial Public Class frmSensor
                 Return
             End Try
         Else
+            _readingInFlight = False
             pbTimeOut.StopTMO()
             Application.DoEvents()
             ' Monitor locks are re-entrant on the same thread. A nested call on the UI thread
@@ -178,6 +179,7 @@ Partial Public Class frmSensor
                     ' The request flag is consumed here, so each request sends at most one
                     ' measurement command.
                     measState.measure = False
+                    _readingInFlight = True
                     ' The timeout must be set before any of the StartTMO calls below.
                     pbTimeOut.TMO = _snsrState.TimeOut_ms
                     If (measState.SWMeasState = STATE_ENUM.CONTINUOUS_INTERMEDIATE_UPDATES Or measState.SWMeasState = STATE_ENUM.SINGLE_INTERMEDIATE_UPDATES) Then
@@ -257,11 +259,25 @@ Partial Public Class frmSensor
     End Sub
 
    
+    ''' <summary>
+    ''' Stops the continuous loop and lets a tick already due and a reading still on its way come back (up to 1 s,
+    ''' pumping messages; one held longer is left to its time-out), so that the commands that follow do not share
+    ''' C_iWrite_iRead with a FETCH?.
+    ''' True when the loop was running: a pause inside a pause finds it stopped and leaves the resume to the outer one.
+    ''' </summary>
     Friend Function PauseMeasurements() As Boolean
-        Return True
+        Dim running As Boolean = measLatencyTimer.Enabled
+        Dim sw As Stopwatch = Stopwatch.StartNew()
+        Do
+            measLatencyTimer.Stop()
+            Application.DoEvents()
+            running = running Or _readingInFlight
+        Loop While _readingInFlight And sw.ElapsedMilliseconds < 1000
+        measLatencyTimer.Stop()
+        Return running
     End Function
     Friend Sub ResumeMeasurements()
-
+        If mnuTSContinuous.Checked Then measLatencyTimer.Start()
     End Sub
     ''' <summary>
     ''' An empty error list sets storedErrorMessages to Nothing and restores the normal button

@@ -176,6 +176,8 @@ Partial Public Class frmSensor
 #Region " Form Preset "
 
     Private _restartMeasurements As Boolean = False
+    ''' <summary>True from the loop's request for a reading until its reply (or time-out) reaches ReadReturn.</summary>
+    Private _readingInFlight As Boolean = False
 
     '2014_06_24
     'Due to multiple instances of the same sensor being added
