@@ -86,9 +86,15 @@ Public Class SensorSettingsTests
         Return s
     End Function
 
-    ''' <summary>What the sensor itself answers to query.</summary>
+    ''' <summary>What the sensor itself answers to query, asked through the window's link with its readings paused, as
+    ''' the window's own jobs ask.</summary>
     Private Shared Function Ask(s As frmSensor, query As String) As String
-        Return s._snsr.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, query).rtnData.Trim(ControlChars.NullChar).Trim()
+        Dim paused = s.PauseMeasurements()
+        Try
+            Return s._snsr.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, query).rtnData.Trim(ControlChars.NullChar).Trim()
+        Finally
+            If paused Then s.ResumeMeasurements()
+        End Try
     End Function
 
     ''' <summary>Opens the grid editor of the row labelled label (its "..." button) as the grid view does, the value it
@@ -513,16 +519,16 @@ Public Class SensorSettingsTests
                       End Sub)
     End Function
 
-    ''' <summary>Records about a second of UOP readings on sensor sn (Mode ▸ UOP, Manage UOP ▸ Clear, Start UOP ▸ Save Data,
-    ''' Halt UOP), retrieves them all through frmUOPRetrievalSetup (Manage UOP ▸ Retrieve Data…) and returns to Average;
-    ''' the result is the "UOP Log" window that opened.</summary>
-    Private Function RetrieveUOP(sn As String) As frmUOPData
+    ''' <summary>Records about a second of UOP readings latency seconds apart on sensor sn (Mode ▸ UOP, Manage UOP ▸ Clear,
+    ''' Start UOP ▸ Save Data, Halt UOP), retrieves them all through frmUOPRetrievalSetup (Manage UOP ▸ Retrieve Data…,
+    ''' agreeing to wait when there are over 1000) and returns to Average; the result is the "UOP Log" window that opened.</summary>
+    Private Function RetrieveUOP(sn As String, Optional latency As Single = 0.2) As frmUOPData
         Dim s = Sensor(sn)
         s.mnuModeUOP.PerformClick()
         Dim cleared = AnswerBox("Clear UOP Memory", DialogResult.Yes)
         s.cmdClearUOP.PerformClick()
         Assert.True(cleared())
-        s._snsrState.UOPLatency_sec = 0.2
+        s._snsrState.UOPLatency_sec = latency
         s.SaveDataToolStripMenuItem1.PerformClick()
         Threading.Thread.Sleep(1100)
         s.mnuHaltUOP.PerformClick()
@@ -534,24 +540,27 @@ Public Class SensorSettingsTests
                                   d.cmdRetrieveAll.PerformClick()
                                   d.cmdOK.PerformClick()
                               End Sub)
+        Dim waited = AnswerBox("UOP Retrieve Data", DialogResult.Yes)
         s.cmdRetrieveUOP.PerformClick()
         Assert.True(answered())
+        waited()
         Assert.EndsWith(Ask(s, "UOP:RBAC?").Split(","c)(0), shown)
         ToAverage(s)
         Return Main.MdiChildren.OfType(Of frmUOPData).Last()
     End Function
 
     <Fact>
-    Public Sub Mode_UOP_RetrieveData_IntoTheUOPLogWindow()
-        Dim log = RetrieveUOP("E10001")
+    Public Sub Mode_UOP_RetrieveData_InChunksWithProgressIntoTheUOPLogWindow()
+        Dim log = RetrieveUOP("E10001", 0.001)
         Dim s = Sensor("E10001")
         Dim count = CInt(Ask(s, "UOP:RBAC?").Split(","c)(0))
-        Assert.InRange(count, 6, 11)
+        Assert.InRange(count, 1001, 2001)
         Assert.Equal(count, log.lv.Items.Count)
+        Assert.InRange(Main.MdiChildren.OfType(Of frmUOPProgress).Last().pb.Value, 2, 3)
         Assert.StartsWith("UOP Log [", log.Text)
         Assert.EndsWith("E10001", log.Text)
         Assert.Equal({"0000001", Now.ToString("M/d/yyyy")}, {log.lv.Items(0).Text, log.lv.Items(0).SubItems(1).Text})
-        Assert.InRange(CDbl(log.lv.Items(1).SubItems(3).Text), -21.0, -19.0)
+        Assert.InRange(CDbl(log.lv.Items(count - 1).SubItems(3).Text), -21.0, -19.0)
         log.Close()
     End Sub
 
