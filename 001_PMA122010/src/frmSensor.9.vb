@@ -179,13 +179,13 @@ Partial Public Class frmSensor
                     ' The request flag is consumed here, so each request sends at most one
                     ' measurement command.
                     measState.measure = False
-                    _readingInFlight = True
                     ' The timeout must be set before any of the StartTMO calls below.
                     pbTimeOut.TMO = _snsrState.TimeOut_ms
                     If (measState.SWMeasState = STATE_ENUM.CONTINUOUS_INTERMEDIATE_UPDATES Or measState.SWMeasState = STATE_ENUM.SINGLE_INTERMEDIATE_UPDATES) Then
                         pbTimeOut.childProgressBar = Nothing
                         pbTimeOut.StartTMO()
                         blnTrace = False
+                        _readingInFlight = True
                         _snsr.SendCommand(THREADING_MODEL.THREADED, "FETCH?")
                     ElseIf (measState.SWMeasState = STATE_ENUM.CONTINUOUS_WHEN_COMPLETE_UPDATES Or measState.SWMeasState = STATE_ENUM.SINGLE_WHEN_COMPLETE_UPDATES) Then
                         pbTimeOut.childProgressBar = Nothing
@@ -194,6 +194,7 @@ Partial Public Class frmSensor
                             ClearMeasuredValue.Invoke()
                         End If
                         blnTrace = False
+                        _readingInFlight = True
                         _snsr.SendCommand(THREADING_MODEL.THREADED, READ_CMD)
                     ElseIf measState.SWMeasState = STATE_ENUM.RO_ACTIVE Or measState.SWMeasState = STATE_ENUM.RO_INACTIVE Then
                         pbTimeOut.childProgressBar = Nothing
@@ -206,6 +207,7 @@ Partial Public Class frmSensor
                         _snsr.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, "SENS:POW:AC:RANG:AUTO 1")
                         _snsr.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, "TRAC:STAT 0")
                         _snsr.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, "DET:FUNC AVER")
+                        _readingInFlight = True
                         _snsr.SendCommand(THREADING_MODEL.THREADED, "FETCH?")
                     ElseIf measState.SWMeasState = STATE_ENUM.TRACE Then
                         If Not blnTrace Then
@@ -239,6 +241,7 @@ Partial Public Class frmSensor
                                 pbTimeOut.childProgressBar = frmTrace.pbTrace
                             End If
                             pbTimeOut.StartTMO()
+                            _readingInFlight = True
                             ' For any other resolution no data request is sent, but the timeout
                             ' started above still runs.
                             Select Case _snsrState.TraceResolution
