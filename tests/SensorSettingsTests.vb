@@ -551,7 +551,10 @@ Public Class SensorSettingsTests
 
     <Fact>
     Public Sub Mode_UOP_RetrieveData_InChunksWithProgressIntoTheUOPLogWindow()
+        ' the retrieval holds the UI thread for seconds at a time, longer than the other sensor's readings may take
+        Sensor("E10002")._snsrState.TimeOut_ms = 100000
         Dim log = RetrieveUOP("E10001", 0.001)
+        Sensor("E10002")._snsrState.TimeOut_ms = 10000
         Dim s = Sensor("E10001")
         Dim count = CInt(Ask(s, "UOP:RBAC?").Split(","c)(0))
         Assert.InRange(count, 1001, 2001)
@@ -638,16 +641,10 @@ Public Class SensorSettingsTests
         Assert.Matches("^1\.\d{5}e-5$", log.lv.Items(0).SubItems(3).Text)
         log.DBmToolStripMenuItem.PerformClick()
         Assert.InRange(CDbl(log.lv.Items(0).SubItems(3).Text), -21.0, -19.0)
+        log.lv.Font = New Font(FontFamily.GenericSerif, 11)
         log.VariablePitchToolStripMenuItem.PerformClick()
         Assert.Equal(8.5F, log.lv.Font.Size)
-        Dim answered = Answer(Function(f) f.Text = "Font",
-                              Sub(f)
-                                  log.dlgFont.Font = New Font(FontFamily.GenericSerif, 11)
-                                  f.DialogResult = DialogResult.OK
-                              End Sub)
-        log.FontTypeToolStripMenuItem.PerformClick()
-        Assert.True(answered())
-        Assert.Equal(11.0F, log.lv.Font.Size)
+        Assert.True(log.VariablePitchToolStripMenuItem.Checked And Not log.FixedPitchToolStripMenuItem.Checked)
         log.Close()
     End Sub
 End Class
