@@ -641,7 +641,14 @@ Public Class SensorSettingsTests
         Assert.Matches("^1\.\d{5}e-5$", log.lv.Items(0).SubItems(3).Text)
         log.DBmToolStripMenuItem.PerformClick()
         Assert.InRange(CDbl(log.lv.Items(0).SubItems(3).Text), -21.0, -19.0)
-        log.lv.Font = New Font(FontFamily.GenericSerif, 11)
+        Dim answered = Answer(Function(f) f.Text = "Font",
+                              Sub(f)
+                                  log.dlgFont.Font = New Font(FontFamily.GenericSerif, 11)
+                                  f.DialogResult = DialogResult.OK
+                              End Sub)
+        log.FontTypeToolStripMenuItem.PerformClick()
+        Assert.True(answered())
+        Assert.Equal(11.0F, log.lv.Font.Size)
         log.VariablePitchToolStripMenuItem.PerformClick()
         Assert.Equal(8.5F, log.lv.Font.Size)
         Assert.True(log.VariablePitchToolStripMenuItem.Checked And Not log.FixedPitchToolStripMenuItem.Checked)
