@@ -265,10 +265,11 @@ Partial Public Class frmSensor
     ''' <summary>
     ''' Stops the continuous loop and lets a tick already due and a reading still on its way come back (up to 1 s,
     ''' pumping messages; one held longer is left to its time-out), so that the commands that follow do not share
-    ''' C_iWrite_iRead with a FETCH?.
+    ''' C_iWrite_iRead with a FETCH?. In single trigger nothing is paused: a Measure click stands as it is.
     ''' True when the loop was running: a pause inside a pause finds it stopped and leaves the resume to the outer one.
     ''' </summary>
     Friend Function PauseMeasurements() As Boolean
+        If Not mnuTSContinuous.Checked Then Return False
         Dim running As Boolean = measLatencyTimer.Enabled
         Dim sw As Stopwatch = Stopwatch.StartNew()
         Do
