@@ -20,6 +20,7 @@ Partial Public Class frmSensor
                 Return
             End Try
         Else
+            _readingInFlight = False
             pbTimeOut.StopTMO()
             Application.DoEvents()
             ' Monitor locks are re-entrant on the same thread. A nested call on the UI thread
@@ -184,6 +185,7 @@ Partial Public Class frmSensor
                         pbTimeOut.childProgressBar = Nothing
                         pbTimeOut.StartTMO()
                         blnTrace = False
+                        _readingInFlight = True
                         _snsr.SendCommand(THREADING_MODEL.THREADED, "FETCH?")
                     ElseIf (measState.SWMeasState = STATE_ENUM.CONTINUOUS_WHEN_COMPLETE_UPDATES Or measState.SWMeasState = STATE_ENUM.SINGLE_WHEN_COMPLETE_UPDATES) Then
                         pbTimeOut.childProgressBar = Nothing
@@ -192,6 +194,7 @@ Partial Public Class frmSensor
                             ClearMeasuredValue.Invoke()
                         End If
                         blnTrace = False
+                        _readingInFlight = True
                         _snsr.SendCommand(THREADING_MODEL.THREADED, READ_CMD)
                     ElseIf measState.SWMeasState = STATE_ENUM.RO_ACTIVE Or measState.SWMeasState = STATE_ENUM.RO_INACTIVE Then
                         pbTimeOut.childProgressBar = Nothing
@@ -204,6 +207,7 @@ Partial Public Class frmSensor
                         _snsr.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, "SENS:POW:AC:RANG:AUTO 1")
                         _snsr.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, "TRAC:STAT 0")
                         _snsr.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, "DET:FUNC AVER")
+                        _readingInFlight = True
                         _snsr.SendCommand(THREADING_MODEL.THREADED, "FETCH?")
                     ElseIf measState.SWMeasState = STATE_ENUM.TRACE Then
                         If Not blnTrace Then
@@ -237,6 +241,7 @@ Partial Public Class frmSensor
                                 pbTimeOut.childProgressBar = frmTrace.pbTrace
                             End If
                             pbTimeOut.StartTMO()
+                            _readingInFlight = True
                             ' For any other resolution no data request is sent, but the timeout
                             ' started above still runs.
                             Select Case _snsrState.TraceResolution
@@ -257,11 +262,26 @@ Partial Public Class frmSensor
     End Sub
 
    
+    ''' <summary>
+    ''' Stops the continuous loop and lets a tick already due and a reading still on its way come back (up to 1 s,
+    ''' pumping messages; one held longer is left to its time-out), so that the commands that follow do not share
+    ''' C_iWrite_iRead with a FETCH?. In single trigger nothing is paused: a Measure click stands as it is.
+    ''' True when the loop was running: a pause inside a pause finds it stopped and leaves the resume to the outer one.
+    ''' </summary>
     Friend Function PauseMeasurements() As Boolean
-        Return True
+        If Not mnuTSContinuous.Checked Then Return False
+        Dim running As Boolean = measLatencyTimer.Enabled
+        Dim sw As Stopwatch = Stopwatch.StartNew()
+        Do
+            measLatencyTimer.Stop()
+            Application.DoEvents()
+            running = running Or _readingInFlight
+        Loop While _readingInFlight And sw.ElapsedMilliseconds < 1000
+        measLatencyTimer.Stop()
+        Return running
     End Function
     Friend Sub ResumeMeasurements()
-
+        If mnuTSContinuous.Checked Then measLatencyTimer.Start()
     End Sub
     ''' <summary>
     ''' An empty error list sets storedErrorMessages to Nothing and restores the normal button
