@@ -264,7 +264,7 @@ Partial Public Class frmSensor
    
     ''' <summary>
     ''' Stops the continuous loop and lets a tick already due and a reading still on its way come back (up to 1 s,
-    ''' pumping messages; one held longer is left to its time-out), so that the commands that follow do not share
+    ''' pumping messages; one held longer, as by an external trigger that does not come, is called off as SUFC calls one off), so that the commands that follow do not share
     ''' C_iWrite_iRead with a FETCH?. In single trigger nothing is paused: a Measure click stands as it is.
     ''' True when the loop was running: a pause inside a pause finds it stopped and leaves the resume to the outer one.
     ''' </summary>
@@ -278,6 +278,11 @@ Partial Public Class frmSensor
             running = running Or _readingInFlight
         Loop While _readingInFlight And sw.ElapsedMilliseconds < 1000
         measLatencyTimer.Stop()
+        If _readingInFlight Then
+            pbTimeOut.StopTMO()
+            _snsr.Abort()
+            _readingInFlight = False
+        End If
         Return running
     End Function
     Friend Sub ResumeMeasurements()
