@@ -1215,7 +1215,7 @@ Public Class XYGraph
         ' changes gr's transform.
         gr.ScaleTransform((Me.ClientRectangle.Width - 1) / _grWidth, -(Me.ClientRectangle.Height - 1) / _grHeight)
         gr.TranslateTransform(-_grLeft, -_grTop, MatrixOrder.Prepend)
-        gr.TransformPoints(CoordinateSpace.World, CoordinateSpace.Device, worldPos)
+        DeviceToWorld(gr, worldPos)
 
         ' This returns a default PointF when the point lies outside the trace's X range, and it
         ' expects ascending X. Ties go to the right-hand sample.
@@ -1241,7 +1241,7 @@ Public Class XYGraph
         gr.TranslateTransform(-_grLeft, -_grTop, MatrixOrder.Prepend)
         ' mousePos is passed ByRef and converted in place, so the caller's array holds world units
         ' afterwards.
-        gr.TransformPoints(CoordinateSpace.World, CoordinateSpace.Device, mousePos)
+        DeviceToWorld(gr, mousePos)
 
         If _gateEnabled Then
             ' The left edge is tested first, so where the two grip zones overlap the left edge
@@ -1267,7 +1267,7 @@ Public Class XYGraph
 
         gr.ScaleTransform((Me.ClientRectangle.Width - 1) / _grWidth, -(Me.ClientRectangle.Height - 1) / _grHeight)
         gr.TranslateTransform(-_grLeft, -_grTop, MatrixOrder.Prepend)
-        gr.TransformPoints(CoordinateSpace.World, CoordinateSpace.Device, mousePos)
+        DeviceToWorld(gr, mousePos)
 
         If _gateActive = ACTIVE_GATE.LEFT_GATE Then
             If mousePos(0).X >= _gateLeft - _grWidth * gripSize AndAlso mousePos(0).X < _gateLeft + _grWidth * gripSize Then
@@ -1299,7 +1299,18 @@ Public Class XYGraph
     Private Sub NewMousePos(ByVal gr As Graphics, ByRef mousePos() As PointF)
         gr.ScaleTransform((Me.ClientRectangle.Width - 1) / _grWidth, -(Me.ClientRectangle.Height - 1) / _grHeight)
         gr.TranslateTransform(-_grLeft, -_grTop, MatrixOrder.Prepend)
-        gr.TransformPoints(CoordinateSpace.World, CoordinateSpace.Device, mousePos)
+        DeviceToWorld(gr, mousePos)
+    End Sub
+
+    ''' <summary>
+    ''' Pixels to world units through the inverse of gr's world transform (the page transform is the
+    ''' identity here). Mono's Graphics.TransformPoints leaves points unchanged between these spaces.
+    ''' </summary>
+    Private Shared Sub DeviceToWorld(ByVal gr As Graphics, ByVal pts() As PointF)
+        Using m As Matrix = gr.Transform
+            m.Invert()
+            m.TransformPoints(pts)
+        End Using
     End Sub
 
     ''' <summary>
@@ -1385,7 +1396,7 @@ Public Class XYGraph
 
         gr.ScaleTransform((Me.ClientRectangle.Width - 1) / _grWidth, -(Me.ClientRectangle.Height - 1) / _grHeight)
         gr.TranslateTransform(-_grLeft, -_grTop, MatrixOrder.Prepend)
-        gr.TransformPoints(CoordinateSpace.World, CoordinateSpace.Device, _mousePos)
+        DeviceToWorld(gr, _mousePos)
 
         ClosestPoint(_mousePos(0))
         Dim closestIdx As Integer = _closestMousePosIdx
