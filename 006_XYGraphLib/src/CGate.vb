@@ -214,7 +214,14 @@ Public Class CGateSide
         Dim mdl As Single = rectf.Height / Canvass.ClientRectangle.Height * 5.0
         Dim dp() As Single = {mdl, mdl, (mdl + mdl), mdl}
         pn.DashPattern = dp
-        gr.DrawLine(pn, New PointF(sidePos.X, rectf.Top), New PointF(sidePos.X, rectf.Top - rectf.Height))
+        ' Drawn in pixels: Mono's libgdiplus widens a thin vertical line under the graph's uneven
+        ' scale into a band across the whole plot.
+        Dim xform As Drawing2D.Matrix = gr.Transform
+        Dim ends() As PointF = {New PointF(sidePos.X, rectf.Top), New PointF(sidePos.X, rectf.Top - rectf.Height)}
+        xform.TransformPoints(ends)
+        gr.ResetTransform()
+        gr.DrawLine(pn, ends(0), ends(1))
+        gr.Transform = xform
 
         If IsNothing(markerBrush) = False Then markerBrush.Dispose()
         If IsNothing(pn) = False Then pn.Dispose()

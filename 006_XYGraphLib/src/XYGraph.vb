@@ -1185,15 +1185,20 @@ Public Class XYGraph
     End Sub
 
     Private Sub DrawTraces(ByVal gr As Graphics)
-        ' The width is in world units and near zero, so under the scale transform the trace stays
-        ' a hairline.
+        ' The width is near zero, so the trace stays a hairline.
         Dim tracePen As New Pen(_trColor, 0.00001F)
         tracePen.DashStyle = DashStyle.Solid
 
         If Not IsNothing(_trace) Then
-            ' DrawLines needs at least two points.
+            ' DrawLines needs at least two points. They are drawn in pixels, as the grid is: Mono's
+            ' libgdiplus widens a thin pen under this uneven scale into a band across steep parts.
             If _blnDrawTrace AndAlso _trace.Length > 1 Then
-                gr.DrawLines(tracePen, _trace)
+                Dim savedTransform As Matrix = gr.Transform
+                Dim pixels() As PointF = CType(_trace.Clone(), PointF())
+                savedTransform.TransformPoints(pixels)
+                gr.ResetTransform()
+                gr.DrawLines(tracePen, pixels)
+                gr.Transform = savedTransform
             End If
 
             ' The measurement runs only after a new trace or a gate move, not on every repaint.
