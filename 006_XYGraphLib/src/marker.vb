@@ -246,15 +246,14 @@ Public Class COneHalfDeltaMarker
                 myRectF = New RectangleF(Me.Position.X - HalfXWidth * markerSizeMultipliers(CInt(Me.MarkerSize)), _
                                             Me.Position.Y + 4.0 * HalfYWidth * markerSizeMultipliers(CInt(Me.MarkerSize)), _
                                             HalfXWidth * markerSizeMultipliers(CInt(Me.MarkerSize)) * 2, _
-                                            -(Me.Position.Y - 4.0 * HalfYWidth * markerSizeMultipliers(CInt(Me.MarkerSize)) - _
-                                            -4.0 * HalfYWidth * markerSizeMultipliers(CInt(Me.MarkerSize))))
+                                            -4.0 * HalfYWidth * markerSizeMultipliers(CInt(Me.MarkerSize)))
             Else
                 ' the markers "A" and "B" are drawn askew so that they don't
                 ' overwrite one another.
                 myRectF = New RectangleF(Me.Position.X - HalfXWidth * markerSizeMultipliers(CInt(Me.MarkerSize)), _
                                             Me.Position.Y, _
                                             HalfXWidth * markerSizeMultipliers(CInt(Me.MarkerSize)) * 2, _
-                                            -(Me.Position.Y - -4.0 * HalfYWidth * markerSizeMultipliers(CInt(Me.MarkerSize))))
+                                            -4.0 * HalfYWidth * markerSizeMultipliers(CInt(Me.MarkerSize)))
             End If
         End If
 
