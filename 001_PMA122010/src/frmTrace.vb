@@ -130,14 +130,15 @@ Public Class frmTrace
 
     End Function
     ''' <summary>
-    ''' Requires frmParent, and its _snsr, to be set before the form is shown. Builds the trace
-    ''' state, binds both property grids and fills the marker grid.
+    ''' Builds the trace state from frmParent and its _snsr when a sensor window opened the form,
+    ''' binds both property grids and fills the marker grid.
     ''' </summary>
     Private Sub frmTrace_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
-        _traceState = New CSensorState_Trace(frmParent, frmParent._snsr)
+        ' The simulated sensor shows its trace without a sensor window, so it has no trace state.
+        If frmParent IsNot Nothing Then _traceState = New CSensorState_Trace(frmParent, frmParent._snsr)
         ' A green button means single-sweep mode is active. The button is only enabled in that
         ' mode.
-        cmdSingleSweep.Enabled = frmParent.SingleTrigger
+        cmdSingleSweep.Enabled = frmParent IsNot Nothing AndAlso frmParent.SingleTrigger
         If cmdSingleSweep.Enabled Then
             cmdSingleSweep.ButtonBackColor = Color.Green
             cmdSingleSweep.ButtonTextColor = Color.White
