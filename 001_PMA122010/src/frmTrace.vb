@@ -215,6 +215,7 @@ Public Class frmTrace
         bmp = New Bitmap(48, 48)
         g = Graphics.FromImage(bmp)
         Dim legt As New CGateSide(0, xyDisplay.XyGraph1.GateColor)
+        DrawGateShape(g, bmp, xyDisplay.XyGraph1._gate.RightGate)
         dgMarkersEtc.Rows.Add(New Object() {False, "Gate Right", Icon.FromHandle(bmp.GetHicon), "- - -.- - -"})
         bmp.Dispose()
         g.Dispose()
@@ -722,6 +723,13 @@ Public Class frmTrace
                     xyDisplay.Refresh()
             End Select
         End If
+    End Sub
+    ''' <summary>
+    ''' The icon column holds icons; Mono's image cells draw only images, so each icon is shown as
+    ''' its bitmap.
+    ''' </summary>
+    Private Sub dgMarkersEtc_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles dgMarkersEtc.CellFormatting
+        If TypeOf e.Value Is Icon Then e.Value = CType(e.Value, Icon).ToBitmap() : e.FormattingApplied = True
     End Sub
     Private Sub dgMarkersEtc_CellMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles dgMarkersEtc.CellMouseDown
         If e.ColumnIndex = DATA_COLUMNS.ENABLED Then
