@@ -169,9 +169,9 @@ Public Class CGateSide
         pn.Width = 0.0
         Dim markerPen As Pen
         If OutlineIsBlack = True Then
-            markerPen = New Pen(Brushes.Black, -1)
+            markerPen = XYGraph.PixelPen(gr, Color.Black)
         Else
-            markerPen = New Pen(Brushes.White, -1)
+            markerPen = XYGraph.PixelPen(gr, Color.White)
         End If
         Dim markerBrush As Brush = New SolidBrush(SideColor)
 

@@ -167,11 +167,11 @@ Public Class CMarker
                 markerXmultiplied = (rectf.Width / Canvass.ClientRectangle.Width) * 5 * szMult
                 markerYmultiplied = (rectf.Height / Canvass.ClientRectangle.Height) * 5 * szMult
 
-                markerPen = New Pen(MarkerColor, -1)
+                markerPen = XYGraph.PixelPen(gr, MarkerColor)
                 If OutlineIsBlack = True Then
-                    markerBackgroundPen = New Pen(Brushes.Black, -1)
+                    markerBackgroundPen = XYGraph.PixelPen(gr, Color.Black)
                 Else
-                    markerBackgroundPen = New Pen(Brushes.White, -1)
+                    markerBackgroundPen = XYGraph.PixelPen(gr, Color.White)
                 End If
 
                 centerBrush = New SolidBrush(MarkerColor)

@@ -145,9 +145,9 @@ Public Class CReferenceLine
                 arrowPoints(4) = New PointF(rectf.Left, refLevel + 3 * markerYmultiplied)
                 Dim markerBackgroundPen As Pen
                 If OutlineIsBlack = True Then
-                    markerBackgroundPen = New Pen(Brushes.Black, -1)
+                    markerBackgroundPen = XYGraph.PixelPen(gr, Color.Black)
                 Else
-                    markerBackgroundPen = New Pen(Brushes.White, -1)
+                    markerBackgroundPen = XYGraph.PixelPen(gr, Color.White)
                 End If
                 Select Case mkrFill
                     Case FILL_OUTLINE_OPTIONS.FILL_ONLY

@@ -159,9 +159,9 @@ Public Class CTriggerLine
             polyPoints(3) = New PointF(rectf.Left + 3 * gripWidth, trigLineLevel + gripHeight)
             polyPoints(4) = New PointF(rectf.Left, trigLineLevel + gripHeight)
             If OutlineIsBlack Then
-                outlinePen = New Pen(Brushes.Black, -1)
+                outlinePen = XYGraph.PixelPen(gr, Color.Black)
             Else
-                outlinePen = New Pen(Brushes.White, -1)
+                outlinePen = XYGraph.PixelPen(gr, Color.White)
             End If
             'Paint the fill and outline on the left-hand side
             Select Case mkrFill

@@ -1308,6 +1308,17 @@ Public Class XYGraph
     End Sub
 
     ''' <summary>
+    ''' A pen one pixel wide both ways for outlines drawn in gr's world units: its transform undoes
+    ''' the world scale (Mono's libgdiplus widens a thinner pen under the graph's uneven scale into a
+    ''' band across the plot).
+    ''' </summary>
+    Friend Shared Function PixelPen(ByVal gr As Graphics, ByVal color As Color) As Pen
+        Dim scale() As Single = gr.Transform.Elements
+        PixelPen = New Pen(color, 1)
+        PixelPen.ScaleTransform(1 / Math.Abs(scale(0)), 1 / Math.Abs(scale(3)))
+    End Function
+
+    ''' <summary>
     ''' Pixels to world units through the inverse of gr's world transform (the page transform is the
     ''' identity here). Mono's Graphics.TransformPoints leaves points unchanged between these spaces.
     ''' </summary>

@@ -149,9 +149,9 @@ Public Class COneHalfDeltaMarker
         ' set the default outline color to white in case the selected
         ' color is black (so we can see it)
         If Me.OutlineIsBlack = True Then
-            outlinePen = New Pen(Brushes.Black, -1)
+            outlinePen = XYGraph.PixelPen(gr, Color.Black)
         Else
-            outlinePen = New Pen(Brushes.White, -1)
+            outlinePen = XYGraph.PixelPen(gr, Color.White)
         End If
 
         fillBrush = New SolidBrush(Me.MarkerColor)
