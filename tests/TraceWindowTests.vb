@@ -303,7 +303,7 @@ Public Class TraceWindowTests
             asked = Answer(Function(f) f.GetType() Is GetType(dlgColorFillOutline),
                            Sub(f)
                                Dim m = CType(f, dlgColorFillOutline)
-                               m.Color = Color.Cyan : m.FillAndOutline = FILL_OUTLINE_OPTIONS.FILL_ONLY
+                               m.Color = Color.Cyan : m.FillAndOutline = FILL_OUTLINE_OPTIONS.FILL_AND_OUTLINE
                                m.OK_Button.PerformClick()
                            End Sub)
             ClickCell(t, r, COL.COLOR)
@@ -311,7 +311,11 @@ Public Class TraceWindowTests
         Next
         Assert.Equal({Color.Cyan.ToArgb(), Color.Cyan.ToArgb(), Color.Cyan.ToArgb()},
                      {g._gate.GateColor.ToArgb(), g._trigLevel.LineColor.ToArgb(), g._refLevel.LineColor.ToArgb()})
-        Assert.Equal(FILL_OUTLINE_OPTIONS.FILL_ONLY, g._trigLevel.FillAndOutlineMarker)
+        Assert.Equal(FILL_OUTLINE_OPTIONS.FILL_AND_OUTLINE, g._trigLevel.FillAndOutlineMarker)
+        ' outlines are drawn a pixel wide: the gate's white outlines cover little of the plot
+        ClickCell(t, ROW.GATE_LEFT, COL.ENABLED)
+        Assert.InRange(Covered(t, Color.White), 0.0, 0.03)
+        ClickCell(t, ROW.GATE_LEFT, COL.ENABLED)
 
         asked = Answer(Function(f) TypeOf f Is dlgMarkerSelectShapeColor, Sub(f) CType(f, dlgMarkerSelectShapeColor).Cancel_Button.PerformClick())
         ClickCell(t, ROW.MKR_3, COL.COLOR)
