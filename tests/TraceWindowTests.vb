@@ -30,6 +30,13 @@ Public Class TraceWindowFixture
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Main.Close()
+        ' a reply read meanwhile is handed to the closed window through Invoke on the (foreground) reader
+        ' thread; the messages are pumped a while, as the program goes on doing, so that no reader waits for ever
+        Dim sw = Stopwatch.StartNew()
+        While sw.ElapsedMilliseconds < 1000
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        End While
         Environment.SetEnvironmentVariable("HIDSENSOR_SERIALS", Nothing)
     End Sub
 End Class
