@@ -130,14 +130,15 @@ Public Class frmTrace
 
     End Function
     ''' <summary>
-    ''' Requires frmParent, and its _snsr, to be set before the form is shown. Builds the trace
-    ''' state, binds both property grids and fills the marker grid.
+    ''' Builds the trace state from frmParent and its _snsr when a sensor window opened the form,
+    ''' binds both property grids and fills the marker grid.
     ''' </summary>
     Private Sub frmTrace_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
-        _traceState = New CSensorState_Trace(frmParent, frmParent._snsr)
+        ' The simulated sensor shows its trace without a sensor window, so it has no trace state.
+        If frmParent IsNot Nothing Then _traceState = New CSensorState_Trace(frmParent, frmParent._snsr)
         ' A green button means single-sweep mode is active. The button is only enabled in that
         ' mode.
-        cmdSingleSweep.Enabled = frmParent.SingleTrigger
+        cmdSingleSweep.Enabled = frmParent IsNot Nothing AndAlso frmParent.SingleTrigger
         If cmdSingleSweep.Enabled Then
             cmdSingleSweep.ButtonBackColor = Color.Green
             cmdSingleSweep.ButtonTextColor = Color.White
@@ -214,6 +215,7 @@ Public Class frmTrace
         bmp = New Bitmap(48, 48)
         g = Graphics.FromImage(bmp)
         Dim legt As New CGateSide(0, xyDisplay.XyGraph1.GateColor)
+        DrawGateShape(g, bmp, xyDisplay.XyGraph1._gate.RightGate)
         dgMarkersEtc.Rows.Add(New Object() {False, "Gate Right", Icon.FromHandle(bmp.GetHicon), "- - -.- - -"})
         bmp.Dispose()
         g.Dispose()
@@ -721,6 +723,13 @@ Public Class frmTrace
                     xyDisplay.Refresh()
             End Select
         End If
+    End Sub
+    ''' <summary>
+    ''' The icon column holds icons; Mono's image cells draw only images, so each icon is shown as
+    ''' its bitmap.
+    ''' </summary>
+    Private Sub dgMarkersEtc_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles dgMarkersEtc.CellFormatting
+        If TypeOf e.Value Is Icon Then e.Value = CType(e.Value, Icon).ToBitmap() : e.FormattingApplied = True
     End Sub
     Private Sub dgMarkersEtc_CellMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles dgMarkersEtc.CellMouseDown
         If e.ColumnIndex = DATA_COLUMNS.ENABLED Then

@@ -1185,15 +1185,20 @@ Public Class XYGraph
     End Sub
 
     Private Sub DrawTraces(ByVal gr As Graphics)
-        ' The width is in world units and near zero, so under the scale transform the trace stays
-        ' a hairline.
+        ' The width is near zero, so the trace stays a hairline.
         Dim tracePen As New Pen(_trColor, 0.00001F)
         tracePen.DashStyle = DashStyle.Solid
 
         If Not IsNothing(_trace) Then
-            ' DrawLines needs at least two points.
+            ' DrawLines needs at least two points. They are drawn in pixels, as the grid is: Mono's
+            ' libgdiplus widens a thin pen under this uneven scale into a band across steep parts.
             If _blnDrawTrace AndAlso _trace.Length > 1 Then
-                gr.DrawLines(tracePen, _trace)
+                Dim savedTransform As Matrix = gr.Transform
+                Dim pixels() As PointF = CType(_trace.Clone(), PointF())
+                savedTransform.TransformPoints(pixels)
+                gr.ResetTransform()
+                gr.DrawLines(tracePen, pixels)
+                gr.Transform = savedTransform
             End If
 
             ' The measurement runs only after a new trace or a gate move, not on every repaint.
@@ -1215,7 +1220,7 @@ Public Class XYGraph
         ' changes gr's transform.
         gr.ScaleTransform((Me.ClientRectangle.Width - 1) / _grWidth, -(Me.ClientRectangle.Height - 1) / _grHeight)
         gr.TranslateTransform(-_grLeft, -_grTop, MatrixOrder.Prepend)
-        gr.TransformPoints(CoordinateSpace.World, CoordinateSpace.Device, worldPos)
+        DeviceToWorld(gr, worldPos)
 
         ' This returns a default PointF when the point lies outside the trace's X range, and it
         ' expects ascending X. Ties go to the right-hand sample.
@@ -1241,7 +1246,7 @@ Public Class XYGraph
         gr.TranslateTransform(-_grLeft, -_grTop, MatrixOrder.Prepend)
         ' mousePos is passed ByRef and converted in place, so the caller's array holds world units
         ' afterwards.
-        gr.TransformPoints(CoordinateSpace.World, CoordinateSpace.Device, mousePos)
+        DeviceToWorld(gr, mousePos)
 
         If _gateEnabled Then
             ' The left edge is tested first, so where the two grip zones overlap the left edge
@@ -1267,7 +1272,7 @@ Public Class XYGraph
 
         gr.ScaleTransform((Me.ClientRectangle.Width - 1) / _grWidth, -(Me.ClientRectangle.Height - 1) / _grHeight)
         gr.TranslateTransform(-_grLeft, -_grTop, MatrixOrder.Prepend)
-        gr.TransformPoints(CoordinateSpace.World, CoordinateSpace.Device, mousePos)
+        DeviceToWorld(gr, mousePos)
 
         If _gateActive = ACTIVE_GATE.LEFT_GATE Then
             If mousePos(0).X >= _gateLeft - _grWidth * gripSize AndAlso mousePos(0).X < _gateLeft + _grWidth * gripSize Then
@@ -1299,7 +1304,29 @@ Public Class XYGraph
     Private Sub NewMousePos(ByVal gr As Graphics, ByRef mousePos() As PointF)
         gr.ScaleTransform((Me.ClientRectangle.Width - 1) / _grWidth, -(Me.ClientRectangle.Height - 1) / _grHeight)
         gr.TranslateTransform(-_grLeft, -_grTop, MatrixOrder.Prepend)
-        gr.TransformPoints(CoordinateSpace.World, CoordinateSpace.Device, mousePos)
+        DeviceToWorld(gr, mousePos)
+    End Sub
+
+    ''' <summary>
+    ''' A pen one pixel wide both ways for outlines drawn in gr's world units: its transform undoes
+    ''' the world scale (Mono's libgdiplus widens a thinner pen under the graph's uneven scale into a
+    ''' band across the plot).
+    ''' </summary>
+    Friend Shared Function PixelPen(ByVal gr As Graphics, ByVal color As Color) As Pen
+        Dim scale() As Single = gr.Transform.Elements
+        PixelPen = New Pen(color, 1)
+        PixelPen.ScaleTransform(1 / Math.Abs(scale(0)), 1 / Math.Abs(scale(3)))
+    End Function
+
+    ''' <summary>
+    ''' Pixels to world units through the inverse of gr's world transform (the page transform is the
+    ''' identity here). Mono's Graphics.TransformPoints leaves points unchanged between these spaces.
+    ''' </summary>
+    Private Shared Sub DeviceToWorld(ByVal gr As Graphics, ByVal pts() As PointF)
+        Using m As Matrix = gr.Transform
+            m.Invert()
+            m.TransformPoints(pts)
+        End Using
     End Sub
 
     ''' <summary>
@@ -1385,7 +1412,7 @@ Public Class XYGraph
 
         gr.ScaleTransform((Me.ClientRectangle.Width - 1) / _grWidth, -(Me.ClientRectangle.Height - 1) / _grHeight)
         gr.TranslateTransform(-_grLeft, -_grTop, MatrixOrder.Prepend)
-        gr.TransformPoints(CoordinateSpace.World, CoordinateSpace.Device, _mousePos)
+        DeviceToWorld(gr, _mousePos)
 
         ClosestPoint(_mousePos(0))
         Dim closestIdx As Integer = _closestMousePosIdx

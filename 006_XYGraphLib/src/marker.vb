@@ -149,9 +149,9 @@ Public Class COneHalfDeltaMarker
         ' set the default outline color to white in case the selected
         ' color is black (so we can see it)
         If Me.OutlineIsBlack = True Then
-            outlinePen = New Pen(Brushes.Black, -1)
+            outlinePen = XYGraph.PixelPen(gr, Color.Black)
         Else
-            outlinePen = New Pen(Brushes.White, -1)
+            outlinePen = XYGraph.PixelPen(gr, Color.White)
         End If
 
         fillBrush = New SolidBrush(Me.MarkerColor)
@@ -246,15 +246,14 @@ Public Class COneHalfDeltaMarker
                 myRectF = New RectangleF(Me.Position.X - HalfXWidth * markerSizeMultipliers(CInt(Me.MarkerSize)), _
                                             Me.Position.Y + 4.0 * HalfYWidth * markerSizeMultipliers(CInt(Me.MarkerSize)), _
                                             HalfXWidth * markerSizeMultipliers(CInt(Me.MarkerSize)) * 2, _
-                                            -(Me.Position.Y - 4.0 * HalfYWidth * markerSizeMultipliers(CInt(Me.MarkerSize)) - _
-                                            -4.0 * HalfYWidth * markerSizeMultipliers(CInt(Me.MarkerSize))))
+                                            -4.0 * HalfYWidth * markerSizeMultipliers(CInt(Me.MarkerSize)))
             Else
                 ' the markers "A" and "B" are drawn askew so that they don't
                 ' overwrite one another.
                 myRectF = New RectangleF(Me.Position.X - HalfXWidth * markerSizeMultipliers(CInt(Me.MarkerSize)), _
                                             Me.Position.Y, _
                                             HalfXWidth * markerSizeMultipliers(CInt(Me.MarkerSize)) * 2, _
-                                            -(Me.Position.Y - -4.0 * HalfYWidth * markerSizeMultipliers(CInt(Me.MarkerSize))))
+                                            -4.0 * HalfYWidth * markerSizeMultipliers(CInt(Me.MarkerSize)))
             End If
         End If
 
