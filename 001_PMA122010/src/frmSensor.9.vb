@@ -266,16 +266,17 @@ Partial Public Class frmSensor
     ''' Stops the continuous loop and lets a tick already due and a reading still on its way come back (up to 1 s,
     ''' pumping messages; one held longer, as by an external trigger that does not come, is called off as SUFC calls one off), so that the commands that follow do not share
     ''' C_iWrite_iRead with a FETCH?. In single trigger nothing is paused: a Measure click stands as it is.
-    ''' True when the loop was running: a pause inside a pause finds it stopped and leaves the resume to the outer one.
+    ''' True when the loop was running (a tick due, a reading on its way, or a reply that restarted it while waiting):
+    ''' a pause inside a pause finds it stopped and leaves the resume to the outer one.
     ''' </summary>
     Friend Function PauseMeasurements() As Boolean
         If Not mnuTSContinuous.Checked Then Return False
-        Dim running As Boolean = measLatencyTimer.Enabled
+        Dim running As Boolean = measLatencyTimer.Enabled Or _readingInFlight
         Dim sw As Stopwatch = Stopwatch.StartNew()
         Do
             measLatencyTimer.Stop()
             Application.DoEvents()
-            running = running Or _readingInFlight
+            running = running Or _readingInFlight Or measLatencyTimer.Enabled
         Loop While _readingInFlight And sw.ElapsedMilliseconds < 1000
         measLatencyTimer.Stop()
         If _readingInFlight Then
