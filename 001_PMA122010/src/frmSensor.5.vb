@@ -431,7 +431,7 @@ Partial Public Class frmSensor
             End If
         End If
         'Pause the measurements
-        PauseMeasurements()
+        Dim resume_measurements As Boolean = PauseMeasurements()
         'Uncheck all of the menu options
         UncheckAllModeMenus()
         'Ensure min-max is off, this is something of a helper
@@ -664,6 +664,7 @@ Partial Public Class frmSensor
                 ReadSensorState()
 
         End Select
+        If resume_measurements Then ResumeMeasurements()
 
     End Sub
 
