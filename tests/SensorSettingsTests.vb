@@ -16,7 +16,7 @@ Public Class SensorSettingsFixture
         Environment.SetEnvironmentVariable("HIDSENSOR_SERIALS", "E10001,E10002")
         PMA_12_2010.My.MySettings.Default.SensorSelectionBypass = False
         Main = PMA_12_2010.My.MyProject.Forms.frmMain
-        Dim chosen = SensorSettingsTests.Answer(Function(f) TypeOf f Is dlgSensorSelection,
+        Dim chosen = SensorWindowTests.Answer(Function(f) TypeOf f Is dlgSensorSelection,
                                                 Sub(f)
                                                     For Each itm As ListViewItem In CType(f, dlgSensorSelection).lvSensors.Items
                                                         itm.Checked = True
@@ -52,26 +52,9 @@ Public Class SensorSettingsTests
         Main = fx.Main
     End Sub
 
-    ''' <summary>Runs act, from a timer, on the first visible window match picks (a modal window the next call opens);
-    ''' the result tells whether one came.</summary>
-    Friend Shared Function Answer(match As Func(Of Form, Boolean), act As Action(Of Form)) As Func(Of Boolean)
-        Dim seen As Boolean = False
-        Dim t As New Timer With {.Interval = 50}
-        AddHandler t.Tick, Sub()
-                               For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
-                                   If Not seen AndAlso f.Visible AndAlso match(f) Then seen = True : t.Stop() : act(f)
-                               Next
-                           End Sub
-        t.Start()
-        Return Function()
-                   t.Dispose()
-                   Return seen
-               End Function
-    End Function
-
     ''' <summary>Answers the message box titled caption with result.</summary>
     Private Shared Function AnswerBox(caption As String, Optional result As DialogResult = DialogResult.OK) As Func(Of Boolean)
-        Return Answer(Function(f) f.Text = caption AndAlso f.GetType().Assembly Is GetType(Form).Assembly, Sub(f) f.DialogResult = result)
+        Return SensorWindowTests.Answer(Function(f) f.Text = caption AndAlso f.GetType().Assembly Is GetType(Form).Assembly, Sub(f) f.DialogResult = result)
     End Function
 
     ''' <summary>The window of sensor sn, brought to the front so that the grid shows its state.</summary>
@@ -147,7 +130,7 @@ Public Class SensorSettingsTests
     ''' disabled, the dialog refusing it), then good, and presses OK.</summary>
     Private Shared Function RefuseThenEnter(Of T As Form)(bad As String, good As String) As Func(Of Boolean)
         Dim refused As Boolean
-        Dim answered = Answer(Function(f) TypeOf f Is T,
+        Dim answered = SensorWindowTests.Answer(Function(f) TypeOf f Is T,
                               Sub(f)
                                   Dim entry = f.Controls.Find("txtEntry", True)(0), ok = f.Controls.Find("OK_Button", True)(0)
                                   entry.Text = bad
@@ -182,7 +165,7 @@ Public Class SensorSettingsTests
     <Fact>
     Public Sub GainCorrection_ThroughFrmSetGain2()
         Dim s = Sensor("E10001")
-        Dim answered = Answer(Function(f) TypeOf f Is frmSetGain2,
+        Dim answered = SensorWindowTests.Answer(Function(f) TypeOf f Is frmSetGain2,
                               Sub(f)
                                   CType(f, frmSetGain2).udEntry.Value = 3.5D
                                   CType(f, frmSetGain2).OK_Button.PerformClick()
@@ -235,7 +218,7 @@ Public Class SensorSettingsTests
         Dim s = Sensor("E10002")
         Ask(s, "SYST:DATE 2001,2,3;SYST:ERR?")
         Dim shown As String = Nothing
-        Dim answered = Answer(Function(f) TypeOf f Is frmSetTimeDate,
+        Dim answered = SensorWindowTests.Answer(Function(f) TypeOf f Is frmSetTimeDate,
                               Sub(f)
                                   shown = CType(f, frmSetTimeDate).lblDate.Text
                                   CType(f, frmSetTimeDate).Button2.PerformClick()
@@ -250,7 +233,7 @@ Public Class SensorSettingsTests
     Public Sub SaveRecall_ThroughFrmSaveRecall()
         Dim s = Sensor("E10001")
         s._snsrState.Averages = 64
-        Dim answered = Answer(Function(f) TypeOf f Is frmSaveRecall,
+        Dim answered = SensorWindowTests.Answer(Function(f) TypeOf f Is frmSaveRecall,
                               Sub(f)
                                   Dim d = CType(f, frmSaveRecall)
                                   d.rbNum_3.Checked = True
@@ -262,7 +245,7 @@ Public Class SensorSettingsTests
         Assert.True(answered())
         Assert.Contains("""MINE,STAT,", Ask(s, "MEM:CAT:STAT?"))
         s._snsrState.Averages = 8
-        answered = Answer(Function(f) TypeOf f Is frmSaveRecall,
+        answered = SensorWindowTests.Answer(Function(f) TypeOf f Is frmSaveRecall,
                           Sub(f)
                               Dim d = CType(f, frmSaveRecall)
                               d.rbNum_3.Checked = True
@@ -316,22 +299,12 @@ Public Class SensorSettingsTests
         s._snsrState.TimeOut_ms = 10000
     End Sub
 
-    ''' <summary>Pumps messages until cond holds or ms pass.</summary>
-    Private Shared Function WaitFor(cond As Func(Of Boolean), Optional ms As Integer = 5000) As Boolean
-        Dim sw = Stopwatch.StartNew()
-        While Not cond() AndAlso sw.ElapsedMilliseconds < ms
-            Application.DoEvents()
-            Threading.Thread.Sleep(10)
-        End While
-        Return cond()
-    End Function
-
     ''' <summary>The next reading the window hands to its sinks (NaN if none comes within ms).</summary>
     Private Shared Function NextReading(s As frmSensor, Optional ms As Integer = 3000) As Double
         Dim v As Double = Double.NaN
         Dim h As IMeasurementSource.NewDataEventHandler = Sub(src, value) v = value
         AddHandler s.NewData, h
-        WaitFor(Function() Not Double.IsNaN(v), ms)
+        SensorWindowTests.WaitFor(Function() Not Double.IsNaN(v), ms)
         RemoveHandler s.NewData, h
         Return v
     End Function
@@ -340,13 +313,13 @@ Public Class SensorSettingsTests
     Private Sub ToAverage(s As frmSensor)
         s.tmrStartup.Enabled = False
         s.mnuModeNormal.PerformClick()
-        Assert.True(WaitFor(Function() s.tmrStartup.Enabled))
+        Assert.True(SensorWindowTests.WaitFor(Function() s.tmrStartup.Enabled))
     End Sub
 
     <Fact>
     Public Sub FDO_TableSelectedThroughDlgFDOSelectionAndEnabled_RefusingAnEmptyTable()
         Dim s = Sensor("E10002")
-        Dim pick = Function(name As String) Answer(Function(f) TypeOf f Is dlgFDOSelection,
+        Dim pick = Function(name As String) SensorWindowTests.Answer(Function(f) TypeOf f Is dlgFDOSelection,
                                                     Sub(f)
                                                         Dim d = CType(f, dlgFDOSelection)
                                                         d.lstTables.SelectedItem = name
@@ -431,7 +404,7 @@ Public Class SensorSettingsTests
         s.tmrStartup.Enabled = False
         s.mnuStartRO.PerformClick()
         Assert.Equal("0", Ask(s, "OUTP:REC:STAT?"))
-        Assert.True(WaitFor(Function() s.tmrStartup.Enabled))
+        Assert.True(SensorWindowTests.WaitFor(Function() s.tmrStartup.Enabled))
         Assert.Equal("Mode: Average", s.mnuMode.Text)
     End Sub
 
@@ -456,7 +429,7 @@ Public Class SensorSettingsTests
     Public Sub Mode_UOPTimer_ThroughDlgUOPTimer_HaltsUOP()
         Dim s = Sensor("E10002")
         s.mnuModeUOP.PerformClick()
-        Dim answered = Answer(Function(f) TypeOf f Is dlgUOPTimer,
+        Dim answered = SensorWindowTests.Answer(Function(f) TypeOf f Is dlgUOPTimer,
                               Sub(f)
                                   CType(f, dlgUOPTimer).udEntry.Value = 1.5D
                                   CType(f, dlgUOPTimer).OK_Button.PerformClick()
@@ -467,8 +440,8 @@ Public Class SensorSettingsTests
         s.mnuEnableUOPTimer.Checked = True
         s.DoNotSaveDataToolStripMenuItem1.PerformClick()
         Assert.Equal("NSAV", Ask(s, "UOP:ACT?"))
-        Assert.True(WaitFor(Function() Ask(s, "UOP:ACT?") = "OFF"))
-        Assert.True(WaitFor(Function() s.mnuStartUOP.Visible))
+        Assert.True(SensorWindowTests.WaitFor(Function() Ask(s, "UOP:ACT?") = "OFF"))
+        Assert.True(SensorWindowTests.WaitFor(Function() s.mnuStartUOP.Visible))
         s.mnuEnableUOPTimer.Checked = False
         ToAverage(s)
     End Sub
@@ -477,7 +450,7 @@ Public Class SensorSettingsTests
     Public Sub Mode_UOPLatency_ThroughDlgSetUOPLatency_RefusingNonNumbers()
         Dim s = Sensor("E10001")
         s.mnuModeUOP.PerformClick()
-        Dim enter = Function(text As String) Answer(Function(f) TypeOf f Is dlgSetUOPLatency,
+        Dim enter = Function(text As String) SensorWindowTests.Answer(Function(f) TypeOf f Is dlgSetUOPLatency,
                                                     Sub(f)
                                                         CType(f, dlgSetUOPLatency).txtEntry.Text = text
                                                         CType(f, dlgSetUOPLatency).OK_Button.PerformClick()
@@ -509,16 +482,6 @@ Public Class SensorSettingsTests
         ToAverage(s)
     End Sub
 
-    ''' <summary>Answers Mono's form of the file dialog dlg: types name and presses its own Save button.</summary>
-    Private Shared Function AnswerFile(dlg As FileDialog, name As String) As Func(Of Boolean)
-        Dim part = Function(field As String) GetType(FileDialog).GetField(field, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dlg)
-        Return Answer(Function(f) f Is part("form"),
-                      Sub(f)
-                          CType(part("fileNameComboBox"), ComboBox).Text = name
-                          CType(part("openSaveButton"), Button).PerformClick()
-                      End Sub)
-    End Function
-
     ''' <summary>Records about a second of UOP readings latency seconds apart on sensor sn (Mode ▸ UOP, Manage UOP ▸ Clear,
     ''' Start UOP ▸ Save Data, Halt UOP), retrieves them all through frmUOPRetrievalSetup (Manage UOP ▸ Retrieve Data…,
     ''' agreeing to wait when there are over 1000) and returns to Average; the result is the "UOP Log" window that opened.</summary>
@@ -533,7 +496,7 @@ Public Class SensorSettingsTests
         Threading.Thread.Sleep(1100)
         s.mnuHaltUOP.PerformClick()
         Dim shown As String = Nothing
-        Dim answered = Answer(Function(f) TypeOf f Is frmUOPRetrievalSetup,
+        Dim answered = SensorWindowTests.Answer(Function(f) TypeOf f Is frmUOPRetrievalSetup,
                               Sub(f)
                                   Dim d = CType(f, frmUOPRetrievalSetup)
                                   shown = d.lblTotalRecorded.Text
@@ -574,14 +537,14 @@ Public Class SensorSettingsTests
         Dim dir = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "uop" & Guid.NewGuid().ToString("N"))).FullName
         Try
             Dim file = Path.Combine(dir, "uop.txt")
-            Dim asked = AnswerFile(log.SaveFileDialog1, file)
+            Dim asked = SensorWindowTests.AnswerFile(log.SaveFileDialog1, file)
             log.SaveToolStripMenuItem.PerformClick()
             Assert.True(asked())
             Assert.Equal(n, IO.File.ReadAllLines(file).Length)
             Assert.StartsWith("0000001" & vbTab, IO.File.ReadAllLines(file)(0))
 
             file = Path.Combine(dir, "log.txt")
-            asked = AnswerFile(log.SaveFileDialog2, file)
+            asked = SensorWindowTests.AnswerFile(log.SaveFileDialog2, file)
             log.ExportToLogFileToolStripMenuItem.PerformClick()
             Assert.True(asked())
             Dim lines = IO.File.ReadAllLines(file)
@@ -591,7 +554,7 @@ Public Class SensorSettingsTests
             log.lv.Items(1).Selected = True
             log.lv.Items(3).Selected = True
             file = Path.Combine(dir, "chart.txt")
-            asked = AnswerFile(log.SaveFileDialog3, file)
+            asked = SensorWindowTests.AnswerFile(log.SaveFileDialog3, file)
             log.ExportToStripChartFileToolStripMenuItem.PerformClick()
             Assert.True(asked())
             lines = IO.File.ReadAllLines(file)
@@ -641,7 +604,7 @@ Public Class SensorSettingsTests
         Assert.Matches("^1\.\d{5}e-5$", log.lv.Items(0).SubItems(3).Text)
         log.DBmToolStripMenuItem.PerformClick()
         Assert.InRange(CDbl(log.lv.Items(0).SubItems(3).Text), -21.0, -19.0)
-        Dim answered = Answer(Function(f) f.Text = "Font",
+        Dim answered = SensorWindowTests.Answer(Function(f) f.Text = "Font",
                               Sub(f)
                                   log.dlgFont.Font = New Font(FontFamily.GenericSerif, 11)
                                   f.DialogResult = DialogResult.OK

@@ -95,8 +95,18 @@ Public Class SensorWindowTests
         Return Answer(Function(f) f.Text = caption, Sub(f) f.DialogResult = result)
     End Function
 
+    ''' <summary>Answers Mono's form of a file dialog with the file name given.</summary>
+    Friend Shared Function AnswerFile(dlg As FileDialog, name As String) As Func(Of Boolean)
+        Dim field = Function(n As String) GetType(FileDialog).GetField(n, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dlg)
+        Return Answer(Function(f) f Is field("form"),
+                      Sub(f)
+                          CType(field("fileNameComboBox"), ComboBox).Text = name
+                          CType(field("openSaveButton"), Button).PerformClick()
+                      End Sub)
+    End Function
+
     ''' <summary>Pumps messages until cond holds or ms pass.</summary>
-    Private Shared Function WaitFor(cond As Func(Of Boolean), Optional ms As Integer = 5000) As Boolean
+    Friend Shared Function WaitFor(cond As Func(Of Boolean), Optional ms As Integer = 5000) As Boolean
         Dim sw = Stopwatch.StartNew()
         While Not cond() AndAlso sw.ElapsedMilliseconds < ms
             Application.DoEvents()

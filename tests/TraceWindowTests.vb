@@ -61,42 +61,6 @@ Public Class TraceWindowTests
         Application.DoEvents()
     End Sub
 
-    ''' <summary>Runs act from a timer on the first visible window that match picks (a modal window the next call
-    ''' opens); the result tells whether one came.</summary>
-    Private Shared Function Answer(match As Func(Of Form, Boolean), act As Action(Of Form)) As Func(Of Boolean)
-        Dim seen As Boolean = False
-        Dim t As New Timer With {.Interval = 50}
-        AddHandler t.Tick, Sub()
-                               For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
-                                   If Not seen AndAlso f.Visible AndAlso match(f) Then seen = True : t.Stop() : act(f)
-                               Next
-                           End Sub
-        t.Start()
-        Return Function()
-                   t.Dispose()
-                   Return seen
-               End Function
-    End Function
-
-    ''' <summary>Answers Mono's form of a file dialog with the file name given.</summary>
-    Private Shared Function AnswerFile(dlg As FileDialog, name As String) As Func(Of Boolean)
-        Dim field = Function(n As String) GetType(FileDialog).GetField(n, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dlg)
-        Return Answer(Function(f) f Is field("form"),
-                      Sub(f)
-                          CType(field("fileNameComboBox"), ComboBox).Text = name
-                          CType(field("openSaveButton"), Button).PerformClick()
-                      End Sub)
-    End Function
-
-    Private Shared Function WaitFor(cond As Func(Of Boolean), Optional ms As Integer = 5000) As Boolean
-        Dim sw = Stopwatch.StartNew()
-        While Not cond() AndAlso sw.ElapsedMilliseconds < ms
-            Application.DoEvents()
-            Threading.Thread.Sleep(10)
-        End While
-        Return cond()
-    End Function
-
     ''' <summary>Raises a protected On* event method of a control, as the user's action would.</summary>
     Private Shared Sub Raise(c As Control, name As String, e As EventArgs)
         GetType(Control).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {e.GetType()}, Nothing).Invoke(c, {e})
@@ -127,7 +91,7 @@ Public Class TraceWindowTests
     Private Function Trace() As frmTrace
         Dim t = Main.MdiChildren.OfType(Of frmTrace).SingleOrDefault(Function(f) f.frmParent Is Sensor)
         If t Is Nothing Then
-            Assert.True(WaitFor(Function() Sensor.mnuMode.Enabled AndAlso Sensor.mnuModeTrace.Enabled))
+            Assert.True(SensorWindowTests.WaitFor(Function() Sensor.mnuMode.Enabled AndAlso Sensor.mnuModeTrace.Enabled))
             Sensor.mnuModeTrace.PerformClick()
             t = Main.MdiChildren.OfType(Of frmTrace).Single(Function(f) f.frmParent Is Sensor)
             Assert.True(NextTrace(t, 10000))
@@ -138,7 +102,7 @@ Public Class TraceWindowTests
     ''' <summary>Whether another trace block is drawn within ms.</summary>
     Private Shared Function NextTrace(t As frmTrace, Optional ms As Integer = 3000) As Boolean
         Dim shown = t.xyDisplay.XyGraph1.Trace
-        Return WaitFor(Function() t.xyDisplay.XyGraph1.Trace IsNot shown, ms)
+        Return SensorWindowTests.WaitFor(Function() t.xyDisplay.XyGraph1.Trace IsNot shown, ms)
     End Function
 
     Private Function Ask(query As String) As String
@@ -181,7 +145,7 @@ Public Class TraceWindowTests
         Assert.Equal(0.01, tr(229).X, 5)
         Assert.All(tr, Sub(p) Assert.InRange(p.Y, -21.0F, -19.0F))
         Assert.Contains("Swp Time", Sensor.lblAveragesLabel.Text)
-        Assert.True(WaitFor(Function() Sensor.lblTraceGate.Visible AndAlso Sensor.lblTraceGate.Text = "Trace"))
+        Assert.True(SensorWindowTests.WaitFor(Function() Sensor.lblTraceGate.Visible AndAlso Sensor.lblTraceGate.Text = "Trace"))
         Assert.InRange(Reading(), -20.2, -19.8)
     End Sub
 
@@ -191,7 +155,7 @@ Public Class TraceWindowTests
         Dim reading As IMeasurementSource.NewDataEventHandler = Sub(src, value) measured = True
         Trace().Close()
         AddHandler Sensor.NewData, reading
-        Assert.True(WaitFor(Function() measured))
+        Assert.True(SensorWindowTests.WaitFor(Function() measured))
         RemoveHandler Sensor.NewData, reading
         Assert.DoesNotContain(Main.MdiChildren.OfType(Of frmTrace), Function(f) f.frmParent Is Sensor)
         Assert.Equal("Mode: Average", Sensor.mnuMode.Text)
@@ -259,12 +223,12 @@ Public Class TraceWindowTests
         Drag(t, New PointF(gate.LeftGate.Position.X, 19), New PointF(0.001F, 19))
         Assert.StartsWith("1.0", CStr(Cell(t, ROW.GATE_LEFT)))
         Assert.Matches("^-(19|20)\.\d{3} dBm$", CStr(Cell(t, ROW.GATE_POWER)))
-        Assert.True(WaitFor(Function() Sensor.lblTraceGate.Text = "Gate"))
+        Assert.True(SensorWindowTests.WaitFor(Function() Sensor.lblTraceGate.Text = "Gate"))
         Assert.InRange(Reading(), -20.3, -19.7)
         Assert.InRange(Covered(t, gate.GateColor), 0.001, 0.1)          ' dashed edges, not a band over the gated span
         ClickCell(t, ROW.GATE_LEFT, COL.ENABLED)
         Assert.Equal("- - -.- - -", Cell(t, ROW.GATE_POWER))
-        Assert.True(WaitFor(Function() Sensor.lblTraceGate.Text = "Trace"))
+        Assert.True(SensorWindowTests.WaitFor(Function() Sensor.lblTraceGate.Text = "Trace"))
     End Sub
 
     <Fact>
@@ -289,7 +253,7 @@ Public Class TraceWindowTests
             Assert.Contains(Enumerable.Range(0, shape.Width * shape.Height), Function(i) shape.GetPixel(i Mod shape.Width, i \ shape.Width).A > 0)
         Next
         Dim icon = Cell(t, ROW.MKR_3, COL.COLOR)
-        Dim asked = Answer(Function(f) TypeOf f Is dlgMarkerSelectShapeColor AndAlso Not TypeOf f Is dlgDeltaMarkerSelectShapeColor,
+        Dim asked = SensorWindowTests.Answer(Function(f) TypeOf f Is dlgMarkerSelectShapeColor AndAlso Not TypeOf f Is dlgDeltaMarkerSelectShapeColor,
                            Sub(f)
                                Dim m = CType(f, dlgMarkerSelectShapeColor)
                                m.Color = Color.Blue : m.MarkerStyle = XYGraphLib.MARKER_STYLE.Circle
@@ -303,7 +267,7 @@ Public Class TraceWindowTests
                      {mk.MarkerColor.ToArgb(), CInt(mk.MarkerStyle), CInt(mk.MarkerSize), CInt(mk.FillAndOutlineMarker)})
         Assert.NotSame(icon, Cell(t, ROW.MKR_3, COL.COLOR))
 
-        asked = Answer(Function(f) TypeOf f Is dlgDeltaMarkerSelectShapeColor,
+        asked = SensorWindowTests.Answer(Function(f) TypeOf f Is dlgDeltaMarkerSelectShapeColor,
                        Sub(f)
                            Dim m = CType(f, dlgDeltaMarkerSelectShapeColor)
                            m.Color = Color.Orange : m.MarkerStyle = XYGraphLib.DELTA_MARKER_STYLE.Delta : m.MarkerSize = MARKER_SIZE.Small
@@ -315,7 +279,7 @@ Public Class TraceWindowTests
         Assert.Equal({Color.Orange.ToArgb(), XYGraphLib.DELTA_MARKER_STYLE.Delta, MARKER_SIZE.Small}, {d.MarkerColor.ToArgb(), CInt(d.MarkerStyle), CInt(d.MarkerSize)})
 
         For Each r In {ROW.GATE_RIGHT, ROW.TRIGGER, ROW.REF_1}
-            asked = Answer(Function(f) f.GetType() Is GetType(dlgColorFillOutline),
+            asked = SensorWindowTests.Answer(Function(f) f.GetType() Is GetType(dlgColorFillOutline),
                            Sub(f)
                                Dim m = CType(f, dlgColorFillOutline)
                                m.Color = Color.Cyan : m.FillAndOutline = FILL_OUTLINE_OPTIONS.FILL_AND_OUTLINE
@@ -332,7 +296,7 @@ Public Class TraceWindowTests
         Assert.InRange(Covered(t, Color.White), 0.0, 0.03)
         ClickCell(t, ROW.GATE_LEFT, COL.ENABLED)
 
-        asked = Answer(Function(f) TypeOf f Is dlgMarkerSelectShapeColor, Sub(f) CType(f, dlgMarkerSelectShapeColor).Cancel_Button.PerformClick())
+        asked = SensorWindowTests.Answer(Function(f) TypeOf f Is dlgMarkerSelectShapeColor, Sub(f) CType(f, dlgMarkerSelectShapeColor).Cancel_Button.PerformClick())
         ClickCell(t, ROW.MKR_3, COL.COLOR)
         Assert.True(asked())
         Assert.Equal(Color.Blue.ToArgb(), mk.MarkerColor.ToArgb())
@@ -341,7 +305,7 @@ Public Class TraceWindowTests
     <Fact>
     Public Sub SweepTime_ThroughSetSweepTime_AndTraceGrid()
         Dim t = Trace()
-        Dim asked = Answer(Function(f) TypeOf f Is frmSetSweepTime,
+        Dim asked = SensorWindowTests.Answer(Function(f) TypeOf f Is frmSetSweepTime,
                            Sub(f)
                                CType(f, frmSetSweepTime).txtEntry.Text = "5000"
                                CType(f, frmSetSweepTime).OK_Button.PerformClick()
@@ -350,16 +314,16 @@ Public Class TraceWindowTests
         Assert.True(asked())
         Assert.Equal(0.005, CDbl(Ask("TRAC:TIME?")), 6)
         Assert.Equal("5000 usec", Sensor.lblAveragesValue.Text)
-        Assert.True(WaitFor(Function() Math.Abs(t.xyDisplay.XyGraph1.Trace.Last().X - 0.005) < 0.00001))
+        Assert.True(SensorWindowTests.WaitFor(Function() Math.Abs(t.xyDisplay.XyGraph1.Trace.Last().X - 0.005) < 0.00001))
 
         Assert.IsType(Of CSensorState_Trace)(t.pgTrace.SelectedObject)
         Dim grid = TypeDescriptor.GetProperties(t.pgTrace.SelectedObject)
         grid("TraceTime_sec").SetValue(t.pgTrace.SelectedObject, 0.01)
         grid("TraceResolution").SetValue(t.pgTrace.SelectedObject, TRACE_RESOLUTION.MRES)
-        Assert.True(WaitFor(Function() t.xyDisplay.XyGraph1.Trace.Length = 1000))
+        Assert.True(SensorWindowTests.WaitFor(Function() t.xyDisplay.XyGraph1.Trace.Length = 1000))
         Assert.Equal(0.01, t.xyDisplay.XyGraph1.Trace.Last().X, 5)
         grid("TraceResolution").SetValue(t.pgTrace.SelectedObject, TRACE_RESOLUTION.LRES)
-        Assert.True(WaitFor(Function() t.xyDisplay.XyGraph1.Trace.Length = 230))
+        Assert.True(SensorWindowTests.WaitFor(Function() t.xyDisplay.XyGraph1.Trace.Length = 230))
     End Sub
 
     <Fact>
@@ -375,7 +339,7 @@ Public Class TraceWindowTests
             Assert.Equal(4 + 230, lines.Length)
 
             Dim txt = Path.Combine(dir, "trace.txt")
-            Dim asked = AnswerFile(t.SaveFileDialog1, txt)
+            Dim asked = SensorWindowTests.AnswerFile(t.SaveFileDialog1, txt)
             t.cmdSaveDataToFile.PerformClick()
             Assert.True(asked())
             Assert.Equal("PMA-12 TRACE 1.1", File.ReadLines(txt).First())
@@ -384,7 +348,7 @@ Public Class TraceWindowTests
             ' the image is copied from the screen: the plot must lie on it
             t.Size = New Size(900, 600)
             Dim gif = Path.Combine(dir, "trace.gif")
-            asked = AnswerFile(t.dlgSaveImage, gif)
+            asked = SensorWindowTests.AnswerFile(t.dlgSaveImage, gif)
             t.cmdSaveImageToFile.PerformClick()
             Assert.True(asked())
             Using img = Image.FromFile(gif)
@@ -407,7 +371,7 @@ Public Class TraceWindowTests
         Try
             sim.mnuModeTrace.PerformClick()
             Dim t As frmTrace = Nothing
-            Assert.True(WaitFor(Function()
+            Assert.True(SensorWindowTests.WaitFor(Function()
                                     t = Main.MdiChildren.OfType(Of frmTrace).SingleOrDefault(Function(f) f.frmParent Is Nothing)
                                     Return t IsNot Nothing AndAlso t.xyDisplay.XyGraph1.Trace.Length > 2
                                 End Function))
