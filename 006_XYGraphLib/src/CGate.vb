@@ -216,12 +216,7 @@ Public Class CGateSide
         pn.DashPattern = dp
         ' Drawn in pixels: Mono's libgdiplus widens a thin vertical line under the graph's uneven
         ' scale into a band across the whole plot.
-        Dim xform As Drawing2D.Matrix = gr.Transform
-        Dim ends() As PointF = {New PointF(sidePos.X, rectf.Top), New PointF(sidePos.X, rectf.Top - rectf.Height)}
-        xform.TransformPoints(ends)
-        gr.ResetTransform()
-        gr.DrawLine(pn, ends(0), ends(1))
-        gr.Transform = xform
+        XYGraph.DrawLinesInPixels(gr, pn, {New PointF(sidePos.X, rectf.Top), New PointF(sidePos.X, rectf.Top - rectf.Height)})
 
         If IsNothing(markerBrush) = False Then markerBrush.Dispose()
         If IsNothing(pn) = False Then pn.Dispose()

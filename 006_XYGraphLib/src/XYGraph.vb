@@ -1193,12 +1193,7 @@ Public Class XYGraph
             ' DrawLines needs at least two points. They are drawn in pixels, as the grid is: Mono's
             ' libgdiplus widens a thin pen under this uneven scale into a band across steep parts.
             If _blnDrawTrace AndAlso _trace.Length > 1 Then
-                Dim savedTransform As Matrix = gr.Transform
-                Dim pixels() As PointF = CType(_trace.Clone(), PointF())
-                savedTransform.TransformPoints(pixels)
-                gr.ResetTransform()
-                gr.DrawLines(tracePen, pixels)
-                gr.Transform = savedTransform
+                DrawLinesInPixels(gr, tracePen, CType(_trace.Clone(), PointF()))
             End If
 
             ' The measurement runs only after a new trace or a gate move, not on every repaint.
@@ -1317,6 +1312,18 @@ Public Class XYGraph
         PixelPen = New Pen(color, 1)
         PixelPen.ScaleTransform(1 / Math.Abs(scale(0)), 1 / Math.Abs(scale(3)))
     End Function
+
+    ''' <summary>
+    ''' Draws lines through points given in gr's world units, in pixels (gr's transform is applied to
+    ''' the points, which it changes, and restored after).
+    ''' </summary>
+    Friend Shared Sub DrawLinesInPixels(ByVal gr As Graphics, ByVal pn As Pen, ByVal points() As PointF)
+        Dim savedTransform As Matrix = gr.Transform
+        savedTransform.TransformPoints(points)
+        gr.ResetTransform()
+        gr.DrawLines(pn, points)
+        gr.Transform = savedTransform
+    End Sub
 
     ''' <summary>
     ''' Pixels to world units through the inverse of gr's world transform (the page transform is the
