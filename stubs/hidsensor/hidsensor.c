@@ -748,9 +748,15 @@ static MonoObject *call(MonoClass *k, const char *sig, void *self, void **args, 
     return mono_runtime_invoke(m, self, args, exc);
 }
 
-/* opens the file through Mono's own FileStream and hands its handle over; -1 on failure */
+/* exported by libmonosgen-2.0, not declared by Debian's public headers */
+void *mono_threads_enter_gc_unsafe_region(void **stackdata);
+void mono_threads_exit_gc_unsafe_region(void *cookie, void **stackdata);
+
+/* opens the file through Mono's own FileStream and hands its handle over; -1 on failure. Called inside a P/Invoke, where
+   the thread is GC-safe: the embedding calls run in a GC-unsafe region */
 static intptr_t mono_open(const char *path)
 {
+    void *stackdata, *cookie = mono_threads_enter_gc_unsafe_region(&stackdata);
     MonoDomain *dom = mono_domain_get();
     MonoClass *fs = mono_class_from_name(mono_get_corlib(), "System.IO", "FileStream");
     MonoClass *sh = mono_class_from_name(mono_get_corlib(), "System.Runtime.InteropServices", "SafeHandle");
@@ -758,10 +764,11 @@ static intptr_t mono_open(const char *path)
     void *args[] = {mono_string_new(dom, path), &mode, &rw, &shared};
     MonoObject *exc = NULL, *stream = mono_object_new(dom, fs);
     call(fs, ":.ctor(string,System.IO.FileMode,System.IO.FileAccess,System.IO.FileShare)", stream, args, &exc);
-    if (exc) return -1;
+    if (exc) return mono_threads_exit_gc_unsafe_region(cookie, &stackdata), -1;
     MonoObject *sfh = call(fs, ":get_SafeFileHandle()", stream, NULL, &exc);
     intptr_t h = *(intptr_t *)mono_object_unbox(call(sh, ":DangerousGetHandle()", sfh, NULL, &exc));
     call(sh, ":SetHandleAsInvalid()", sfh, NULL, &exc);   /* this FileStream never closes it */
+    mono_threads_exit_gc_unsafe_region(cookie, &stackdata);
     return h;
 }
 
