@@ -701,5 +701,44 @@ Public Class SensorWindowTests
             IO.File.Delete(file)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub LogToFile_RefusedChoicesKeepReadingAndAStoppedLogAsksNothing()
+        Dim s = Sensor("B10002")
+        Dim file = Path.Combine(Path.GetTempPath(), "w15_" & Guid.NewGuid().ToString("N") & ".txt")
+        Dim choose = Function(button As String) Answer(Function(f) f.Text = "Set Log File Name",
+                                                       Sub(f)
+                                                           Controls(f).OfType(Of ComboBox).Single(Function(c) c.Text.StartsWith("LBDataLog_")).Text = file
+                                                           Controls(f).OfType(Of Button).Single(Function(b) b.Text = button).PerformClick()
+                                                       End Sub)
+        Try
+            IO.File.WriteAllText(file, "not a log" & vbCrLf)
+            Dim chosen = choose("Save")
+            Dim hint = AnswerBox("Log Data")
+            s.mnuSendDataToFile.PerformClick()
+            hint()
+            Assert.True(chosen())
+            Dim refused = AnswerBox("Append  Log File")
+            s.mnuLogAppendEnabled.PerformClick()
+            Assert.True(refused())
+            Assert.False(Double.IsNaN(NextReading(s)))
+
+            s.mnuLogOverwriteEnabled.PerformClick()
+            Dim kept = AnswerBox("Log Data to File", DialogResult.No)
+            s.mnuSendDataToFile.PerformClick()
+            Assert.True(kept())
+            Assert.False(Double.IsNaN(NextReading(s)))
+
+            s.mnuLogOverwriteEnabled.PerformClick()
+            Dim asked = AnswerBox("Log Data to File", DialogResult.Cancel)
+            chosen = choose("Cancel")
+            s.mnuSendDataToFile.PerformClick()
+            Assert.True(chosen())
+            Assert.False(asked())
+            Assert.False(Double.IsNaN(NextReading(s)))
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
 #End Region
 End Class

@@ -258,6 +258,7 @@ Partial Public Class frmSensor
                 Me.mnuLogOverwriteEnabled.Enabled = False
                 Me.mnuLogAppendEnabled.Enabled = False
             Else ' user did not say yes don't proceed to start logging to a new file
+                ResumeMeasurements()
                 Exit Sub
             End If
         End If
@@ -304,6 +305,7 @@ Partial Public Class frmSensor
     Private Sub StopOverwriteLogging()
         If Not IsNothing(Me.logStream) Then
             Me.logStream.Close()
+            Me.logStream = Nothing
         End If
         Me.logData = False
 
@@ -354,6 +356,7 @@ Partial Public Class frmSensor
     Private Sub StopAppendLogging()
         If Not IsNothing(Me.logStream) Then
             Me.logStream.Close()
+            Me.logStream = Nothing
         End If
         Me.logData = False
         Me.mnuLogAppendEnabled.Enabled = True
@@ -378,6 +381,7 @@ Partial Public Class frmSensor
             If Not System.IO.File.Exists(Me.logDataFile) Then
                 MessageBox.Show("File does not exist. File must exist before appending. Suggest trying Log Overwrite.", _
                                 "Append Log File", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                ResumeMeasurements()
                 Exit Sub
             End If
 
@@ -395,6 +399,7 @@ Partial Public Class frmSensor
                 If Not Thread.CurrentThread.CurrentCulture.Name.Contains("en") Then
                     sr.Close()
                     MessageBox.Show("File type or file version or language error.", "Append Log File", MessageBoxButtons.OK)
+                    ResumeMeasurements()
                     Exit Sub
                 End If
 
@@ -402,12 +407,14 @@ Partial Public Class frmSensor
                 If Not lang.Contains(Thread.CurrentThread.CurrentCulture.Name) Then
                     sr.Close()
                     MessageBox.Show("File type or file version or language error.", "Append Log File", MessageBoxButtons.OK)
+                    ResumeMeasurements()
                     Exit Sub
                 End If
 
             Else
                 sr.Close()
                 MessageBox.Show("File type or file version or language error.", "Append  Log File", MessageBoxButtons.OK)
+                ResumeMeasurements()
                 Exit Sub
             End If
 
