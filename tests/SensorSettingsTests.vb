@@ -364,8 +364,9 @@ Public Class SensorSettingsTests
         s._snsrState.TriggerSource = TRIGGER_SOURCE.EXTERNAL
         s.mnuTS_500ms.PerformClick()
         s.mnuTSUpdateCompleteMeasurement.PerformClick()
+        s._snsrState.Averages = 200
         s.mnuModePresetNormal.PerformClick()
-        Assert.Equal("IMM", Ask(s, "TRIG:SOUR?"))
+        Assert.Equal({"IMM", "10", "DOUBLE"}, {Ask(s, "TRIG:SOUR?"), Ask(s, "AVER:COUN?"), Ask(s, "MRAT?")})
         Assert.True(s.mnuTriggerSourceImmediate.Checked And s.mnuTS_100ms.Checked And s.mnuTSUpdateIntermediateResults.Checked)
         Assert.InRange(NextReading(s), -21.0, -19.0)
     End Sub
@@ -615,6 +616,8 @@ Public Class SensorSettingsTests
         log.VariablePitchToolStripMenuItem.PerformClick()
         Assert.Equal(8.5F, log.lv.Font.Size)
         Assert.True(log.VariablePitchToolStripMenuItem.Checked And Not log.FixedPitchToolStripMenuItem.Checked)
+        log.SelectAllToolStripMenuItem.PerformClick()
+        Assert.Equal(log.lv.Items.Count, log.lv.SelectedItems.Count)
         log.Close()
     End Sub
 End Class

@@ -714,9 +714,9 @@ Partial Public Class frmSensor
         ' device.
         SetMode(snsrMode)
 
-        ' Preset defaults are written only when the probe leaves snsrMode at UNKNOWN; otherwise
-        ' the device's settings read above stay.
-        If snsrMode = SENSOR_MODES.UNKNOWN Then
+        ' Preset defaults are written only when the probe leaves the sensor in normal mode; while a
+        ' user program or Recorder Out runs, the device's settings read above stay.
+        If snsrMode = SENSOR_MODES.NML Then
             'Set the sensor to normal mode sensor default Mode, set all default values,
             'toss the r/w configurable properites into the prop pages and publish them
             'a new sensor object is unnatural...

@@ -205,8 +205,9 @@ Public Class frmUOPData
         If Me.lv.Items.Count > 0 Then
             Me.lv.Focus()
 
-            Me.lv.Items(0).Selected = True
-            SendKeys.Send("CTRL+SHIFT+{END}")
+            For Each itm As ListViewItem In Me.lv.Items
+                itm.Selected = True
+            Next
         End If
     End Sub
 
