@@ -93,7 +93,6 @@ Public Class CustomProgressBar
 
     Protected Overrides Sub OnPaintBackground(ByVal pevent As System.Windows.Forms.PaintEventArgs)
         MyBase.OnPaintBackground(pevent)
-        pevent.Graphics.DrawString("hello", New Font("Segoe UI", 9, FontStyle.Regular), Brushes.Black, New Point(0, 0))
     End Sub
 
     Public Sub StartTMO()
