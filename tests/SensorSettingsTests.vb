@@ -299,16 +299,6 @@ Public Class SensorSettingsTests
         s._snsrState.TimeOut_ms = 10000
     End Sub
 
-    ''' <summary>The next reading the window hands to its sinks (NaN if none comes within ms).</summary>
-    Private Shared Function NextReading(s As frmSensor, Optional ms As Integer = 3000) As Double
-        Dim v As Double = Double.NaN
-        Dim h As IMeasurementSource.NewDataEventHandler = Sub(src, value) v = value
-        AddHandler s.NewData, h
-        SensorWindowTests.WaitFor(Function() Not Double.IsNaN(v), ms)
-        RemoveHandler s.NewData, h
-        Return v
-    End Function
-
     ''' <summary>Mode ▸ Average, as the user picks it; waits for the preset that follows it.</summary>
     Private Sub ToAverage(s As frmSensor)
         s.tmrStartup.Enabled = False
@@ -339,8 +329,8 @@ Public Class SensorSettingsTests
         Assert.Equal("1", Ask(s, "SENS:CORR:CSET2:STAT?"))
         Assert.True(s._snsrState.FDOEnabled)
         Assert.Equal(-3.01, s._snsrState.FDOOffset, 2)
-        NextReading(s)
-        Assert.InRange(NextReading(s), -23.5, -22.5)
+        SensorWindowTests.NextReading(s)
+        Assert.InRange(SensorWindowTests.NextReading(s), -23.5, -22.5)
         s._snsrState.FDOEnabled = False
         Assert.Equal("0", Ask(s, "SENS:CORR:CSET2:STAT?"))
     End Sub
@@ -355,7 +345,7 @@ Public Class SensorSettingsTests
         Assert.Same(s._snsrState, Main.pg.SelectedObject)
         Assert.Equal("Mode: Average", s.mnuMode.Text)
         Assert.Equal({"AVERAGE", "0", "1"}, {Ask(s, "DET:FUNC?"), Ask(s, "TRAC:STAT?"), Ask(s, "POW:AC:RANG:AUTO?")})
-        Assert.InRange(NextReading(s), -21.0, -19.0)
+        Assert.InRange(SensorWindowTests.NextReading(s), -21.0, -19.0)
     End Sub
 
     <Fact>
@@ -368,7 +358,7 @@ Public Class SensorSettingsTests
         s.mnuModePresetNormal.PerformClick()
         Assert.Equal({"IMM", "10", "DOUBLE"}, {Ask(s, "TRIG:SOUR?"), Ask(s, "AVER:COUN?"), Ask(s, "MRAT?")})
         Assert.True(s.mnuTriggerSourceImmediate.Checked And s.mnuTS_100ms.Checked And s.mnuTSUpdateIntermediateResults.Checked)
-        Assert.InRange(NextReading(s), -21.0, -19.0)
+        Assert.InRange(SensorWindowTests.NextReading(s), -21.0, -19.0)
     End Sub
 
     <Fact>
@@ -401,7 +391,7 @@ Public Class SensorSettingsTests
         s.mnuStartRO.PerformClick()
         Assert.Equal("1", Ask(s, "OUTP:REC:STAT?"))
         Assert.True(s._snsrStateRO.RecorderOutState)
-        Assert.InRange(NextReading(s), -21.0, -19.0)
+        Assert.InRange(SensorWindowTests.NextReading(s), -21.0, -19.0)
         s.tmrStartup.Enabled = False
         s.mnuStartRO.PerformClick()
         Assert.Equal("0", Ask(s, "OUTP:REC:STAT?"))

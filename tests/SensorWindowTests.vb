@@ -129,6 +129,15 @@ Public Class SensorWindowTests
         Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(Controls(x)))
     End Function
 
+    ''' <summary>Answers Send to… ▸ Set Log File… with file, pressing button ("Save" or "Cancel").</summary>
+    Private Shared Function ChooseLogFile(file As String, button As String) As Func(Of Boolean)
+        Return Answer(Function(f) f.Text = "Set Log File Name",
+                      Sub(f)
+                          Controls(f).OfType(Of ComboBox).Single(Function(c) c.Text.StartsWith("LBDataLog_")).Text = file
+                          Controls(f).OfType(Of Button).Single(Function(b) b.Text = button).PerformClick()
+                      End Sub)
+    End Function
+
     Private Function Sensor(sn As String) As frmSensor
         Return Main.MdiChildren.OfType(Of frmSensor).SingleOrDefault(Function(s) s.devSN = sn)
     End Function
@@ -164,7 +173,7 @@ Public Class SensorWindowTests
     End Function
 
     ''' <summary>The next reading the window hands to its sinks (NaN if none comes within ms).</summary>
-    Private Shared Function NextReading(s As frmSensor, Optional ms As Integer = 3000) As Double
+    Friend Shared Function NextReading(s As frmSensor, Optional ms As Integer = 3000) As Double
         Dim v As Double = Double.NaN
         Dim h As IMeasurementSource.NewDataEventHandler = Sub(src, value) v = value
         AddHandler s.NewData, h
@@ -647,11 +656,7 @@ Public Class SensorWindowTests
         Dim s = Sensor("B10001")
         Dim file = Path.Combine(Path.GetTempPath(), "w8a_" & Guid.NewGuid().ToString("N") & ".txt")
         Try
-            Dim set1 = Answer(Function(f) f.Text = "Set Log File Name",
-                              Sub(f)
-                                  Controls(f).OfType(Of ComboBox).Single(Function(c) c.Text.StartsWith("LBDataLog_")).Text = file
-                                  Controls(f).OfType(Of Button).Single(Function(b) b.Text = "Save").PerformClick()
-                              End Sub)
+            Dim set1 = ChooseLogFile(file, "Save")
             Dim hint = AnswerBox("Log Data")
             s.mnuSendDataToFile.PerformClick()
             Assert.True(set1() And hint())
@@ -706,14 +711,9 @@ Public Class SensorWindowTests
     Public Sub LogToFile_RefusedChoicesKeepReadingAndAStoppedLogAsksNothing()
         Dim s = Sensor("B10002")
         Dim file = Path.Combine(Path.GetTempPath(), "w15_" & Guid.NewGuid().ToString("N") & ".txt")
-        Dim choose = Function(button As String) Answer(Function(f) f.Text = "Set Log File Name",
-                                                       Sub(f)
-                                                           Controls(f).OfType(Of ComboBox).Single(Function(c) c.Text.StartsWith("LBDataLog_")).Text = file
-                                                           Controls(f).OfType(Of Button).Single(Function(b) b.Text = button).PerformClick()
-                                                       End Sub)
         Try
             IO.File.WriteAllText(file, "not a log" & vbCrLf)
-            Dim chosen = choose("Save")
+            Dim chosen = ChooseLogFile(file, "Save")
             Dim hint = AnswerBox("Log Data")
             s.mnuSendDataToFile.PerformClick()
             hint()
@@ -731,7 +731,7 @@ Public Class SensorWindowTests
 
             s.mnuLogOverwriteEnabled.PerformClick()
             Dim asked = AnswerBox("Log Data to File", DialogResult.Cancel)
-            chosen = choose("Cancel")
+            chosen = ChooseLogFile(file, "Cancel")
             s.mnuSendDataToFile.PerformClick()
             Assert.True(chosen())
             Assert.False(asked())
