@@ -63,8 +63,10 @@ Public Class BackgroundTimeOutWorker
 
     Friend Sub StartTimeOut(ByVal newtmo As Long)
         ' An out-of-range newtmo is dropped by the setter, and the previous timeout is used.
-        TimeOut_ms = newtmo
-        _bkWrk.RunWorkerAsync()
+        If Not _bkWrk.IsBusy Then
+            TimeOut_ms = newtmo
+            _bkWrk.RunWorkerAsync()
+        End If
     End Sub
 
     Friend Sub CancelTimeOut()
@@ -290,6 +292,7 @@ Public Class BackgroundTimeOutWorker
                 ' Elapsed percentage, for example 120 of 2000 ms = 6, is compared with the
                 ' progress shown so far. Each step adds progIncr to both the bar and the label.
                 If elapsed_ms * 100 / TimeOut_ms > progressVal Then
+                    progIncr = CInt(Math.Min(elapsed_ms * 100 \ TimeOut_ms, 100)) - progressVal
                     progressVal += progIncr
                     IncrementProgress(progIncr, progressVal)
                 End If
