@@ -72,8 +72,10 @@ Public Class CLoggerControl
             Return parentForm.ShowMostRecendToolStripMenuItem.Checked
         End Get
         Set(ByVal value As Boolean)
-            ' value is not used; every set performs exactly one click on the menu item.
-            parentForm.ShowMostRecendToolStripMenuItem.PerformClick()
+            ' The menu item is clicked only when its checked state differs from value.
+            If parentForm.ShowMostRecendToolStripMenuItem.Checked <> value Then
+                parentForm.ShowMostRecendToolStripMenuItem.PerformClick()
+            End If
         End Set
     End Property
 
@@ -82,8 +84,10 @@ Public Class CLoggerControl
             Return parentForm.AddBufferedDataToolStripMenuItem.Checked
         End Get
         Set(ByVal value As Boolean)
-            ' value is not used; every set performs exactly one click on the menu item.
-            parentForm.AddBufferedDataToolStripMenuItem.PerformClick()
+            ' The menu item is clicked only when its checked state differs from value.
+            If parentForm.AddBufferedDataToolStripMenuItem.Checked <> value Then
+                parentForm.AddBufferedDataToolStripMenuItem.PerformClick()
+            End If
         End Set
     End Property
 
