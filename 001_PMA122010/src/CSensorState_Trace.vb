@@ -477,9 +477,9 @@ Public Overrides ReadOnly Property FirmwareVersion() As String
         ' Empty or Nothing gives False.
         If Len(strInput) <= 0 Then Return False
         For i As Integer = 1 To Len(strInput)
-            ' Each character must be a digit or a letter a to h in either case. Example: "1F"
+            ' Each character must be a digit or a letter a to f in either case. Example: "1F"
             ' gives True, "1Z" gives False.
-            If Mid(strInput, i, 1) Like "[0-9a-hA-H]" = False Then
+            If Mid(strInput, i, 1) Like "[0-9a-fA-F]" = False Then
                 Return False
             End If
         Next i
@@ -678,7 +678,7 @@ ReturnPoint:
             End If
 
             _recorderOutUpperLimit = value
-            cmd = "OUTP:REC:LIM:UPP " & _recorderOutUpperLimit.ToString()
+            cmd = "OUTP:REC:LIM:UPP " & DoubleToSensorString(_recorderOutUpperLimit)
             _snsrComm.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, cmd)
             RefreshStateAfterPropertyChange()
 ReturnPoint:
@@ -823,7 +823,7 @@ ReturnPoint:
             _UOCROEn = value                                   'so nothing can happen while it's changing
             ' Unlike the other setters that send commands, this one leaves the command mask
             ' unchanged.
-            cmd = IIf(UOPRecorderOutEnabled, "UOP:BAS:ROEN 1", "UOP:BAS:ROEN 0")
+            cmd = IIf(_UOCROEn, "UOP:BAS:ROEN 1", "UOP:BAS:ROEN 0")
             _snsrComm.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, cmd)
             RefreshStateAfterPropertyChange()
             RestartAfterChangeStateInfo()
@@ -928,6 +928,8 @@ ReturnPoint:
               frmSensor.ExecStateCmds.OUTP_REC_LIM_LOW Or frmSensor.ExecStateCmds.OUTP_REC_LIM_UPP Or frmSensor.ExecStateCmds.OUTP_REC_STAT Or _
               frmSensor.ExecStateCmds.UOP_BAS_ROEN Or frmSensor.ExecStateCmds.SYST_DATE Or _
               frmSensor.ExecStateCmds.SYST_TIME Or frmSensor.ExecStateCmds.OUTP_REC_FC)
+            Else
+                RestartAfterChangeStateInfo()
             End If
             ' Runs for both branches: the state is read again, the labels are updated, the version
             ' check runs, and the grid is rebound to this object so it shows the recalled state.
@@ -964,7 +966,7 @@ ReturnPoint:
             'The minimum recorder out cutoff frequency is 0.001 and the maximum is 32.
             If Value <= RECORDER_OUT_AVG_CUTOFF_MAX And Value >= RECORDER_OUT_AVG_CUTOFF_MIN Then
                 _recorderOutFC = Value
-                _snsrComm.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, "DIAG:POKE f,1," & _recorderOutFC.ToString())
+                _snsrComm.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, "DIAG:POKE f,1," & DoubleToSensorString(_recorderOutFC))
             End If
             RefreshStateAfterPropertyChange()
             RestartAfterChangeStateInfo()
