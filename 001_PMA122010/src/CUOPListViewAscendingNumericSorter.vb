@@ -19,9 +19,9 @@ Public Class CUOPListViewAscendingNumericSorter : Implements IComparer
     End Sub
 
     Public Function Compare(x As Object, y As Object) As Integer Implements IComparer.Compare
-        If (IsNumeric(x) And IsNumeric(y)) Then
+        If (IsNumeric(CType(x, ListViewItem).SubItems(_colIdx).Text) And IsNumeric(CType(y, ListViewItem).SubItems(_colIdx).Text)) Then
             Dim val1 As Double = CType(CType(x, ListViewItem).SubItems(_colIdx).Text, Double)
-            Dim val2 As Double = CType(y, Double)
+            Dim val2 As Double = CType(CType(y, ListViewItem).SubItems(_colIdx).Text, Double)
             If (val1 < val2) Then
                 Return -1
             ElseIf (val1 > val2) Then
