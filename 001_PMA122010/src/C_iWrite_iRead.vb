@@ -228,6 +228,7 @@ Public Class C_iWrite_iRead
 SenderExit:
 
         Catch ex As Exception
+            Thread.VolatileWrite(_rtnStruct.rtnType, RETURN_TYPES.TIMEDOUT)
         End Try
     End Sub
 
@@ -394,6 +395,7 @@ SenderExit:
                 ifcsicl.iinit()
             End If
         Catch ex As Exception
+            ifcsicl = Nothing
             thisException = True
         End Try
 
@@ -442,7 +444,7 @@ SenderExit:
 
                         End Try
                         returnStruct = Unthreaded_WithTMO()
-                        If returnStruct.rtnData.Length > 0 Then
+                        If returnStruct.rtnData?.Length > 0 Then
                             Exit For
 
                         End If
@@ -454,9 +456,9 @@ SenderExit:
                     Return returnStruct
                 End If
 
-                If returnStruct.rtnData.Length = 0 Then
+                If returnStruct.rtnData?.Length = 0 Then
                     ' Reached only when every retry came back with an empty reply.
-                    Debugger.Break()
+                    If Debugger.IsAttached Then Debugger.Break()
                 End If
 
                 Return returnStruct
