@@ -10,7 +10,7 @@ Public Class GainCorrection2PropertyEditor
         Dim service As System.Windows.Forms.Design.IWindowsFormsEditorService = DirectCast(provider.GetService(GetType(System.Windows.Forms.Design.IWindowsFormsEditorService)), System.Windows.Forms.Design.IWindowsFormsEditorService)
 
         ' Create an instance of the UI editor, passing in the variable to be edited
-        Dim Val2Editor As New frmSetGain2
+        Using Val2Editor As New frmSetGain2
         ' Only a Double is passed in; any other value leaves the dialog's own default.
         If TypeOf value Is Double Then
             Val2Editor.Value = value
@@ -20,6 +20,7 @@ Public Class GainCorrection2PropertyEditor
             service.ShowDialog(Val2Editor)
         End If
         Return Val2Editor.Value
+        End Using
     End Function
 
 End Class
