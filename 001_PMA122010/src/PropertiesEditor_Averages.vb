@@ -27,6 +27,7 @@ Public Class PropertiesEditor_Averages
             If frm.ShowDialog() = DialogResult.OK Then
                 ss.Averages = frm.Averages
             End If
+            frm.Dispose()
             ' Runs whether the dialog was accepted or cancelled, and runs while measurements are
             ' still paused.
             ss.Parent.UpdateGUIPropertyValues()
@@ -41,6 +42,7 @@ Public Class PropertiesEditor_Averages
             If frm.ShowDialog() = DialogResult.OK Then
                 ss.Averages = frm.Averages
             End If
+            frm.Dispose()
             If b Then ss.Parent.ResumeMeasurements()
             ss.Parent.ResumeMeasurements()
             Return ss.Averages
