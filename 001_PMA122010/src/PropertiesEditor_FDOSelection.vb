@@ -23,7 +23,9 @@ Public Class PropertiesEditor_FDOSelection
                 dlgFDO.HID_Interface = snsrFrm._snsr
                 ' selectedTableName_SENSOR is returned whichever way the dialog closes.
                 dlgFDO.ShowDialog()
-                Return dlgFDO.selectedTableName_SENSOR
+                Dim selectedTable As Object = dlgFDO.selectedTableName_SENSOR
+                dlgFDO.Dispose()
+                Return selectedTable
             Else
                 MessageBox.Show("Option ""MIL"" does not support saving or recalling freqeuncy dependent offset data", "FDO", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Return Nothing
