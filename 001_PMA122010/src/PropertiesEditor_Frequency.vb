@@ -27,6 +27,7 @@ Public Class PropertiesEditor_Frequency
             If frm.ShowDialog() = DialogResult.OK Then
                 ss.Frequency = frm.Frequency
             End If
+            frm.Dispose()
             ' Refreshes the grid whether or not the dialog was accepted.
             ss.Parent.UpdateGUIPropertyValues()
             If b Then ss.Parent.ResumeMeasurements()
@@ -40,6 +41,7 @@ Public Class PropertiesEditor_Frequency
             If frm.ShowDialog() = DialogResult.OK Then
                 ss.Frequency = frm.Frequency
             End If
+            frm.Dispose()
             ss.Parent.ResumeMeasurements()
             Return ss.Frequency
         End If
