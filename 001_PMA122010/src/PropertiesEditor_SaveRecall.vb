@@ -18,7 +18,7 @@ Public Class PropertiesEditor_SaveRecall
             Dim ss As CSensorState = CType(frmMain.pg.SelectedObject, CSensorState)
             If Not ss.Opt_MIL Then
                 Dim snsrFrm As frmSensor = ss._sensorParent
-                Dim dlgSaveRecall As New frmSaveRecall
+                Using dlgSaveRecall As New frmSaveRecall
                 dlgSaveRecall.SENSOR = snsrFrm._snsr
                 dlgSaveRecall.STATE = ss
                 dlgSaveRecall.InitRegisterData()
@@ -27,6 +27,7 @@ Public Class PropertiesEditor_SaveRecall
                 Else
                     Return Nothing
                 End If
+                End Using
             Else
                 MessageBox.Show("Option ""MIL"" does not support Save/Recall State functions", "Save/Recall", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Return Nothing
