@@ -16,6 +16,7 @@ Public Class SensorClockPropertyEditor : Inherits System.Drawing.Design.UITypeEd
         srv = provider.GetService( _
         GetType(System.Windows.Forms.Design.IWindowsFormsEditorService))
         mydlg = New frmSetTimeDate
+        Try
         ' Any other selection returns the value unchanged.
         If Not TypeOf frmMain.pg.SelectedObject Is CSensorState Then Return value
         With CType(frmMain.pg.SelectedObject, CSensorState)
@@ -25,20 +26,23 @@ Public Class SensorClockPropertyEditor : Inherits System.Drawing.Design.UITypeEd
             End If
             With .Parent
                 ' Measurements stay paused while the dialog is open and resume after it
-                ' closes.
-                .PauseMeasurements()
+                ' closes if they were running.
+                Dim wasRunning As Boolean = .PauseMeasurements()
                 mydlg.comm = ._snsr
                 ' Without the editor service no dialog is shown, so the OK check fails and
                 ' Nothing is returned.
                 If Not IsNothing(srv) Then
                     srv.ShowDialog(mydlg)
                 End If
-                .ResumeMeasurements()
+                If wasRunning Then .ResumeMeasurements()
             End With
         End With
         If mydlg.DialogResult = DialogResult.OK Then
             Return mydlg.DateTimeString
         End If
         Return Nothing
+        Finally
+            mydlg.Dispose()
+        End Try
     End Function
 End Class
