@@ -104,7 +104,12 @@ Public Class SlidingPanelManager
         Else
             If _slidingPanel.Width = CLOSED_WIDTH Then
                 ' animate extend
+                If _panelSlidingWidth <= CLOSED_WIDTH Then
+                    _panelSlidingWidth = MINIMUM_RESIZE_WIDTH
+                    _panelResizingRefWidth = MINIMUM_RESIZE_WIDTH
+                End If
                 ramp = CInt((_panelSlidingWidth - CLOSED_WIDTH) / 20)
+                If ramp < 1 Then ramp = 1
                 For c = CLOSED_WIDTH To _panelSlidingWidth Step ramp
                     _slidingPanel.Width = c
                     Threading.Thread.Sleep(10)
