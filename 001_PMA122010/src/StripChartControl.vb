@@ -475,6 +475,7 @@ Public Class StripChartControl
             Return parentControl._markerVisible1
         End Get
         Set(ByVal value As Boolean)
+            parentControl._markerVisible1 = value
             If parentControl._traces.Count > 0 Then parentControl._traces(TRACES.TRACE_1)._markerVisible = value
             parentControl.Refresh()
             parentControl.SaveSettings()
