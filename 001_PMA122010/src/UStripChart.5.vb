@@ -70,9 +70,9 @@ Partial Public Class UStripChart
                     _traceColor3 = My.Settings.STRIP_CHART_TRACE3_COLOR
                     _traceColor4 = My.Settings.STRIP_CHART_TRACE4_COLOR
                     _traceLineStyle1 = CType(My.Settings.STRIP_CHART_TRACE1_STYLE, DashStyle)
-                    _traceLineStyle2 = CType(My.Settings.STRIP_CHART_TRACE1_STYLE, DashStyle)
-                    _traceLineStyle3 = CType(My.Settings.STRIP_CHART_TRACE1_STYLE, DashStyle)
-                    _traceLineStyle4 = CType(My.Settings.STRIP_CHART_TRACE1_STYLE, DashStyle)
+                    _traceLineStyle2 = CType(My.Settings.STRIP_CHART_TRACE2_STYLE, DashStyle)
+                    _traceLineStyle3 = CType(My.Settings.STRIP_CHART_TRACE3_STYLE, DashStyle)
+                    _traceLineStyle4 = CType(My.Settings.STRIP_CHART_TRACE4_STYLE, DashStyle)
                     ' Only the first trace takes the saved settings. The other traces keep what
                     ' they already hold.
                     If Not IsNothing(_traces) AndAlso _traces.Count > 0 Then
@@ -98,7 +98,10 @@ Partial Public Class UStripChart
                     End If
                     doInit = True
                 End If
-                If IsNothing(_traces) Then Exit Sub
+                If IsNothing(_traces) Then
+                    drawPen.Dispose()
+                    Exit Sub
+                End If
 
                 ' set up to draw and do so
                 gfx.SmoothingMode = _smoothing
@@ -122,6 +125,7 @@ Partial Public Class UStripChart
                     ' The grid is drawn in pixel coordinates, so its lines always sit at tenths of
                     ' the box whatever the span.
                     gfx.ResetTransform()
+                    drawPen.Dispose()
                     drawPen = New Pen(_gridColor, 0.1)
                     drawPen.DashStyle = DashStyle.Solid
 
@@ -344,9 +348,9 @@ EndOfWhileLoop:
                                     End Select
                                 End If
                             Next
-                            markerBrush.Dispose()
-                            markerPen.Dispose()
                         End If
+                        markerBrush.Dispose()
+                        markerPen.Dispose()
                     End If
                 Next j
 
@@ -355,6 +359,7 @@ EndOfWhileLoop:
                     ' The same save, reset and restore as the grid drawn before the traces.
                     Dim original As Matrix = gfx.Transform         ' required to restore properly for individual trace drawing
                     gfx.ResetTransform()
+                    drawPen.Dispose()
                     drawPen = New Pen(_gridColor, 0.1F)
                     drawPen.DashStyle = DashStyle.Solid
 
