@@ -63,9 +63,9 @@ Partial Public Class UStripChart
             _traceColor4 = .STRIP_CHART_TRACE4_COLOR
 
             _traceLineStyle1 = CInt(.STRIP_CHART_TRACE1_STYLE)
-            _traceLineStyle2 = CInt(.STRIP_CHART_TRACE1_STYLE)
-            _traceLineStyle3 = CInt(.STRIP_CHART_TRACE1_STYLE)
-            _traceLineStyle4 = CInt(.STRIP_CHART_TRACE1_STYLE)
+            _traceLineStyle2 = CInt(.STRIP_CHART_TRACE2_STYLE)
+            _traceLineStyle3 = CInt(.STRIP_CHART_TRACE3_STYLE)
+            _traceLineStyle4 = CInt(.STRIP_CHART_TRACE4_STYLE)
 
             _traceVisible1 = .STRIP_CHART_TRACE1_VISIBLE
             _traceVisible2 = .STRIP_CHART_TRACE2_VISIBLE
@@ -196,9 +196,9 @@ Partial Public Class UStripChart
             .STRIP_CHART_TRACE4_COLOR = _traceColor4
 
             .STRIP_CHART_TRACE1_STYLE = _traceLineStyle1
-            .STRIP_CHART_TRACE1_STYLE = _traceLineStyle2
-            .STRIP_CHART_TRACE1_STYLE = _traceLineStyle3
-            .STRIP_CHART_TRACE1_STYLE = _traceLineStyle4
+            .STRIP_CHART_TRACE2_STYLE = _traceLineStyle2
+            .STRIP_CHART_TRACE3_STYLE = _traceLineStyle3
+            .STRIP_CHART_TRACE4_STYLE = _traceLineStyle4
 
             .STRIP_CHART_TRACE1_VISIBLE = _traceVisible1
             .STRIP_CHART_TRACE2_VISIBLE = _traceVisible2
@@ -620,6 +620,7 @@ Partial Public Class UStripChart
     Private Sub btnCopy_Click(sender As Object, e As EventArgs) Handles btnCopy.Click
         ' The copy work runs on BackgroundWorker1 and finishes through SetClipboardText, which
         ' sets the button text back to "Copy".
+        If BackgroundWorker1.IsBusy Then Exit Sub
         BackgroundWorker1.RunWorkerAsync()
         btnCopy.Text = "Working..."
 
