@@ -467,7 +467,7 @@ Partial Public Class UStripChart
                 ' missing file is ignored silently.
                 If FileIO.FileSystem.FileExists(OpenFileDialog1.FileName) Then
                     Try
-                        Dim sr As New System.IO.StreamReader(OpenFileDialog1.FileName)
+                        Using sr As New System.IO.StreamReader(OpenFileDialog1.FileName)
                         Dim line As String = sr.ReadLine() 'file header
                         Dim strSN As String = ""
                         Dim fields() As String
@@ -648,6 +648,7 @@ Partial Public Class UStripChart
                                 End If
                             Loop
                         End If
+                        End Using
                     Catch ex As Exception
                         MessageBox.Show("Unable to open strip chart file: " & vbNewLine & vbNewLine & ex.Message, _
                                                                              "Open Strip Chart File", MessageBoxButtons.OK, MessageBoxIcon.Error)
