@@ -479,6 +479,7 @@ Partial Public Class UStripChart
 
                 lblMousePos.Text = "Mouse: X = " & p(0).X.ToString("F2") & "  Y = " & p(0).Y.ToString("F2")
             End With
+            g.Dispose()
         Else
             ' The label is cleared while the mouse is off the graph or while a drag holds capture.
             lblMousePos.Text = Nothing
