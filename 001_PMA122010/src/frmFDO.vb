@@ -236,6 +236,7 @@ Public Class frmFDO
 
                 FREQ_POINT_STRING(lstTables.SelectedIndex) = ""
                 GAIN_POINT_STRING(lstTables.SelectedIndex) = ""
+                freqValues = New String() {}
             End If
 
             'load the points in the list view control
@@ -713,6 +714,7 @@ Public Class frmFDO
         If dlg.ShowDialog() = Windows.Forms.DialogResult.OK Then
             diOffset.Value = dlg.Percent
         End If
+        dlg.Dispose()
 
     End Sub
 
@@ -895,6 +897,7 @@ Public Class frmFDO
             lstTables.SelectedIndex = indexOfModifiedItem
 
         End If
+        dlgRenameFile.Dispose()
         blnModifyingTableNames = False
 
         lstTables.Focus()
