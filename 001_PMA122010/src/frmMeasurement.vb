@@ -433,6 +433,9 @@ Public Class frmMeasurement
 
 
             '//CREATES A NEW FONT
+            If Not Information.IsNothing(drawFont) Then
+                drawFont.Dispose()
+            End If
             drawFont = New Font("Lucida Console", drawFontSize)
 
 
@@ -468,9 +471,10 @@ Public Class frmMeasurement
 
                 g.SmoothingMode = Drawing2D.SmoothingMode.HighSpeed
                 g.DrawString(strToPost, drawFont, Brushes.Black, drawingRect.Location)
-                g.Dispose()
             End If
         End If
+        sb.Dispose()
+        g.Dispose()
     End Sub
     '*************************************************************************************
     'METHODS FOR CHANGING PARAMETERS
@@ -549,14 +553,14 @@ Public Class frmMeasurement
 
         If Not Information.IsNothing(_incidentSensor) Then
             If source.SN = _incidentSensor.SN Then
-                ' Only the reference is cleared. With it gone, NewData drops every reading until a
-                ' new sensor is set.
-                _incidentSensor = Nothing
+                ' Cleared through the property, which also unhooks the sensor's NewData. Until a new
+                ' sensor is set, this window gets no readings.
+                IncidentSensor = Nothing
             End If
         End If
         If Not Information.IsNothing(_reflectedSensor) Then
             If source.SN = _reflectedSensor.SN Then
-                _reflectedSensor = Nothing
+                ReflectedSensor = Nothing
             End If
         End If
 
@@ -576,7 +580,7 @@ Public Class frmMeasurement
 
 
         ' Reset measurement sensor value that value selected
-        _reflectedSensor = Nothing
+        ReflectedSensor = Nothing
         frm.SelectMeasurementReflectedSensor(Me)
 
         SetText()
@@ -588,7 +592,7 @@ Public Class frmMeasurement
         Dim frm As frmMain = Me.MdiParent
 
         'Reset measurement sensor value that value selected
-        _incidentSensor = Nothing
+        IncidentSensor = Nothing
 
 
         ' The parent form is expected to assign the chosen sensor to this window.
