@@ -116,7 +116,7 @@ Public Class frmMeter
             Me.updateCounter = 0
             ' The first reading places the needle directly instead of easing it up from zero.
             If Not Me.blnInitialValueSet Then
-                Me.Gauge1.Value = CSng(value)
+                Me.Gauge1.Value = CSng(Me.targetValue)
                 Me.blnInitialValueSet = True
                 Me.Timer1.Enabled = True
             End If
@@ -143,6 +143,7 @@ Public Class frmMeter
         If Me.MS.Count > 0 AndAlso Me.MS.Contains(source.SN) Then
             If Not IsNothing(source) Then
                 RemoveHandler source.NewData, AddressOf NewData
+                RemoveHandler source.NewOffset, AddressOf NewOffset
                 Me.MS.Remove(source.SN)
                 ' The meter closes once its sensor is removed.
                 Me.Close()
@@ -214,7 +215,7 @@ Public Class frmMeter
         ' log scale. deltaPower is the displayed power minus the target power.
         Dim currentPower As Double = 10 ^ (Me.targetValue / 10)
         Dim newPower As Double = 10 ^ (Me.Gauge1.Value / 10)
-        Dim deltaPower As Single = CSng(newPower - currentPower)
+        Dim deltaPower As Double = newPower - currentPower
 
         Select Case Me.SmoothingRate
             Case SMOOTHING_RATE.OFF
