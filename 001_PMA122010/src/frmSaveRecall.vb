@@ -57,6 +57,7 @@ Partial Public Class frmSaveRecall
     Public Sub New()
         ' This call is required by the Windows Form Designer.
         InitializeComponent()
+        ReDim allRegInfo.regs(9)
     End Sub
 
     Friend WriteOnly Property SENSOR() As C_iWrite_iRead
@@ -73,7 +74,7 @@ Partial Public Class frmSaveRecall
 
 
     ''' <summary>
-    ''' Must run after SENSOR is set and before the dialog is shown, because Shown indexes
+    ''' Must run after SENSOR is set and before the dialog is shown, because Shown displays
     ''' allRegInfo.regs. If no sensor is set, nothing is loaded.
     ''' </summary>
     Friend Sub InitRegisterData()
@@ -89,8 +90,8 @@ Partial Public Class frmSaveRecall
                     If rawRegInfos.Count <> 32 Then
                         Debugger.Break()
                     End If
-                    For Each rawRegInfo As String In rawRegInfos
-                        rawRegInfo.Trim()
+                    For rawIdx As Integer = 0 To rawRegInfos.Length - 1
+                        rawRegInfos(rawIdx) = rawRegInfos(rawIdx).Trim()
                     Next
 
                     ' Ten slots, 0 to 9, one for each rbNum_N/txtName_N pair.
@@ -129,16 +130,16 @@ Partial Public Class frmSaveRecall
         For Each registerName As String In regNames
             registerName.Trim()
         Next
-        txtName_0.Text = Name(0)
-        txtName_1.Text = Name(1)
-        txtName_2.Text = Name(2)
-        txtName_3.Text = Name(3)
-        txtName_4.Text = Name(4)
-        txtName_5.Text = Name(5)
-        txtName_6.Text = Name(6)
-        txtName_7.Text = Name(7)
-        txtName_8.Text = Name(8)
-        txtName_9.Text = Name(9)
+        txtName_0.Text = regNameList(0).Trim()
+        txtName_1.Text = regNameList(1).Trim()
+        txtName_2.Text = regNameList(2).Trim()
+        txtName_3.Text = regNameList(3).Trim()
+        txtName_4.Text = regNameList(4).Trim()
+        txtName_5.Text = regNameList(5).Trim()
+        txtName_6.Text = regNameList(6).Trim()
+        txtName_7.Text = regNameList(7).Trim()
+        txtName_8.Text = regNameList(8).Trim()
+        txtName_9.Text = regNameList(9).Trim()
     End Sub
 
     Friend Property RegisterNames() As String
