@@ -321,7 +321,7 @@ Partial Public Class frmSensor
             frmMain.pg.SelectedObject = _snsrState
             frmMain.pg.Refresh()
         Else
-            My.Settings.USER_DEFINED_STATE = Nothing
+            My.Settings.USER_DEFINED_STATE = ""
             MessageBox.Show("User Defined state is undefined or corrupt. No action taken.",
                             "User Defined State", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End If
@@ -479,7 +479,8 @@ Partial Public Class frmSensor
                 CType(Me.MdiParent, frmMain).pg.Refresh()
             End If
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, "Error: Latency Value",
+                            MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             ' Pending window messages are processed before measurements resume.
             Application.DoEvents()
