@@ -166,7 +166,7 @@ Partial Public Class frmSensor
 
             Dim blnNoMoreSensorsOnPort2Invoke As Boolean = True
             For Each item As Form In Me.MdiParent.MdiChildren
-                If TypeOf item Is frmSensor Then
+                If TypeOf item Is frmSensor AndAlso item IsNot Me Then
                     blnNoMoreSensorsOnPort2Invoke = False
                 End If
             Next
@@ -494,6 +494,7 @@ Partial Public Class frmSensor
 
             Me._snsrState.UOPInProgress = False
             Me._snsrState.Averages = Me._averagesWhenEnteringUOP
+            Me._snsrState.AutoAverage = Me._autoAveragingEnabledWhenEnteringUOP
             CType(Me.MdiParent, frmMain).pg.Refresh()
             Me.lblUOPInProgress.Visible = False
             Me.lblUOPInProgress.Text = "UOP Halted"
@@ -518,6 +519,7 @@ Partial Public Class frmSensor
 
             Me._snsrState.UOPInProgress = False
             Me._snsrState.Averages = Me._averagesWhenEnteringUOP
+            Me._snsrState.AutoAverage = Me._autoAveragingEnabledWhenEnteringUOP
             CType(Me.MdiParent, frmMain).pg.Refresh()
 
             Me.lblUOPInProgress.Text = "UOP Halted"
