@@ -29,14 +29,16 @@ Partial Public Class frmSensor
                 siz = CInt((lblUOPInProgress.Width / size1.Width) * 10 * 0.5)
                 limitingDim = LIMITING_DIMENSION.WIDTH
             Else
-                siz = CInt((Me.drawingRect.Height / size1.Height) * 10 * 0.5)
+                siz = CInt((lblUOPInProgress.Height / size1.Height) * 10 * 0.5)
                 limitingDim = LIMITING_DIMENSION.HEIGHT
             End If
 
             ' CInt rounds small ratios to 0, and Font rejects a size of 0 or less, so the font is
             ' only replaced from 1 point up.
             If siz >= 1 Then
+                Dim oldFont As Font = lblUOPInProgress.Font
                 lblUOPInProgress.Font = New Font("Lucida Console", siz)
+                If oldFont IsNot lblUOPInProgress.Parent.Font AndAlso oldFont IsNot stdFont Then oldFont.Dispose()
             End If
 
 
@@ -145,6 +147,7 @@ Partial Public Class frmSensor
                     CalculateNewDrawingRectangle()
                     ' Nothing is drawn on this pass. The repaint after the ClientSize change draws
                     ' with the new rectangle.
+                    fBig.Dispose()
                     Exit Sub
 
                 Else
@@ -379,10 +382,10 @@ Partial Public Class frmSensor
                 Else
                     Dim frmPG As frmUOPProgress = New frmUOPProgress
                     dlg.Hide()
-                    ' Estimates 1.5 s per 1000 records, measured from the start index. With start
-                    ' 1 and count 10000: 9999 / 1000 * 1.5 = 14.9985, so CInt gives 15. The prompt
+                    ' Estimates 1.5 s per 1000 records to retrieve. With count 10000: 10000 /
+                    ' 1000 * 1.5 = 15, so CInt gives 15. The prompt
                     ' then reads "15 to 30 seconds", and the bar maximum is 30.
-                    Dim secs As Integer = CInt((dlg.CountToRetieve - dlg.IndexofFirstRecordToRetieve) / 1000 * 1.5)
+                    Dim secs As Integer = CInt(dlg.CountToRetieve / 1000 * 1.5)
                     frmPG.pb.Minimum = 0
                     frmPG.pb.Maximum = secs * 2
                     frmPG.Width = Me.Width * 0.7
@@ -406,7 +409,7 @@ Partial Public Class frmSensor
                         ' The range is inclusive and advances by 1000, and each request asks for
                         ' 1000 records. With idxStart 1 and nrec 2500, requests start at 1, 1001
                         ' and 2001.
-                        For idx As Integer = idxStart To idxStart + nrec Step 1000
+                        For idx As Integer = idxStart To idxStart + nrec - 1 Step 1000
                             cmd = "UOP:RBAC? " + idx.ToString + "," + CStr(1000)
                             rtn = _snsr.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, cmd)
                             buf = rtn.rtnData
@@ -577,6 +580,7 @@ Partial Public Class frmSensor
             End If
 
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "Error: Frequency", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             Application.DoEvents()
             If resumeAfterFuncCall Then ResumeMeasurements()
@@ -641,6 +645,7 @@ Partial Public Class frmSensor
                 End If
 
             Catch ex As Exception
+                MessageBox.Show(ex.Message, "Error: Trace time", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Finally
                 Application.DoEvents()
                 If resumeAfterFuncCall Then ResumeMeasurements()
@@ -661,6 +666,7 @@ Partial Public Class frmSensor
                     CType(Me.MdiParent, frmMain).pg.Refresh()
                 End If
             Catch ex As Exception
+                MessageBox.Show(ex.Message, "Error: Averages Value", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Finally
                 Application.DoEvents()
                 If resumeAfterFuncCall Then ResumeMeasurements()
