@@ -60,15 +60,15 @@ Partial Public Class frmSensor
             Dim rtn As ReturnStruct = _snsr.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, cmd)
 
             'Get the result
-            buf = rtn.rtnData
+            buf = If(rtn.rtnData, "")
 
             'Trim off the extra return and linefeed
             buf = buf.Trim(Microsoft.VisualBasic.ChrW(0))
 
             ' Each SYST:ERR? reply takes one entry off the device queue, so the loop drains it
-            ' until a reply reads "+0" with "NO ERROR" or contains "410" anywhere; that final
-            ' reply is never added to the list.
-            If (buf.Contains("+0") And buf.ToUpper.Contains("NO ERROR")) Or buf.Contains("410") Then
+            ' until a reply is empty, reads "+0" with "NO ERROR" or contains "410" anywhere; that
+            ' final reply is never added to the list.
+            If buf.Length = 0 Or (buf.Contains("+0") And buf.ToUpper.Contains("NO ERROR")) Or buf.Contains("410") Then
                 'Are we there yet?
                 Exit Do  'Yes, exit the loop
             Else
@@ -131,6 +131,7 @@ Partial Public Class frmSensor
             dlg.Messages = tmp_error_messages
             dlg.ShowDialog()
         End If
+        dlg.Dispose()
         ' Measurements are resumed only if PauseMeasurements reported they had been running.
         If resume_measurements Then ResumeMeasurements()
     End Sub
@@ -827,11 +828,10 @@ Partial Public Class frmSensor
         'Reset the PMA/EPM GUI 
         Size = DEFAULT_SIZE
         cmdOptimizeAndLock.PerformClick()
-        ' The result is ignored; if the user declined, logging is still on and the question is
-        ' asked again just below.
-        RequestLoggingHalt()
-        'if logging then realt
-        If mnuLogOverwriteEnabled.Checked = True Then
+        ' If the user declined, logging stays on and the question is not asked again below.
+        If RequestLoggingHalt() = False Then
+            'Logging stays on
+        ElseIf mnuLogOverwriteEnabled.Checked = True Then
             If MessageBox.Show("Halt logging to files?", "Preset Normal", MessageBoxButtons.YesNo) = DialogResult.Yes Then
                 StopOverwriteLogging()
             End If
