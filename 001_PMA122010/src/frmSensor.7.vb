@@ -25,10 +25,11 @@ Partial Public Class frmSensor
         If Not IsNothing(_snsr) Then
             ' Measurements are paused before the query sequence and resumed after the lock is
             ' released, but only when this call was the one that paused them.
-            _restartMeasurements = PauseMeasurements()
+            Dim restartMeasurements As Boolean = PauseMeasurements()
 
             ' Holding the lock for every query and for the offset calculation keeps another reader
             ' from interleaving commands or seeing a half-updated _snsrState.
+            Try
             SyncLock _slReadReturned
 
                 If (_cmdMask And 1) <> 0 Or (Not lastSNresult) Then
@@ -673,10 +674,11 @@ Partial Public Class frmSensor
                 End If
 
             End SyncLock
-
-            If _restartMeasurements Then
-                ResumeMeasurements()
-            End If
+            Finally
+                If restartMeasurements Then
+                    ResumeMeasurements()
+                End If
+            End Try
         End If
     End Sub 'ReadSensorState
 
