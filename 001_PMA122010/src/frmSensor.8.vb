@@ -164,6 +164,7 @@ Partial Public Class frmSensor
             End If
         End If
 
+        dlgSelectMeasurementSinks.Dispose()
     End Sub
 
 
@@ -459,9 +460,12 @@ Partial Public Class frmSensor
                     ovlTimeOut.Refresh()
                     Dim message As String = "Red dot indicates measurement time out. Sensor is forced to single measurment after timeout" & vbNewLine & vbNewLine & "Common solutions to unexpected timeouts are: " & vbNewLine & "     - reduce averages" & vbNewLine & "     - increase time out period" & vbNewLine & "     - set display update mode to intermediate" & vbNewLine & "     - set trigger source to immediate" & vbNewLine & "     - check trigger settings and connections"
                     ' Runs on the UI thread via the Invoke above. If a clipboard call fails, the
-                    ' catch below also skips the message box.
-                    System.Windows.Forms.Clipboard.Clear()
-                    System.Windows.Forms.Clipboard.SetText(message)
+                    ' message box is still shown.
+                    Try
+                        System.Windows.Forms.Clipboard.Clear()
+                        System.Windows.Forms.Clipboard.SetText(message)
+                    Catch clipEx As Exception
+                    End Try
 
                     MessageBox.Show(message & vbNewLine & vbNewLine & "(this message copied to clipboard)", "Time out", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     ' The overlay is shown again after the modal box closes, so the red dot stays
