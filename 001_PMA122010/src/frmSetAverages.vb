@@ -102,10 +102,14 @@ Public Class frmSetAverages
 
         Me.OK_Button.Enabled = False
 
-        ' _rtnVal is an Integer passed ByRef as Double, so the parsed number is rounded when
-        ' copied back. For example, "0.6" becomes 1 and enables OK.
-        If (DoubleTryParseX(txtEntry.Text, _rtnVal, _residualStr, _idx)) Then
-            If ((_rtnVal >= 1) And (_rtnVal <= 1024)) Then
+        ' The parsed number is rounded when copied into the Integer _rtnVal. For example, "0.6"
+        ' becomes 1 and enables OK.
+        Dim dblVal As Double
+        If (DoubleTryParseX(txtEntry.Text, dblVal, _residualStr, _idx)) Then
+            If (Math.Round(dblVal) >= Integer.MinValue) And (Math.Round(dblVal) <= Integer.MaxValue) Then
+                _rtnVal = dblVal
+            End If
+            If ((Math.Round(dblVal) >= 1) And (Math.Round(dblVal) <= 1024)) Then
                 Me.OK_Button.Enabled = True
             End If
         End If
