@@ -99,11 +99,11 @@ Public Class frmSetFrequency
             '1. Round to nearest k
             Dim dblRnd As Double = CDbl(CLng(Value / 1000)) * 1000
             '1.a. Figure out units
-            For idx As Integer = LBound(unitStrings) To UBound(unitStrings)
+            For idx As Integer = LBound(freqUnitStrings) To UBound(freqUnitStrings)
                 ' The value is rounded to the nearest 1000 Hz, half to even, then shown in the
                 ' first unit that keeps it below 1000. For example, 1,234,567 shows as "1.235
                 ' MHz", 999,600 shows as "1 MHz", and 500 shows as "0 Hz".
-                If (dblRnd / freqScaleDivisor(idx) < 1000) Or (idx = UBound(unitStrings)) Then
+                If (dblRnd / freqScaleDivisor(idx) < 1000) Or (idx = UBound(freqUnitStrings)) Then
                     txtEntry.Text = (dblRnd / freqScaleDivisor(idx)).ToString & freqUnitStrings(idx)
                     Exit For
                 End If
