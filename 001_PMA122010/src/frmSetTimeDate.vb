@@ -7,7 +7,7 @@ Public Class frmSetTimeDate
     Public Property DateTimeString() As String
         Get
             Dim now_ms As Integer = Now.Millisecond
-            Do While Now.Millisecond > now_ms
+            Do While Now.Millisecond = now_ms
                 'Wait 'til the ms changes, that will have us more aligned to the PC clock
                 Threading.Thread.[Yield]()
             Loop
@@ -26,11 +26,11 @@ Public Class frmSetTimeDate
 
                 If tmp.Count = 2 Then
 
-                    tmp(0).Replace(",", "/")
+                    tmp(0) = tmp(0).Replace(",", "/")
 
                     pkrDate.Value = tmp(0)
 
-                    tmp(1).Replace(",", ":")
+                    tmp(1) = tmp(1).Replace(",", ":")
                     Try
                         If IsDate(tmp(0) & "," & tmp(1)) Then
                             pkrDate.Value = tmp(0) & "," & tmp(1)
@@ -111,6 +111,7 @@ Public Class frmSetTimeDate
 
             If dt.Trim.Length <= 0 Then
                 Debugger.Break()
+                Exit Sub
             End If
 
             ' The sensor date is read as year, month, day in fields 0, 1 and 2, the order New Date
@@ -126,6 +127,7 @@ Public Class frmSetTimeDate
 
             If tm.Trim.Length <= 0 Then
                 Debugger.Break()
+                Exit Sub
             End If
 
             comma_sep_val_time = tm.Split(","c)
