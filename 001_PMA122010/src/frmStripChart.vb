@@ -206,6 +206,7 @@ Public Class frmStripChart
         ' CopyFromScreen grabs whatever pixels are on screen over the chart, so the chart must be
         ' visible and uncovered; callers bring the form to the front and set TopMost before
         ' calling. The Refresh above makes the screen current first.
+        If tmpImg IsNot Nothing Then tmpImg.Dispose()
         tmpImg = New Bitmap(UStripChart1.Width, UStripChart1.Height)
         Dim drawGraphics As Graphics
         drawGraphics = Graphics.FromImage(tmpImg)
@@ -246,6 +247,7 @@ Public Class frmStripChart
             Me.UStripChart1.ControlInterface.CtlMarkerColor4 = Color.DarkCyan : Me.UStripChart1.ControlInterface.CtlTraceColor4 = Color.Cyan
         End If
 
+        Try
         Me.TopMost = True
         Dim oldSize As System.Drawing.Size = Me.Size
         CreateImage()
@@ -256,6 +258,7 @@ Public Class frmStripChart
         Me.PrintDoc.DefaultPageSettings.Landscape = True
         Me.PrintDoc.Print()
 
+        Finally
         Me.TopMost = False
 
         'return original colors
@@ -272,6 +275,7 @@ Public Class frmStripChart
 
         End If
         Me.UStripChart1.Refresh()
+        End Try
 
     End Sub
 
@@ -304,7 +308,7 @@ Public Class frmStripChart
 
     Private Sub PrintDoc_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDoc.PrintPage
         Dim rect As Rectangle = e.MarginBounds
-        rect.Size = New Size(rect.Size.Width + Me.Location.X - 10, rect.Size.Height + Me.Location.Y - 10)
+        rect.Size = New Size(rect.Size.Width + rect.Location.X - 10, rect.Size.Height + rect.Location.Y - 10)
         rect.Location = New Point(10, 10)
 
         'scale the image
