@@ -90,7 +90,10 @@ Public Class frmToasterMessage
 
     Private Sub Form1_Shown(sender As Object, e As System.EventArgs) Handles Me.Shown
 
-        Dim strSize As SizeF = Me.CreateGraphics.MeasureString(Me.lblMessage.Text, Me.MessageFont)
+        Dim strSize As SizeF
+        Using g As Graphics = Me.CreateGraphics
+            strSize = g.MeasureString(Me.lblMessage.Text, Me.MessageFont)
+        End Using
         Try
             ' Width is the wider of the measured text and both check boxes together, e.g. 216 + 15
             ' = 231 unless the text is wider.
