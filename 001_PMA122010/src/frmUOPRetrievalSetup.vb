@@ -73,13 +73,18 @@ Public Class frmUOPRetrievalSetup
         udFirst.Minimum = _FirstRecord.Index
         udFirst.Maximum = _LastRecord.Index
         udCount.Minimum = 1
-        udCount.Maximum = (_LastRecord.Index - _FirstRecord.Index + 1)
+        udCount.Maximum = (_LastRecord.Index - udFirst.Value + 1)
 
 
     End Sub
 
     Private Sub cmdRetrieveAll_Click(sender As Object, e As EventArgs) Handles cmdRetrieveAll.Click
+        udFirst.Value = _FirstRecord.Index
         udCount.Value = _LastRecord.Index - _FirstRecord.Index + 1
+    End Sub
+
+    Private Sub udFirst_ValueChanged(sender As Object, e As EventArgs) Handles udFirst.ValueChanged
+        udCount.Maximum = _LastRecord.Index - udFirst.Value + 1
     End Sub
 
     Private Sub frmUOPRetrievalSetup_Load(sender As Object, e As EventArgs) Handles MyBase.Load
