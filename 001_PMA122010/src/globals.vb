@@ -96,9 +96,25 @@ Module Globals
         Dim cBrush As Brush = New SolidBrush(clr)
         cSwatchPicBoxGraph.FillRectangle(cBrush, 0, 0, 32, 32)
 
-        ' FromHbitmap builds a new Image from a GDI copy of the bitmap.
-        Return Image.FromHbitmap(cSwatchPicBox.GetHbitmap())
+        cBrush.Dispose()
+        cSwatchPicBoxGraph.Dispose()
 
+        ' FromHbitmap builds a new Image from a GDI copy of the bitmap.
+        Return ImageFromBitmapCopy(cSwatchPicBox)
+
+    End Function
+
+    Private Declare Function DeleteObject Lib "gdi32.dll" (ByVal hObject As IntPtr) As Boolean
+
+    ' Builds a new Image from a GDI copy of the bitmap, then releases the copy and the source.
+    Private Function ImageFromBitmapCopy(ByVal bmp As Bitmap) As Image
+        Dim hBmp As IntPtr = bmp.GetHbitmap()
+        Try
+            Return Image.FromHbitmap(hBmp)
+        Finally
+            DeleteObject(hBmp)
+            bmp.Dispose()
+        End Try
     End Function
 
     Public Function XSwatchImage(ByVal clr As Color, ByVal trClr As Color) As Image
@@ -118,7 +134,7 @@ Module Globals
         trBrush.Dispose()
         swatchGraph.Dispose()
 
-        Return Image.FromHbitmap(swatchBitmap.GetHbitmap())
+        Return ImageFromBitmapCopy(swatchBitmap)
 
     End Function
 
@@ -138,7 +154,7 @@ Module Globals
         trBrush.Dispose()
         swatchGraph.Dispose()
 
-        Return Image.FromHbitmap(swatchBitmap.GetHbitmap())
+        Return ImageFromBitmapCopy(swatchBitmap)
 
     End Function
 
@@ -158,7 +174,7 @@ Module Globals
         trBrush.Dispose()
         swatchGraph.Dispose()
 
-        Return Image.FromHbitmap(swatchBitmap.GetHbitmap())
+        Return ImageFromBitmapCopy(swatchBitmap)
 
     End Function
 
