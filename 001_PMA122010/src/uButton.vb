@@ -260,16 +260,16 @@ Public Class UButton
 
         ' rd2 is the side of the square bounding each corner arc. The arcs run clockwise from the
         ' top-left.
-        _outline.AddArc(New Rectangle(ClientRectangle.Left, ClientRectangle.Top, rd2, rd2), 180, 90)
-        _outline.AddLine(ClientRectangle.Left + _radiusPixels, ClientRectangle.Top, ClientRectangle.Right - 1 - _radiusPixels, ClientRectangle.Top)
+        If rd2 > 0 Then _outline.AddArc(New Rectangle(ClientRectangle.Left, ClientRectangle.Top, rd2, rd2), 180, 90)
+        _outline.AddLine(ClientRectangle.Left + rd, ClientRectangle.Top, ClientRectangle.Right - 1 - rd, ClientRectangle.Top)
         ' Right - 1 and Height - 1 keep the path on the last pixel column and row so the stroke
         ' stays inside the client area. ClientRectangle starts at 0,0, so Height equals Bottom.
-        _outline.AddArc(New Rectangle(ClientRectangle.Right - rd2 - 1, ClientRectangle.Top, rd2, rd2), 270, 90)
-        _outline.AddLine(ClientRectangle.Right - 1, ClientRectangle.Top + _radiusPixels, ClientRectangle.Right - 1, ClientRectangle.Height - _radiusPixels - 1)
-        _outline.AddArc(New Rectangle(ClientRectangle.Right - rd2 - 1, ClientRectangle.Height - rd2 - 1, rd2, rd2), 0, 90)
-        _outline.AddLine(ClientRectangle.Left + _radiusPixels, ClientRectangle.Height - 1, ClientRectangle.Right - _radiusPixels, ClientRectangle.Height - 1)
-        _outline.AddArc(New Rectangle(ClientRectangle.Left, ClientRectangle.Height - rd2 - 1, rd2, rd2), 90, 90)
-        _outline.AddLine(ClientRectangle.Left, ClientRectangle.Height - _radiusPixels - 1, ClientRectangle.Left, ClientRectangle.Top + _radiusPixels)
+        If rd2 > 0 Then _outline.AddArc(New Rectangle(ClientRectangle.Right - rd2 - 1, ClientRectangle.Top, rd2, rd2), 270, 90)
+        _outline.AddLine(ClientRectangle.Right - 1, ClientRectangle.Top + rd, ClientRectangle.Right - 1, ClientRectangle.Height - rd - 1)
+        If rd2 > 0 Then _outline.AddArc(New Rectangle(ClientRectangle.Right - rd2 - 1, ClientRectangle.Height - rd2 - 1, rd2, rd2), 0, 90)
+        _outline.AddLine(ClientRectangle.Left + rd, ClientRectangle.Height - 1, ClientRectangle.Right - rd, ClientRectangle.Height - 1)
+        If rd2 > 0 Then _outline.AddArc(New Rectangle(ClientRectangle.Left, ClientRectangle.Height - rd2 - 1, rd2, rd2), 90, 90)
+        _outline.AddLine(ClientRectangle.Left, ClientRectangle.Height - rd - 1, ClientRectangle.Left, ClientRectangle.Top + rd)
         _outline.CloseFigure()
     End Sub
 
@@ -278,7 +278,7 @@ Public Class UButton
     ''' </summary>
     Private Function GetPen() As Pen
         Dim pen As Pen
-        If Me.Focus() Then
+        If Me.Focused Then
             pen = New Pen(_buttonActiveBorderColor, -1)
         Else
             pen = New Pen(_buttonInactiveBorderColor, -1)
@@ -432,6 +432,7 @@ Public Class UButton
             ' border offset from the first. Together with the white line drawn next, this gives
             ' the sunken pressed look.
             _outline.Transform(m)
+            m.Dispose()
             e.Graphics.SetClip(_outline)
             e.Graphics.DrawPath(pen, _outline)
             e.Graphics.SetClip(ClientRectangle)
@@ -441,6 +442,7 @@ Public Class UButton
             m2.Translate(-BUTTON_DOWN_OFFSET, -BUTTON_DOWN_OFFSET)
             e.Graphics.SetClip(_outline)
             _outline.Transform(m2)
+            m2.Dispose()
             e.Graphics.SetClip(ClientRectangle)
 
             pen.Dispose()
