@@ -15,7 +15,7 @@ End Enum
     Public cbSize As Integer
     Public ClassGuid As Guid
     Public DevInst As Integer
-    Public Reserved As Integer
+    Public Reserved As IntPtr
 End Structure
 
 
@@ -49,7 +49,7 @@ End Structure
 <StructLayout(LayoutKind.Sequential, CharSet:=CharSet.Ansi)> Public Structure SECURITY_ATTRIBUTES
     ' -------------------------------------------------------------------------
     Public nLength As Integer
-    Public lpSecurityDescriptor As Integer
+    Public lpSecurityDescriptor As IntPtr
     Public bInheritHandle As Integer
 End Structure
 
