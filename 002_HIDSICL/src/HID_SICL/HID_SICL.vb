@@ -207,6 +207,7 @@ Public Class HID_SICL
             FSsafehandlerCTL = CreateFile(device.Path, &HC0000000UI, FileShare.ReadWrite, IntPtr.Zero, FileMode.Open, 0, 0)
             If Not FSsafehandlerCTL.IsInvalid Then
                 FileStreamCTL = New FileStream(FSsafehandlerCTL, IO.FileAccess.ReadWrite, outBuff.Length, False)
+                Try
                 For RNGCHKCTL = 0 To 999
                     If FileStreamCTL.CanWrite Then
                         ' From the second request on, the header with command byte 42 asks for the
@@ -234,11 +235,13 @@ Public Class HID_SICL
                         Exit For
                     End If
                 Next
+                Finally
                 If FileStreamCTL IsNot Nothing Then FileStreamCTL.Close()
                 If FSsafehandlerCTL IsNot Nothing And Not FSsafehandlerCTL.IsInvalid Then
                     FSsafehandlerCTL.Close()
 
                 End If
+                End Try
 
             End If
 
@@ -264,7 +267,7 @@ Public Class HID_SICL
                 buffIdx = buffIdx + (payloadLengthSub(0))
 
             Next
-            Return True
+            Return genRead
         End If
     End Function
 
@@ -301,6 +304,7 @@ Public Class HID_SICL
         FSsafehandlerCTL = CreateFile(path, &HC0000000UI, FileShare.ReadWrite, IntPtr.Zero, FileMode.Open, 0, 0)
         If Not FSsafehandlerCTL.IsInvalid Then
             FileStreamCTL = New FileStream(FSsafehandlerCTL, IO.FileAccess.ReadWrite, outBuff.Length, False)
+            Try
             For RNGCHKCTL = 0 To 999
                 If FileStreamCTL.CanWrite Then
                     If RNGCHKCTL = 1 Then Buffer.BlockCopy(scpihdrIEE488_Final, 0, outBuff, 0, ENUM_HeaderData.INT16_CMD + 4)
@@ -312,6 +316,8 @@ Public Class HID_SICL
                             System.Threading.Thread.Sleep(10)
                             returned = FileStreamCTL.Read(inBuff, 0, inBuff.Length)
                         Catch ex As Exception
+                            FileStreamCTL.Close()
+                            FSsafehandlerCTL.Close()
                             Return False
                         End Try
 
@@ -328,12 +334,16 @@ Public Class HID_SICL
                     Exit For
                 End If
             Next
+            Finally
             If FileStreamCTL IsNot Nothing Then FileStreamCTL.Close()
             If FSsafehandlerCTL IsNot Nothing And Not FSsafehandlerCTL.IsInvalid Then
                 FSsafehandlerCTL.Close()
 
             End If
+            End Try
 
+        Else
+            Return False
         End If
 
         'Write the data into the output buffer
@@ -410,7 +420,13 @@ Public Class HID_SICL
             If Not FSsafehandlerCTL.IsInvalid Then
                 FileStreamCTL = New FileStream(FSsafehandlerCTL, FileAccess.ReadWrite, BuffHolder.Length, False)
                 If FileStreamCTL.CanWrite Then
-                    FileStreamCTL.Write(BuffHolder, 0, BuffHolder.Length)
+                    Try
+                        FileStreamCTL.Write(BuffHolder, 0, BuffHolder.Length)
+                    Catch ex As Exception
+                        FileStreamCTL.Close()
+                        FSsafehandlerCTL.Close()
+                        Throw
+                    End Try
 
                     Try
 
@@ -727,6 +743,7 @@ Public Class HID_SICL
             FSsafehandlerCTL = CreateFile(device.Path, &HC0000000UI, FileShare.ReadWrite, IntPtr.Zero, FileMode.Open, 0, 0)
             If Not FSsafehandlerCTL.IsInvalid Then
                 FileStreamCTL = New FileStream(FSsafehandlerCTL, IO.FileAccess.ReadWrite, outBuff.Length, False)
+                Try
                 For RNGCHKCTL = 0 To 999
                     If FileStreamCTL.CanWrite Then
                         If RNGCHKCTL = 1 Then Buffer.BlockCopy(scpihdrIEE488_Final, 0, outBuff, 0, ENUM_HeaderData.INT16_CMD + 4)
@@ -751,11 +768,13 @@ Public Class HID_SICL
                         Exit For
                     End If
                 Next
+                Finally
                 If FileStreamCTL IsNot Nothing Then FileStreamCTL.Close()
                 If FSsafehandlerCTL IsNot Nothing And Not FSsafehandlerCTL.IsInvalid Then
                     FSsafehandlerCTL.Close()
 
                 End If
+                End Try
 
             End If
 
