@@ -141,6 +141,8 @@ Module modDeviceManager
                     ' -------------------------------------------------------------------------
                     ' Get the String containing the devicePathName.
                     HIDDevicePaths(lastValidMemberIdx) = Marshal.PtrToStringAuto(pDevicePathName)
+                    Marshal.FreeHGlobal(deviceInterfaceDetailData)
+                    deviceInterfaceDetailData = IntPtr.Zero
 
                     ' -------------------------------------------------------------------------
                     ' set the function as succeeded
