@@ -291,7 +291,7 @@ Module modGlobal
 
         Try
             If IsWindows98Gold() = False Then
-                HidD_SetNumInputBuffers(hidDeviceObject, numberBuffers)
+                Return HidD_SetNumInputBuffers(hidDeviceObject, numberBuffers)
 
             Else
                 Return False
