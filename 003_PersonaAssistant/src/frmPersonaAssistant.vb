@@ -35,10 +35,10 @@ Public Class frmPersonaAssistant
             If m.Msg = WM_DEVICECHANGE Then
                 cmdRefreshList.PerformClick()
             End If
-            MyBase.WndProc(m)
         Catch ex As Exception
-
+            System.Diagnostics.Debug.WriteLine(ex.ToString())
         End Try
+        MyBase.WndProc(m)
     End Sub
 
     ''' <summary>
@@ -229,6 +229,9 @@ Public Class frmPersonaAssistant
                 cmdSetPersona.Enabled = False
                 ' The buttons stay disabled until a later selection passes the version check.
                 cmdClearPersona.Enabled = False
+                ' clear the default and persona info
+                ClearDefaultInfo()
+                ClearPersonaInfo()
                 ' return since parsing has no value
                 Return
             End If
