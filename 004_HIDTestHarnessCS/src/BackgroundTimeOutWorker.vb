@@ -36,10 +36,11 @@ Public Class BackgroundTimeOutWorker
     End Sub
 
     ''' <summary>
-    ''' No busy check here: RunWorkerAsync throws InvalidOperationException if the worker is still
-    ''' running.
+    ''' Ignored while a run is active, because RunWorkerAsync throws InvalidOperationException if the
+    ''' worker is still running.
     ''' </summary>
     Friend Sub StartTimeOut(ByVal newtmo As Long)
+        If _bkWrk.IsBusy Then Return
         TimeOut_ms = newtmo
         _bkWrk.RunWorkerAsync()
     End Sub
@@ -227,8 +228,13 @@ Public Class BackgroundTimeOutWorker
 
     Private Sub _bkWrk_RunWorkerCompleted(sender As Object, e As RunWorkerCompletedEventArgs)
 
+        If e.Error IsNot Nothing Then
+            workInProgress = False
+            Return
+        End If
+
         ' workInProgress is still True only when the loop ran out without CancelTimeOut.
-        If workInProgress Then  'We got a time out
+        If workInProgress AndAlso Not e.Cancelled Then  'We got a time out
             TimeOutProgress()
 
             RaiseEvent TimedOut(Me)
