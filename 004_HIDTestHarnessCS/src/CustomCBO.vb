@@ -32,9 +32,8 @@ Public Class CustomCBO
             Next
         Else                                                                                        'filter items based on what is in the combobox
             For Each cmd As String In _masterList
-                ' Contains is case-sensitive. With CaseInsensitive on, typed letters arrive
-                ' upper-cased, so only entries holding those upper-case letters match.
-                If cmd.Contains(str) Then
+                ' With CaseInsensitive on, typed letters arrive upper-cased and match entries in any case.
+                If cmd.IndexOf(str, If(_caseInsensitive, System.StringComparison.OrdinalIgnoreCase, System.StringComparison.Ordinal)) >= 0 Then
                     arr.Add(cmd)
                 End If
             Next
@@ -94,7 +93,7 @@ Public Class CustomCBO
             ElseIf comboStr.Length > 0 Then
                 ' Example: "ABC" with the caret at 1 and X typed gives "AXBC", with the caret at
                 ' 2.
-                If selStart < comboStr.Length - 1 Then  'need to insert character in the middle of the string
+                If selStart < comboStr.Length Then  'need to insert character in the middle of the string
                     newstring = comboStr.Substring(0, selStart) & chr & comboStr.Substring(selStart, comboStr.Length - selStart)
                     Me.Text = newstring
 
