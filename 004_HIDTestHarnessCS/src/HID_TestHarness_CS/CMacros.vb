@@ -164,11 +164,16 @@ Public Class CMacros
 
         Catch
             MessageBox.Show("File I/O error", "Update Macros", MessageBoxButtons.OK)
+            Throw
 
         Finally
             ' True only when the writes did not all finish. Then BAK goes back to the main name
             ' and BAK2 back to BAK.
             If bblnRestoreBackupFiles Then
+                If System.IO.File.Exists(PrependPath(MACRO_FILE_NAME)) Then
+                    System.IO.File.Delete(PrependPath(MACRO_FILE_NAME))
+                End If
+
                 If System.IO.File.Exists(PrependPath(MACRO_FILE_NAME_BAK)) Then
                     System.IO.File.Move(PrependPath(MACRO_FILE_NAME_BAK), PrependPath(MACRO_FILE_NAME))
                 End If
