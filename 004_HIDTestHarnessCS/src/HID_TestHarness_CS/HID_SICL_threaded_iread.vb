@@ -61,8 +61,14 @@ Public Class HID_SICL_threaded_iread
             ' The callback runs on the read thread, not the UI thread.
             readCallBack.Invoke(s, termChar)
             If Not (bkTMOWkr Is Nothing) Then bkTMOWkr.CancelTimeOut()
-        Catch
+        Catch ex As ThreadAbortException
 
+        Catch ex As Exception
+            If Not (bkTMOWkr Is Nothing) Then bkTMOWkr.CancelTimeOut()
+            Try
+                readCallBack.Invoke(ex.Message, 0)
+            Catch
+            End Try
         Finally
             blnReading = False
         End Try
