@@ -418,7 +418,7 @@ Public Class frmTestHarness
             Dim StrBufferUnformatted As New System.Text.StringBuilder
             Dim StrBufferFormatted As New System.Text.StringBuilder
             'set "syst:err?" to red on error
-            If erry <> 0 Then
+            If lenbuffer <> 0 Then
                 cmdSYST_ERR_QM.BackColor = Color.Red
             Else
                 cmdSYST_ERR_QM.BackColor = Color.FromKnownColor(KnownColor.Control)
@@ -484,7 +484,7 @@ Public Class frmTestHarness
 
                         txtUnformattedBuffer.Text &= vbCrLf & NxtCntrStrIn() & strrvd
                         txtFormattedBuffer.Text = txtUnformattedBuffer.Text & CurCntrStrIn() & strrvd
-                        Dim strCurrentText As String = NxtCntrStrIn() & strrvd
+                        Dim strCurrentText As String = CurCntrStrIn() & strrvd
                         If logData Then
                             If Not logStream Is Nothing Then
                                 logStream.WriteLine(strCurrentText.Trim(CChar(vbNullChar)))
@@ -494,7 +494,7 @@ Public Class frmTestHarness
                     Else
                         Dim strCurrentText As String = NxtCntrStrIn() & strrvd
                         lblRead.Text = strrvd
-                        sbSpool.AppendLine(NxtCntrStrIn() & strrvd.Trim(CChar(vbNullChar)))
+                        sbSpool.AppendLine(CurCntrStrIn() & strrvd.Trim(CChar(vbNullChar)))
 
                         If logData Then
                             If Not logStream Is Nothing Then
@@ -520,7 +520,7 @@ Public Class frmTestHarness
                             End If
                         End If
 
-                        txtUnformattedBuffer.Text &= vbCrLf & NxtCntrStrIn() & strrvd
+                        txtUnformattedBuffer.Text &= vbCrLf & CurCntrStrIn() & strrvd
 
                         txtFormattedBuffer.AppendText(CurCntrStrIn() & strrvd)
                         txtFormattedBuffer.AppendText(vbCrLf)
@@ -548,11 +548,11 @@ Public Class frmTestHarness
         If Me.devIdx = 0 Then
             ' The hint is shown only once. Later attempts with no sensor return silently.
             If Not Me.bln_cboDeviceListDroppedOnce Then
-                Me.bln_cboDeviceListDroppedOnce = True
                 MessageBox.Show("To make a measurement a sensor must be selected. Select a sensor using the drop down list box in the upper left corner.", "HID SICL Error", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 If Not Me.bln_cboDeviceListDroppedOnce Then
                     Me.cboDeviceList.DroppedDown = True
                 End If
+                Me.bln_cboDeviceListDroppedOnce = True
             End If
             Exit Sub
         End If
@@ -770,7 +770,7 @@ Public Class frmTestHarness
                                 logStream.Flush()
                             End If
                         End If
-                        txtFormattedBuffer.Text = txtUnformattedBuffer.Text & CurCntrStrIn() & txt.Trim
+                        txtFormattedBuffer.Text = txtFormattedBuffer.Text & CurCntrStrIn() & txt.Trim
 
                     Else
                         lblRead.Text = txt
@@ -1033,7 +1033,9 @@ Public Class frmTestHarness
     Public Sub cmdCopyFormattedBuffer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If Me.txtFormattedBuffer.SelectionLength = 0 Then
             Clipboard.Clear()
-            Clipboard.SetText(Me.txtFormattedBuffer.Text)
+            If Me.txtFormattedBuffer.Text.Length > 0 Then
+                Clipboard.SetText(Me.txtFormattedBuffer.Text)
+            End If
         Else
             Clipboard.Clear()
             Clipboard.SetText(Me.txtFormattedBuffer.SelectedText)
@@ -1242,7 +1244,7 @@ Public Class frmTestHarness
             logStream.Flush()
         Catch ex As Exception
             MessageBox.Show("File I/O Error", "Start Logging", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            Stop
+            logData = False
         End Try
 
 
