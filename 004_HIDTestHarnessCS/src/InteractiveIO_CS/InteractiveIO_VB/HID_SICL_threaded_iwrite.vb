@@ -64,11 +64,16 @@ Public Class HID_SICL_threaded_iwrite
         Try
             blnWriting = True
             lret = cHID_SICL.iwrite_path(devPath, buffer, bufSize, flag, retAddr)
-            writeCallBack.Invoke(buffer)
             ' Runs only after iwrite_path returns. Stopping the countdown here keeps a device
             ' clear from following a finished write.
             If bkTMOWkr IsNot Nothing Then bkTMOWkr.CancelTimeOut()
-        Catch
+            writeCallBack.Invoke(buffer)
+        Catch ex As Exception When Not TypeOf ex Is ThreadAbortException
+            If bkTMOWkr IsNot Nothing Then bkTMOWkr.CancelTimeOut()
+            Try
+                writeCallBack.Invoke(ex.Message)
+            Catch
+            End Try
         Finally
             ' Runs even when the thread is aborted.
             blnWriting = False
