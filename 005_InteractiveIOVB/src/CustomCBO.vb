@@ -52,7 +52,7 @@ Public Class CustomCBO : Inherits ComboBox
 
     Else
       For Each item As String In _masterList
-        If item.Contains(str) Then
+        If item.IndexOf(str, If(_caseInsensitive, System.StringComparison.OrdinalIgnoreCase, System.StringComparison.Ordinal)) >= 0 Then
           a.Add(item)
         End If
       Next
