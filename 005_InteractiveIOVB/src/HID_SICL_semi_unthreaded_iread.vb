@@ -85,7 +85,6 @@ Public Class HID_SICL_semi_unthreaded_iread
         readThread.Start()
 
         Try
-            stringBuf = Nothing
             ' Join takes milliseconds; Threading.Timeout.Infinite (-1) waits with no limit.
             If readThread.Join(tmo) Then
                 SyncLock readLock
@@ -93,6 +92,7 @@ Public Class HID_SICL_semi_unthreaded_iread
                 End SyncLock
                 Return (True)
             End If
+            readThread.Abort()
         Catch ex As Exception
             readThread.Abort()
             Err.Clear()
