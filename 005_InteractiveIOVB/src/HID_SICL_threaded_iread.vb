@@ -35,7 +35,7 @@ Public Class HID_SICL_threaded_iread
 
     Friend Sub StartRead()
         ' 3.2.4.3.10 - added the If-Then that checks readTh.Threadstate
-        If IsNothing(readTh) OrElse (readTh.ThreadState <> Threading.ThreadState.Running) AndAlso (Not bkTMOWkr.IsBusy) Then
+        If IsNothing(readTh) OrElse (readTh.ThreadState <> Threading.ThreadState.Running) AndAlso (IsNothing(bkTMOWkr) OrElse Not bkTMOWkr.IsBusy) Then
             readTh = New System.Threading.Thread(AddressOf iRead)
 
             ' 3.2.4.3.12 quality of life fix:
@@ -110,8 +110,13 @@ Public Class HID_SICL_threaded_iread
             If IsNothing(bkTMOWkr) = False Then
                 bkTMOWkr.CancelTimeOut()
             End If
+        Catch ex As Threading.ThreadAbortException
         Catch ex As Exception
-            ' error handling
+            If IsNothing(bkTMOWkr) = False Then bkTMOWkr.CancelTimeOut()
+            Try
+                readCallBack(FUNCTION_NAME & ": " & ex.Message, 0)
+            Catch
+            End Try
         Finally
             ' In Finally so blnReading drops even if the read or callback throws.
             blnReading = False
