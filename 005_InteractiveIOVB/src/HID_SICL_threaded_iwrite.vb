@@ -33,7 +33,7 @@ Public Class HID_SICL_threaded_iwrite
 
     Friend Sub StartWrite()
         ' 3.2.4.3.10 - added the If-Then that checks writeTh.Threadstate
-        If IsNothing(writeTh) OrElse (Not (writeTh.ThreadState = Threading.ThreadState.Running)) AndAlso (Not bkTMOWkr.IsBusy) Then
+        If IsNothing(writeTh) OrElse (Not (writeTh.ThreadState = Threading.ThreadState.Running)) AndAlso (IsNothing(bkTMOWkr) OrElse Not bkTMOWkr.IsBusy) Then
             writeTh = New System.Threading.Thread(AddressOf iWrite)
 
             ' 3.2.4.3.12 quality of life fix:
@@ -76,7 +76,10 @@ Public Class HID_SICL_threaded_iwrite
             If IsNothing(bkTMOWkr) = False Then
                 bkTMOWkr.CancelTimeOut()
             End If
+        Catch ex As Threading.ThreadAbortException
         Catch ex As Exception
+            If IsNothing(bkTMOWkr) = False Then bkTMOWkr.CancelTimeOut()
+            writeCallBack.Invoke(FUNCTION_NAME & ": " & ex.Message)
         Finally
             ' In Finally so blnWriting drops even if the write throws.
             blnWriting = False
