@@ -1588,12 +1588,19 @@ Public Class frmTestHarness
                         End If
 
 
-                        sbSpool.AppendLine(NxtCntrStrIn() & ReadBuff.Trim(Chr(0)))  ' Add return endpointer and command
+                        sbSpool.AppendLine(CurCntrStrIn() & ReadBuff.Trim(Chr(0)))  ' Add return endpointer and command
                     End If
 
                 Else
                     If Not chkLog.Checked Then
-                        txtFormattedBuffer.Text &= (txtUnformattedBuffer.Text & CurCntrStrIn() & ReadBuff)  ' Add return endpointer and command
+                        Dim tmp As String = NxtCntrStrIn() & ReadBuff
+                        txtFormattedBuffer.Text &= tmp  ' Add return endpointer and command
+                        txtUnformattedBuffer.Text = (txtUnformattedBuffer.Text & vbCrLf & tmp)
+
+                        If logData AndAlso Not IsNothing(logStream) Then
+                            logStream.WriteLine(tmp.Trim(Chr(0)))
+                            logStream.Flush()
+                        End If
                     Else
                         Dim tmp As String = NxtCntrStrIn() & ReadBuff
 
@@ -1884,6 +1891,7 @@ Public Class frmTestHarness
 
                     Else
                         Dim tmp As String = txtUnformattedBuffer.Text & NxtCntrStrIn() & vbCrLf  ' Add return endpointer and command
+                        txtUnformattedBuffer.Text = tmp
 
                         If logData AndAlso Not IsNothing(logStream) Then
                             logStream.WriteLine(tmp.Trim(Chr(0)))
@@ -2263,7 +2271,9 @@ Public Class frmTestHarness
 
         If 0 = txtFormattedBuffer.SelectionLength Then
             Clipboard.Clear()
-            Clipboard.SetText(txtFormattedBuffer.Text)
+            If txtFormattedBuffer.Text.Length > 0 Then
+                Clipboard.SetText(txtFormattedBuffer.Text)
+            End If
         Else
             Clipboard.Clear()
             Clipboard.SetText(txtFormattedBuffer.SelectedText)
@@ -2327,7 +2337,7 @@ Public Class frmTestHarness
             tmrContinuous.Enabled = True
 
             If tmrContinuous.Interval = 10000 Then
-                System.Diagnostics.Debugger.Break()
+                If System.Diagnostics.Debugger.IsAttached Then System.Diagnostics.Debugger.Break()
 
             End If
 
@@ -2562,6 +2572,11 @@ Public Class frmTestHarness
                     Next
 
                     If IsNothing(macros) Then macros = New Collection
+                    If macros.Contains(mymacro.Name) Then
+                        MessageBox.Show("Invalid name. A macro with this name already exists", "Create Macro Error", MessageBoxButtons.OK)
+                        Me.Cursor = OldCursor
+                        Exit Sub
+                    End If
                     ' Collection keys ignore case, and Add throws ArgumentException if the name
                     ' already exists.
                     macros.Add(mymacro, mymacro.Name)
@@ -2701,7 +2716,7 @@ Public Class frmTestHarness
             End If
         Catch ex As Exception
             MessageBox.Show("File I/O Error", "Start Logging", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            System.Diagnostics.Debugger.Break()
+            If System.Diagnostics.Debugger.IsAttached Then System.Diagnostics.Debugger.Break()
         End Try
     End Sub
 
