@@ -420,9 +420,9 @@ Public Class CGate
 
     Public Sub New(ByVal newIdx As Integer, ByVal newStyle As DELTA_MARKER_STYLE, ByVal newColor As Color, ByVal newSize As GATE_SIZE)
         ReDim _gateSides(1)
-        _gateSides(0) = New CGateSide(0, Color.LightBlue)
+        _gateSides(0) = New CGateSide(0, Color.LightBlue, newSize)
         _gateSides(0).Position = New PointF(0, 0)
-        _gateSides(1) = New CGateSide(1, Color.Red)
+        _gateSides(1) = New CGateSide(1, Color.Red, newSize)
         _gateSides(1).Position = New PointF(0, 0)
         ' GateColor overwrites the LightBlue and Red given to the sides above.
         GateColor = newColor
