@@ -318,8 +318,8 @@ Public Class CMarker
                     testLimitTop = canvassRect.Top - (0.1 * canvassRect.Height)
                 Else
                     ' the amount the vertical line marker moves at trace steep points depends on how far the mouse is from the trace
-                    testLimitBottom = mousePt.Y - traceDelta / 2
-                    testLimitTop = mousePt.Y + traceDelta / 2
+                    testLimitBottom = Position.Y - traceDelta / 2
+                    testLimitTop = Position.Y + traceDelta / 2
                 End If
                 TestForCapture = TestForCapture And ((mousePt.Y >= testLimitBottom) And (mousePt.Y <= testLimitTop))
             Else
