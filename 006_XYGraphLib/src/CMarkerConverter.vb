@@ -32,8 +32,11 @@ Public Class CMarkerConverter
     End Function
     Public Overloads Overrides Function ConvertFrom(ByVal context As ITypeDescriptorContext, ByVal culture As CultureInfo, ByVal value As Object) As Object
         If TypeOf value Is String Then
-            ' Any string maps back to the last marker displayed, which need not be the one
-            ' being edited when several are shown. Returns Nothing before the first ConvertTo.
+            ' Any string maps back to the marker currently held by the edited property. Without
+            ' a property context it falls back to the last marker displayed.
+            If context IsNot Nothing AndAlso context.PropertyDescriptor IsNot Nothing AndAlso context.Instance IsNot Nothing Then
+                Return context.PropertyDescriptor.GetValue(context.Instance)
+            End If
             Return lastMarker
         End If
         Return MyBase.ConvertFrom(context, culture, value)
