@@ -178,6 +178,7 @@ Public Class CReferenceLine
 
                 markerBackgroundPen.Dispose()
                 markerPen.Dispose()
+                centerBrush.Dispose()
 
                 ' The chart transform is saved and restored so drawing done on gr after this
                 ' call keeps the chart mapping.
@@ -276,8 +277,11 @@ Public Class CHorzRefLine
     End Function
     Public Overloads Overrides Function ConvertFrom(ByVal context As ITypeDescriptorContext, ByVal culture As CultureInfo, ByVal value As Object) As Object
         If TypeOf value Is String Then
-            ' Any string maps back to the last line displayed. Returns Nothing before the
-            ' first ConvertTo.
+            ' Any string maps back to the property's current line when the context gives it,
+            ' otherwise to the last line displayed. Returns Nothing before the first ConvertTo.
+            If context IsNot Nothing AndAlso context.Instance IsNot Nothing AndAlso context.PropertyDescriptor IsNot Nothing Then
+                Return context.PropertyDescriptor.GetValue(context.Instance)
+            End If
             Return lastMarker
         End If
         Return MyBase.ConvertFrom(context, culture, value)
