@@ -191,6 +191,7 @@ Public Class CTriggerLine
 
             outlinePen.Dispose()
             trigPen.Dispose()
+            trigBrush.Dispose()
 
             'Now let's draw the trigger line
             xform = gr.Transform
