@@ -34,8 +34,11 @@ Public Class CTriggerLineConverter
     End Function 'CanConvertFrom
     Public Overrides Function ConvertFrom(ByVal context As ITypeDescriptorContext, ByVal culture As System.Globalization.CultureInfo, ByVal value As Object) As Object
         If TypeOf value Is String Then
-            ' Any text maps back to the last remembered line, whatever its content, so editing
-            ' the text never changes the object. Before any ConvertTo this returns Nothing.
+            ' Any text maps back to the line held by the edited property, whatever its content, so editing
+            ' the text never changes the object. Without a context the last remembered line is used.
+            If context IsNot Nothing AndAlso context.Instance IsNot Nothing AndAlso context.PropertyDescriptor IsNot Nothing Then
+                Return context.PropertyDescriptor.GetValue(context.Instance)
+            End If
             Return lastTriggerLine
         End If
         Return MyBase.ConvertFrom(context, culture, value)
