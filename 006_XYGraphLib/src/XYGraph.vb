@@ -325,6 +325,7 @@ Public Class XYGraph
             ' The array is cloned so that a caller reusing its buffer does not change the plotted
             ' data. PointF is a structure, so the clone copies every point.
             _trace = CType(value.Clone, PointF())
+            _traceLength = _trace.GetUpperBound(0)
 
             ' The first trace places the markers at fixed fractions of the upper bound. For upper
             ' bound 500 these are indices 250, 167, 125, 100 and 83, and 200, 143, 111 and 91 for
@@ -1574,7 +1575,6 @@ Public Class XYGraph
                     Case 4
                         RaiseEvent MarkerChanged(MARKER_UPDATE_ITEMS.MARKER_5, mkr.mkrPos)
                 End Select
-                RaiseEvent MarkerChanged(CType(mkr.Index, MARKER_UPDATE_ITEMS), mkr.mkrPos)
                 Exit For
             End If
         Next
