@@ -125,11 +125,11 @@ Public Class XYGraph_Display
             zLeft = XyGraph1._trace(XyGraph1._trace.GetLowerBound(0)).X
         End If
 
-        ' This must run before the With block below, because it reads the old _zoomLeft before
-        ' that value is replaced.
+        ' This must run before the With block below, because that block stores zCenterx as the
+        ' new zoom centre.
         If XyGraph1._horzZoomFactor <> 1 Then
             flt = CSng(e.X) / CSng(XyGraph1.Width)
-            zCenterx = CSng(XyGraph1._zoomLeft + zSpan / 2)
+            zCenterx = CSng(zLeft + zSpan / 2)
         End If
 
         With XyGraph1
@@ -372,7 +372,7 @@ Public Class XYGraph_Display
                 ' show fewer labels.
                 If pt.X > drawLimit Then
                     drawLimit = pt.X + textSz.Width
-                    gr.DrawString(strVal, XyGraph1.Font, brush, pt)
+                    gr.DrawString(strVal, XyGraph1._legendFont, brush, pt)
                 End If
                 fltVal += fltInc
                 scrnLeft += scrnTicWidth
@@ -408,7 +408,7 @@ Public Class XYGraph_Display
                     Else
                         pt = New PointF(XyGraph1.Left - textSz.Width, scrnTicTop - textSz.Height / 2)
                     End If
-                    gr.DrawString(strVal, XyGraph1.Font, brush, pt)
+                    gr.DrawString(strVal, XyGraph1._legendFont, brush, pt)
                     fltVal -= fltInc
                     scrnTicTop += scrnTickHeight
                     strVal = fltVal.ToString("##0.0")
