@@ -222,9 +222,9 @@ Public Class COneHalfDeltaMarker
         ' leave room for the "A" or "B" to be read
         If traceDelta > (HalfYWidth * markerSizeMultipliers(CInt(Me.MarkerSize)) * 4) Then
             ' traceDelta is a total span in world units, split half above and half below the
-            ' mouse.
-            Dim topY As Single = mousePt.Y - traceDelta / 2.0
-            Dim bottomY As Single = mousePt.Y + traceDelta / 2.0
+            ' marker position.
+            Dim topY As Single = Me.Position.Y - traceDelta / 2.0
+            Dim bottomY As Single = Me.Position.Y + traceDelta / 2.0
             ' the markers "A" and "B" are drawn askew so that they don't
             ' overwrite one another.
             If Me.mkrHalf = DELTA_MARKER_HALF.Marker_A Then
@@ -617,9 +617,13 @@ Public Class COneHalfDeltaExpander : Inherits ExpandableObjectConverter
     Public Overrides Function ConvertFrom(ByVal context As ITypeDescriptorContext, _
        ByVal culture As System.Globalization.CultureInfo, ByVal value As Object) As Object
         If TypeOf value Is String Then
-            ' Any string converts back to the marker last passed to ConvertTo, whatever the text
-            ' says. With several markers in a grid, that can be a different marker from the one
-            ' being edited. Before any ConvertTo call it returns Nothing.
+            ' Any string converts back to the marker currently held by the property being edited,
+            ' whatever the text says. Without a grid context it falls back to the marker last
+            ' passed to ConvertTo, and before any ConvertTo call it returns Nothing.
+            If context IsNot Nothing AndAlso context.PropertyDescriptor IsNot Nothing _
+                    AndAlso context.Instance IsNot Nothing Then
+                Return context.PropertyDescriptor.GetValue(context.Instance)
+            End If
             Return lastMarker
         End If
         Return MyBase.ConvertFrom(context, culture, value)
@@ -664,8 +668,12 @@ Public Class CDeltaExpander : Inherits ExpandableObjectConverter
     Public Overrides Function ConvertFrom(ByVal context As ITypeDescriptorContext, _
        ByVal culture As System.Globalization.CultureInfo, ByVal value As Object) As Object
         If TypeOf value Is String Then
-            ' Returns the last pair passed to ConvertTo regardless of the string, or Nothing if
-            ' there was none yet.
+            ' Returns the pair held by the edited property regardless of the string. Without a grid
+            ' context it falls back to the last pair passed to ConvertTo, or Nothing if there was none yet.
+            If context IsNot Nothing AndAlso context.PropertyDescriptor IsNot Nothing _
+                    AndAlso context.Instance IsNot Nothing Then
+                Return context.PropertyDescriptor.GetValue(context.Instance)
+            End If
             Return lastMarker
         End If
         Return MyBase.ConvertFrom(context, culture, value)
