@@ -1972,6 +1972,8 @@ Public Class CSensorState
                 ' both branches.
                 RestartAfterChangeStateInfo()
                 _sensorParent.SetCmdMask(ExecStateCmds.SERV_SENS_SNUM Or ExecStateCmds.SERV_SENS_TYPE Or ExecStateCmds.SERV_VERS_SYST Or ExecStateCmds.SERV_VERS_PROC Or ExecStateCmds.OPT Or ExecStateCmds.SERV_SENS_FREQ_MAX Or ExecStateCmds.SERV_SENS_FREQ_MIN Or ExecStateCmds.SERV_SENS_POW_USAB_MAX Or ExecStateCmds.SERV_SENS_POW_USAB_MIN Or ExecStateCmds.AVER_COUN Or ExecStateCmds.AVER_COUN_AUTO Or ExecStateCmds.AVER_STAT Or ExecStateCmds.AVER_SDET Or ExecStateCmds.MRAT Or ExecStateCmds.FREQ Or ExecStateCmds.SENS_POW_AC_RANG Or ExecStateCmds.SENS_POW_AC_RANG_AUTO Or ExecStateCmds.CORR_DCYC Or ExecStateCmds.CORR_DYCC_STAT Or ExecStateCmds.CORR_GAIN2 Or ExecStateCmds.CORR_GAIN2_STAT Or ExecStateCmds.UNIT_POW Or ExecStateCmds.INIT_CONT Or ExecStateCmds.TRIG_SOUR Or ExecStateCmds.TRIG_SLOP Or ExecStateCmds.TRIG_LEV Or ExecStateCmds.TRIG_HYST Or ExecStateCmds.TRIG_DELAY Or ExecStateCmds.TRIG_DELAY_AUTO Or ExecStateCmds.INP_TRIG_IMP Or ExecStateCmds.OUTP_REC_LIM_LOW Or ExecStateCmds.OUTP_REC_LIM_UPP Or ExecStateCmds.OUTP_REC_STAT Or ExecStateCmds.UOP_BAS_ROEN Or ExecStateCmds.SYST_DATE Or ExecStateCmds.SYST_TIME Or ExecStateCmds.OUTP_REC_FC)
+            Else
+                RestartAfterChangeStateInfo()
             End If
 
             _sensorParent.ReadSensorState()

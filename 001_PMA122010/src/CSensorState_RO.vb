@@ -542,7 +542,7 @@ Public Class CSensorState_RO
         End Set
     End Property
     ''' <summary>
-    ''' Returns True only for a non-empty string whose every character matches [0-9a-hA-H]. Len of
+    ''' Returns True only for a non-empty string whose every character matches [0-9a-fA-F]. Len of
     ''' Nothing is 0, so Nothing returns False. Mid is 1-based, which is why the loop starts at 1.
     ''' </summary>
     Function IsHex(ByVal strInput As String) As Boolean
@@ -551,7 +551,7 @@ Public Class CSensorState_RO
             'check that all characters are in the legal range.
             For i As Integer = 1 To Len(strInput)
                 'check for legal chars
-                If Not Mid(strInput, i, 1) Like "[0-9a-hA-H]" Then
+                If Not Mid(strInput, i, 1) Like "[0-9a-fA-F]" Then
                     Return False
                 End If
             Next
@@ -879,7 +879,7 @@ Public Class CSensorState_RO
 
                 If Opt_001 = True Then
                     _recorderOutUpperLimit = Value
-                    cmd = "OUTP:REC:LIM:UPP " & _recorderOutUpperLimit.ToString
+                    cmd = "OUTP:REC:LIM:UPP " & Globals.DoubleToSensorString(_recorderOutUpperLimit)
                     _snsrComm.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, cmd)
                     RefreshStateAfterPropertyChange()
                 End If
@@ -1069,7 +1069,7 @@ Public Class CSensorState_RO
             If _refreshingPropertyPage = False Then
                 PrepareToChangeStateInfo()
                 _UOCROEn = Value
-                cmd = IIf(UOPRecorderOutEnabled, "UOP:BAS:ROEN 1", "UOP:BAS:ROEN 0")
+                cmd = IIf(_UOCROEn, "UOP:BAS:ROEN 1", "UOP:BAS:ROEN 0")
                 _snsrComm.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, cmd)
                 RefreshStateAfterPropertyChange()
                 RestartAfterChangeStateInfo()
@@ -1145,6 +1145,8 @@ Public Class CSensorState_RO
                 ' the mask reset run.
                 RestartAfterChangeStateInfo()
                 _sensorParent.SetCmdMask(ExecStateCmds.SERV_SENS_SNUM Or ExecStateCmds.SERV_SENS_TYPE Or ExecStateCmds.SERV_VERS_SYST Or ExecStateCmds.SERV_VERS_PROC Or ExecStateCmds.OPT Or ExecStateCmds.SERV_SENS_FREQ_MAX Or ExecStateCmds.SERV_SENS_FREQ_MIN Or ExecStateCmds.SERV_SENS_POW_USAB_MAX Or ExecStateCmds.SERV_SENS_POW_USAB_MIN Or ExecStateCmds.AVER_COUN Or ExecStateCmds.AVER_COUN_AUTO Or ExecStateCmds.AVER_STAT Or ExecStateCmds.AVER_SDET Or ExecStateCmds.MRAT Or ExecStateCmds.FREQ Or ExecStateCmds.SENS_POW_AC_RANG Or ExecStateCmds.SENS_POW_AC_RANG_AUTO Or ExecStateCmds.CORR_DCYC Or ExecStateCmds.CORR_DYCC_STAT Or ExecStateCmds.CORR_GAIN2 Or ExecStateCmds.CORR_GAIN2_STAT Or ExecStateCmds.UNIT_POW Or ExecStateCmds.INIT_CONT Or ExecStateCmds.TRIG_SOUR Or ExecStateCmds.TRIG_SLOP Or ExecStateCmds.TRIG_LEV Or ExecStateCmds.TRIG_HYST Or ExecStateCmds.TRIG_DELAY Or ExecStateCmds.TRIG_DELAY_AUTO Or ExecStateCmds.INP_TRIG_IMP Or ExecStateCmds.OUTP_REC_LIM_LOW Or ExecStateCmds.OUTP_REC_LIM_UPP Or ExecStateCmds.OUTP_REC_STAT Or ExecStateCmds.UOP_BAS_ROEN Or ExecStateCmds.SYST_DATE Or ExecStateCmds.SYST_TIME Or ExecStateCmds.OUTP_REC_FC)
+            Else
+                RestartAfterChangeStateInfo()
             End If
             ' The state re-read and the label updates run for every non-empty value, whichever
             ' branch was taken.
@@ -1175,7 +1177,7 @@ Public Class CSensorState_RO
             ' _refreshingPropertyPage check.
             If Value <= 32.0# And Value >= 0.001 Then
                 _recorderOutFC = Value
-                _snsrComm.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, "DIAG:POKE f,1," & _recorderOutFC.ToString)
+                _snsrComm.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, "DIAG:POKE f,1," & Globals.DoubleToSensorString(_recorderOutFC))
             End If
             RefreshStateAfterPropertyChange()
             RestartAfterChangeStateInfo()

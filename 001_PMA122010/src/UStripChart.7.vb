@@ -174,7 +174,9 @@ Partial Public Class UStripChart
 
     End Sub
     Friend Sub CopyData2Clipboard()
-        ' RunWorkerAsync raises InvalidOperationException if the previous copy is still running.
+        ' Ignored while the previous copy is still running, as RunWorkerAsync would raise
+        ' InvalidOperationException.
+        If BackgroundWorker1.IsBusy Then Exit Sub
         BackgroundWorker1.RunWorkerAsync()
     End Sub
 

@@ -761,7 +761,7 @@ bye:
             Return ShowMostRecendToolStripMenuItem.Checked
         End Get
         Set(value As Boolean)
-            ShowMostRecendToolStripMenuItem.PerformClick()
+            If ShowMostRecendToolStripMenuItem.Checked <> value Then ShowMostRecendToolStripMenuItem.PerformClick()
         End Set
     End Property
 
@@ -770,7 +770,7 @@ bye:
             Return AddBufferedDataToolStripMenuItem.Checked
         End Get
         Set(value As Boolean)
-            AddBufferedDataToolStripMenuItem.PerformClick()
+            If AddBufferedDataToolStripMenuItem.Checked <> value Then AddBufferedDataToolStripMenuItem.PerformClick()
         End Set
     End Property
 
@@ -908,7 +908,7 @@ bye:
                     If FileIO.FileSystem.FileExists(Me.OpenFileDialog1.FileName) Then
                         Try
 
-                            Dim strm As New System.IO.StreamReader(Me.OpenFileDialog1.FileName)
+                            Using strm As New System.IO.StreamReader(Me.OpenFileDialog1.FileName)
                             Dim firstline As String = strm.ReadLine
                             Dim restofdata As String = ""
 
@@ -1053,6 +1053,7 @@ bye:
                                 End If
 
                             End If
+                            End Using
 
                         Catch ex As Exception
                             MessageBox.Show("Unable to open looger file: " & vbCrLf & vbCrLf & ex.Message, "Open Logger File", MessageBoxButtons.OK, MessageBoxIcon.Error)

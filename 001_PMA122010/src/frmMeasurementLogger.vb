@@ -510,7 +510,7 @@ Public Class frmMeasurementLogger
                 cntr = 0
 
                 If FileIO.FileSystem.FileExists(OpenFileDialog1.FileName) Then
-                    Dim sR As New System.IO.StreamReader(OpenFileDialog1.FileName)
+                    Using sR As New System.IO.StreamReader(OpenFileDialog1.FileName)
                     Dim t As String = sR.ReadLine
                     sb.Clear()
                     ' A 1.1 header also contains the type name, but it lacks "1.0", so it falls
@@ -630,6 +630,7 @@ Public Class frmMeasurementLogger
                         End If
 
                     End If
+                    End Using
                 End If
                 blnPaused = False
                 ' The click handler flips the state, so setting False first leaves the form paused

@@ -807,6 +807,7 @@ Public Class frmTrace
     ''' </summary>
     Friend Sub CreateImage()
         Me.Refresh()
+        If tmpImg IsNot Nothing Then tmpImg.Dispose()
         tmpImg = New Bitmap(xyDisplay.Width, xyDisplay.Height)
         Dim g As Graphics = Graphics.FromImage(tmpImg)
         g.CopyFromScreen(Me.PointToScreen(PanelEx1.Location), New Point(0, 0), xyDisplay.Size)
@@ -844,7 +845,7 @@ Public Class frmTrace
     ''' </summary>
     Private Sub PrintDoc_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDoc.PrintPage
         Dim r As Rectangle = e.MarginBounds
-        r.Size = New Size(r.Size.Width + Me.Location.X - 10, r.Size.Height + Me.Location.Y - 10)
+        r.Size = New Size(r.Size.Width + r.Location.X - 10, r.Size.Height + r.Location.Y - 10)
         r.Location = New Point(10, 10)
         If tmpImg.Width / tmpImg.Height > r.Width / r.Height Then
             r.Height = tmpImg.Height / tmpImg.Width * r.Width
@@ -907,6 +908,7 @@ Public Class frmTrace
         End If
         ' TopMost keeps other windows from covering the plot area while it is copied from the
         ' screen.
+        Try
         Me.TopMost = True
         ' The size is saved before the capture and put back right after it.
         Dim sz As Size = Me.Size
@@ -918,6 +920,7 @@ Public Class frmTrace
 
 
         PrintDoc.Print()
+        Finally
         Me.TopMost = False
         If useDefaultPrintColors Then
             Me.Location = curColors.FormLocation
@@ -939,6 +942,7 @@ Public Class frmTrace
 
 
         xyDisplay.Refresh()
+        End Try
     End Sub
     Friend Sub SaveImage()
         Me.BringToFront()
