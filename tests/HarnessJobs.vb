@@ -122,8 +122,17 @@ Public MustInherit Class HarnessJobs
         Assert.Equal(Log(), Clipboard.GetText())
         C("cmdClear").PerformClick()
         Assert.Equal("", Log())
+        C("cmdCopy").PerformClick()                     ' an empty log copies nothing and raises no error
         C("cmdClearList").PerformClick()
         Assert.Equal(0, C("cboCmdAndParameters").Items.Count)
+    End Sub
+
+    <Fact>
+    Public Sub LogAllOff_ShowsTheReplyOnce()
+        C("cboDeviceList").SelectedIndex = 0
+        C("chkLog").Checked = False
+        Send("*IDN?", "← STANDIN")
+        Assert.Equal(1, Count("← STANDIN"))
     End Sub
 
     <Fact>

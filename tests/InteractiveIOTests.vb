@@ -97,6 +97,11 @@ Public Class InteractiveIOTests
     Public Sub Macros_AddViewDelete_KeptInIniAcrossStarts()
         AddMacro("M1", "0000001 → *IDN?" & vbCrLf & "0000002 ← X" & vbCrLf & "0000003 → SYST:ERR?" & vbCrLf)
         AddMacro("M2", "0000004 → DCL" & vbCrLf)
+        h.txtFormattedBuffer.Text = "0000005 → *RST" & vbCrLf
+        h.txtFormattedBuffer.SelectAll()
+        Answer("OK", "M1")
+        Answer("OK")                                    ' the name is taken
+        h.cmdAddMacro.PerformClick()
         Assert.Equal({"M1", "M2"}, Macros())
 
         f.Close()

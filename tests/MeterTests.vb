@@ -32,4 +32,20 @@ Public Class MeterTests
             Assert.InRange(m.Gauge1.Value, -0.01F, 0.0F)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub Meter_LowSmoothingDropToTheFloor_EndsAtTheFloor()
+        Using m As New frmMeter()
+            Dim r As New Reader()
+            m.AddSource(r)
+            r.Send(-11.8)
+            GetType(frmMeter).GetField("_smoothingRate", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(m, frmMeter.SMOOTHING_RATE.LOW)
+            r.Send(-120)
+            Dim sw As Stopwatch = Stopwatch.StartNew()
+            While sw.ElapsedMilliseconds < 500
+                Application.DoEvents()
+            End While
+            Assert.Equal(m.Gauge1.MinValue, m.Gauge1.Value)
+        End Using
+    End Sub
 End Class

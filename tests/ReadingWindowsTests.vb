@@ -230,6 +230,8 @@ Public Class ReadingWindowsTests
         s.LoggerToolStripMenuItem.PerformClick()
         Dim l = Child(Of frmLogger)()
         l.ShowMostRecendToolStripMenuItem.PerformClick()
+        l.loggerPropertyPageObject.ScrollToMostRecentData = True        ' the property grid sets the value it already holds
+        Assert.True(l.ShowMostRecendToolStripMenuItem.Checked)
         Assert.True(Wait(Function() l.lv.Items.Count > 60))
         Assert.True(Wait(Function() l.lv.TopItem IsNot Nothing AndAlso l.lv.TopItem.Index > 0))
         l.cmdPause.PerformClick()
@@ -329,6 +331,11 @@ Public Class ReadingWindowsTests
         Assert.False(c.TopMost)
         c.chkUseDefaultPrintColors.Checked = False
         Assert.Throws(Of Printing.InvalidPrinterException)(Sub() c.cmdPrintImage.PerformClick())   ' Mono has no printer here
+        Assert.False(c.TopMost)
+        c.chkUseDefaultPrintColors.Checked = True
+        Dim back = c.UStripChart1.ControlInterface.CtlBackGroundColor
+        Assert.Throws(Of Printing.InvalidPrinterException)(Sub() c.cmdPrintImage.PerformClick())
+        Assert.Equal(back.ToArgb(), c.UStripChart1.ControlInterface.CtlBackGroundColor.ToArgb())   ' print colours undone after the failed print
     End Sub
 
     <Fact>
@@ -394,6 +401,7 @@ Public Class ReadingWindowsTests
         u.mnuMarkersStyleFilled2.PerformClick()
         u.mnuShowMarkers2.PerformClick()
         Dim t = u._traces(1)
+        Assert.Equal(CLng(Drawing2D.DashStyle.Dash), PMA_12_2010.My.Settings.STRIP_CHART_TRACE2_STYLE)   ' saved as trace 2's own style
         Assert.Equal({Color.White.ToArgb(), Color.Orange.ToArgb()}, {t._traceColor.ToArgb(), t._markerColor.ToArgb()})
         Assert.Equal({TRACE_STYLE.DASH.ToString(), UStripChart.MARKER_STYLE.FILLED_RECT.ToString()}, {t._traceStyle.ToString(), t._markerStyle.ToString()})
         Assert.Equal({Not u.mnuShowTrace2.Checked, u.mnuShowMarkers2.Checked}, {t._traceVisible Xor True, t._markerVisible})

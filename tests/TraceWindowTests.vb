@@ -62,7 +62,7 @@ Public Class TraceWindowTests
     End Sub
 
     ''' <summary>Raises a protected On* event method of a control, as the user's action would.</summary>
-    Private Shared Sub Raise(c As Control, name As String, e As EventArgs)
+    Friend Shared Sub Raise(c As Control, name As String, e As EventArgs)
         GetType(Control).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {e.GetType()}, Nothing).Invoke(c, {e})
         Application.DoEvents()
     End Sub
@@ -358,7 +358,10 @@ Public Class TraceWindowTests
 
             ' printing goes as far as Mono's printing, which finds no printer here (run-tests.sh)
             t.chkUseDefaultPrintColors.Checked = True
+            Dim back = t.xyDisplay.BackColor
             Assert.Throws(Of Printing.InvalidPrinterException)(Sub() t.cmdPrintImage.PerformClick())
+            Assert.False(t.TopMost)
+            Assert.Equal(back.ToArgb(), t.xyDisplay.BackColor.ToArgb())   ' print colours undone after the failed print
         Finally
             Directory.Delete(dir, True)
         End Try

@@ -21,4 +21,54 @@ Public Class XYGraphTests
             Assert.Contains(got, tr)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub Gate_AveragesTheGatedSamplesOfALongerTrace()
+        Using f As New Form(), d As New XYGraph_Display()
+            f.Controls.Add(d)
+            f.Show()
+            Dim tr(1000) As PointF
+            For i As Integer = 0 To 1000
+                tr(i) = New PointF(i * 0.00001F, If(i < 500, -40.0F, -10.0F))
+            Next
+            d.SetTraceStartLength(0, 0.01F)
+            d.SetTrace(tr)
+            Application.DoEvents()
+            Dim g = d.XyGraph1
+            g.GateRight = 0.0099F
+            g.GateLeft = 0.006F
+            g.GateEnabled = True
+            Assert.InRange(g.GateAveragePower, -10.5F, -9.5F)
+        End Using
+    End Sub
+
+    ''' <summary>A click 28 dB above a marker on a steep step of the trace: neither a marker nor a delta marker half takes it.</summary>
+    <Fact>
+    Public Sub Markers_AClickFarAboveOnASteepTraceCapturesNone()
+        Using f As New Form(), d As New XYGraph_Display()
+            f.Controls.Add(d)
+            f.Show()
+            Dim tr(100) As PointF
+            For i As Integer = 0 To 100
+                tr(i) = New PointF(i * 0.0001F, If(i < 45, -50.0F, -10.0F))
+            Next
+            d.SetTraceStartLength(0, 0.01F)
+            Dim g = d.XyGraph1
+            g._simpleMarkers(0).Enabled = True
+            g._deltaMarkers(0).Enabled = True
+            d.SetTrace(tr)
+            Application.DoEvents()
+            For Each m In {g._simpleMarkers(0), g._deltaMarkers(0)._deltaMarkers(CDeltaMarker.DMA)}
+                Dim p = m.Position
+                Dim e As New MouseEventArgs(MouseButtons.Left, 1,
+                                            CInt((p.X - g.GraphLeft) * (g.ClientSize.Width - 1) / g.GraphWidth),
+                                            CInt(-(p.Y + 28.0F - g.GraphTop) * (g.ClientSize.Height - 1) / g.GraphHeight), 0)
+                TraceWindowTests.Raise(g, "OnMouseDown", e)
+                Dim caught = m.Captured
+                TraceWindowTests.Raise(g, "OnMouseUp", e)
+                Assert.Equal(-10.0F, p.Y)
+                Assert.False(caught)
+            Next
+        End Using
+    End Sub
 End Class
