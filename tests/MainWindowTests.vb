@@ -104,6 +104,9 @@ Public Class MainWindowTests
         Assert.Empty(Start("A10001"))
         WaitFor(Function() SensorWindows().Length = 1)
         Assert.Equal({"A10001"}, SensorWindows())
+        Main.MdiChildren.OfType(Of frmSensor)().Single().Close()
+        WaitFor(Function() Main.exsSensors.Expanded, 5)
+        Assert.True(Main.exsSensors.Expanded)        ' the last sensor window closed: the sensor list opens again
     End Sub
 
     <Fact>

@@ -149,6 +149,9 @@ Public Class SensorSettingsTests
         Assert.True(refusedFirst())
         Assert.Equal("32", Ask(s, "AVER:COUN?"))
         Assert.Equal(32, s._snsrState.Averages)
+        Dim refusedHuge = RefuseThenEnter(Of frmSetAverages)("99999999999", "32")     ' past Integer
+        GridEdit("Averages per Measurement")
+        Assert.True(refusedHuge())
     End Sub
 
     <Fact>
@@ -380,6 +383,14 @@ Public Class SensorSettingsTests
         s.ClearUserPresetToolStripMenuItem.PerformClick()
         Assert.Equal("", PMA_12_2010.My.MySettings.Default.USER_DEFINED_STATE)
         Assert.False(s.mnuModeUserDefinedPreset.Enabled Or s.UserPresetOnStartupToolStripMenuItem.Enabled)
+        PMA_12_2010.My.MySettings.Default.USER_DEFINED_STATE = "x"        ' a stored preset without a tab, its menu enabled as at start-up
+        s.mnuModeUserDefinedPreset.Enabled = True
+        For i = 1 To 2
+            Dim told = SensorWindowTests.AnswerBox("User Defined State")
+            s.mnuModeUserDefinedPreset.PerformClick()
+            Assert.True(told())
+        Next
+        Assert.Equal("", PMA_12_2010.My.MySettings.Default.USER_DEFINED_STATE)
         s._snsrState.Averages = 10
     End Sub
 
