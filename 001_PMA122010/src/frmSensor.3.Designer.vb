@@ -1,4 +1,0 @@
-Partial Class frmSensor
-    Inherits System.Windows.Forms.Form
-
-End Class
