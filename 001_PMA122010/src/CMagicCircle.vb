@@ -20,7 +20,7 @@ Public Class CMagicCircle
     Protected Overrides Sub OnPaintBackground(pevent As PaintEventArgs)
     End Sub
 
-    Private Sub Class1_Paint(sender As Object, e As PaintEventArgs) Handles Me.Paint
+    Private Sub CMagicCircle_Paint(sender As Object, e As PaintEventArgs) Handles Me.Paint
         Dim myBrush As New SolidBrush(Color.Red)
         Dim myPen As New Pen(Brushes.Red)
         e.Graphics.DrawEllipse(myPen, New Rectangle(0, 0, Me.Width - 1, Me.Height - 1))

@@ -2,7 +2,7 @@ Partial Public Class UStripChart
     Inherits UserControl
     Implements IStripChart
 
-    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub UStripChart_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         AddHandler udLeftN.ValueChanged, AddressOf GraphDefinitionChanged
         AddHandler udTopN.ValueChanged, AddressOf GraphDefinitionChanged
         AddHandler udWidthN.ValueChanged, AddressOf GraphDefinitionChanged

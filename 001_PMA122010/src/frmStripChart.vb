@@ -347,7 +347,7 @@ Public Class frmStripChart
     ''' <summary>
     ''' Sets the span of the drawing window.
     ''' </summary>
-    Private Sub ComboBox1_DropDownClosed(sender As Object, e As EventArgs) Handles cboSpan.DropDownClosed
+    Private Sub cboSpan_DropDownClosed(sender As Object, e As EventArgs) Handles cboSpan.DropDownClosed
         UStripChart1.SetSpan(cboSpan.SelectedIndex)
     End Sub
     ''' <summary>

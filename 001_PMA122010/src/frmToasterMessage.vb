@@ -74,21 +74,21 @@ Public Class frmToasterMessage
         End Get
     End Property
 
-    Private Sub Form1_BackColorChanged(sender As Object, e As EventArgs) Handles MyBase.BackColorChanged
+    Private Sub frmToasterMessage_BackColorChanged(sender As Object, e As EventArgs) Handles MyBase.BackColorChanged
         Me.lblMessage.BackColor = Me.BackColor
         Me.chkDoNotShowAgain.BackColor = Me.BackColor
     End Sub
 
-    Private Sub Form1_ForeColorChanged(sender As Object, e As EventArgs) Handles MyBase.ForeColorChanged
+    Private Sub frmToasterMessage_ForeColorChanged(sender As Object, e As EventArgs) Handles MyBase.ForeColorChanged
         Me.lblMessage.ForeColor = Me.ForeColor
         Me.chkDoNotShowAgain.ForeColor = Me.ForeColor
     End Sub
-    Private Sub Form1_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub frmToasterMessage_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' Stops a pending timer from firing after the form has closed.
         If Not IsNothing(frmTimer) Then frmTimer.Dispose()
     End Sub
 
-    Private Sub Form1_Shown(sender As Object, e As System.EventArgs) Handles Me.Shown
+    Private Sub frmToasterMessage_Shown(sender As Object, e As System.EventArgs) Handles Me.Shown
 
         Dim strSize As SizeF
         Using g As Graphics = Me.CreateGraphics
