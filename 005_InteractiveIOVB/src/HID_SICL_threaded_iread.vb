@@ -34,20 +34,18 @@ Public Class HID_SICL_threaded_iread
     End Sub
 
     Friend Sub StartRead()
-        ' 3.2.4.3.10 - added the If-Then that checks readTh.Threadstate
+        ' Starts only when no thread of this object is running and the time-out is idle.
         If IsNothing(readTh) OrElse (readTh.ThreadState <> Threading.ThreadState.Running) AndAlso (IsNothing(bkTMOWkr) OrElse Not bkTMOWkr.IsBusy) Then
             readTh = New System.Threading.Thread(AddressOf iRead)
 
-            ' 3.2.4.3.12 quality of life fix:
+            ' The time-out starts before the thread.
             If (IsNothing(bkTMOWkr) = False) AndAlso (tmo_ms > 0) Then
                 bkTMOWkr.TimeOut_ms = tmo_ms
                 bkTMOWkr.StartTimeOut()
             End If
-            ' end 3.2.4.3.12
 
             readTh.Start()
         End If
-        ' end 3.2.4.3.10
     End Sub
 
     Friend Function ThreadState() As Threading.ThreadState

@@ -32,20 +32,18 @@ Public Class HID_SICL_threaded_iwrite
     End Sub
 
     Friend Sub StartWrite()
-        ' 3.2.4.3.10 - added the If-Then that checks writeTh.Threadstate
+        ' Starts only when no thread of this object is running and the time-out is idle.
         If IsNothing(writeTh) OrElse (Not (writeTh.ThreadState = Threading.ThreadState.Running)) AndAlso (IsNothing(bkTMOWkr) OrElse Not bkTMOWkr.IsBusy) Then
             writeTh = New System.Threading.Thread(AddressOf iWrite)
 
-            ' 3.2.4.3.12 quality of life fix:
+            ' The time-out starts before the thread.
             If (IsNothing(bkTMOWkr) = False) Then
                 bkTMOWkr.TimeOut_ms = tmo_ms
                 bkTMOWkr.StartTimeOut()
             End If
-            ' end 3.2.4.3.12
 
             writeTh.Start()
         End If
-        ' end 3.2.4.3.10
 
     End Sub
 
