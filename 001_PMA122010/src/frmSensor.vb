@@ -175,7 +175,6 @@ Partial Public Class frmSensor
 
 #Region " Form Preset "
 
-    Private _restartMeasurements As Boolean = False
     ''' <summary>True from the loop's request for a reading until its reply (or time-out) reaches ReadReturn.</summary>
     Private _readingInFlight As Boolean = False
 
