@@ -79,13 +79,17 @@ Public Class TraceWindowTests
     ''' <summary>Presses the left button on the plot at world point a (seconds, dBm), drags to b and lets go.</summary>
     Private Shared Sub Drag(t As frmTrace, a As PointF, b As PointF)
         Dim g = t.xyDisplay.XyGraph1
-        Dim px = Function(p As PointF) New MouseEventArgs(MouseButtons.Left, 1,
-                                                          CInt((p.X - g.GraphLeft) * (g.ClientSize.Width - 1) / g.GraphWidth),
-                                                          CInt(-(p.Y - g.GraphTop) * (g.ClientSize.Height - 1) / g.GraphHeight), 0)
-        Raise(g, "OnMouseDown", px(a))
-        Raise(g, "OnMouseMove", px(b))
-        Raise(g, "OnMouseUp", px(b))
+        Raise(g, "OnMouseDown", LeftButtonAt(g, a))
+        Raise(g, "OnMouseMove", LeftButtonAt(g, b))
+        Raise(g, "OnMouseUp", LeftButtonAt(g, b))
     End Sub
+
+    ''' <summary>The left button's mouse event on the plot at world point p (seconds, dBm).</summary>
+    Friend Shared Function LeftButtonAt(g As XYGraph, p As PointF) As MouseEventArgs
+        Return New MouseEventArgs(MouseButtons.Left, 1,
+                                  CInt((p.X - g.GraphLeft) * (g.ClientSize.Width - 1) / g.GraphWidth),
+                                  CInt(-(p.Y - g.GraphTop) * (g.ClientSize.Height - 1) / g.GraphHeight), 0)
+    End Function
 
     ''' <summary>The trace window, entered through the sensor window's Mode ▸ Trace if it is not open, once a block is drawn.</summary>
     Private Function Trace() As frmTrace

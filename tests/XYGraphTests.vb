@@ -60,9 +60,7 @@ Public Class XYGraphTests
             Application.DoEvents()
             For Each m In {g._simpleMarkers(0), g._deltaMarkers(0)._deltaMarkers(CDeltaMarker.DMA)}
                 Dim p = m.Position
-                Dim e As New MouseEventArgs(MouseButtons.Left, 1,
-                                            CInt((p.X - g.GraphLeft) * (g.ClientSize.Width - 1) / g.GraphWidth),
-                                            CInt(-(p.Y + 28.0F - g.GraphTop) * (g.ClientSize.Height - 1) / g.GraphHeight), 0)
+                Dim e = TraceWindowTests.LeftButtonAt(g, New PointF(p.X, p.Y + 28.0F))
                 TraceWindowTests.Raise(g, "OnMouseDown", e)
                 Dim caught = m.Captured
                 TraceWindowTests.Raise(g, "OnMouseUp", e)
