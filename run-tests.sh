@@ -8,6 +8,9 @@ export CUPS_SERVER=/nonexistent  # no printer, as on CI, even where the machine 
 data=$(mktemp -d); export XDG_DATA_HOME=$data
 dotnet build PowerSensorSuite.slnx -nologo -v q || { echo "0 passed, 1 failed"; exit 1; }
 B=tests/bin/Debug/net48
+# Mono's file dialogs open in their last folder (kept in ~/.mono), which may be a test's deleted temp folder; they
+# then fall back to ~/Desktop and, where that is missing, refuse to save. A home of this run's own, with a Desktop.
+export HOME=$data; mkdir -p "$HOME/Desktop"
 log=$(mktemp)
 # An Xvfb server of our own: -displayfd makes it take a free display number and tell us which
 xf=$(mktemp)
