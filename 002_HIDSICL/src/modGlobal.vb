@@ -211,7 +211,8 @@ Module modGlobal
 
             If HidP_GetCaps(preparsedData, Capabilities) Then
                 Dim numValueCaps As Int32 = Capabilities.NumberInputValueCaps
-                Dim valueCaps(0 To numValueCaps - 1) As Byte
+                ' Each cap is a 72-byte HIDP_VALUE_CAPS structure.
+                Dim valueCaps(0 To numValueCaps * 72 - 1) As Byte
 
                 HidP_GetValueCaps(HIDP_REPORT_TYPE.HidP_Input, valueCaps, numValueCaps, preparsedData)
                 HidP_GetValueCaps(HIDP_REPORT_TYPE.HidP_Input, valueCaps, numValueCaps, preparsedData)

@@ -31,7 +31,7 @@ Public Class HID_SICL_threaded_iwrite
         writeTh.Abort()
     End Sub
 
-    Friend Sub StartWrite()
+    Friend Sub StartWrite(ByVal buffer As String)
         ' Starts only when no thread of this object is running and the time-out is idle.
         If IsNothing(writeTh) OrElse (Not (writeTh.ThreadState = Threading.ThreadState.Running)) AndAlso (IsNothing(bkTMOWkr) OrElse Not bkTMOWkr.IsBusy) Then
             writeTh = New System.Threading.Thread(AddressOf iWrite)
@@ -42,7 +42,7 @@ Public Class HID_SICL_threaded_iwrite
                 bkTMOWkr.StartTimeOut()
             End If
 
-            writeTh.Start()
+            writeTh.Start(buffer)
         End If
 
     End Sub

@@ -1472,8 +1472,8 @@ Public Class frmTestHarness
 
             Try
                 ' The shared results are read right after this call returns. The call must
-                ' therefore not return before the read has stored its buffer and reason. Any
-                ' exception is swallowed, and the fields keep whatever they last held.
+                ' therefore not return before the read has stored its buffer and reason. A failed
+                ' read stores its error text as the buffer.
                 modSimpleThreadedRead.SimpleThreadedRead()
             Catch ex As Exception
 

@@ -33,7 +33,9 @@ Module modSimpleThreadedRead
             End If
 
         Catch ex As Exception
-
+            ' A failed read is shown in place of the reply, as the threaded reader reports it.
+            frmTestHarness.unthreadedReadReturnBuff = "SimpleThreadedRead: " & ex.Message
+            frmTestHarness.unthreadedReadReturnReason = 0
         End Try
     End Sub
 

@@ -22,7 +22,7 @@ Public Class HID_SICL_threaded_iwrite
         writeTh.Abort()
     End Sub
 
-    Friend Sub StartWrite()
+    Friend Sub StartWrite(ByVal buffer As String)
         ' A new write is refused while the previous thread is running or its timeout is still
         ' counting.
         If writeTh IsNot Nothing Then
@@ -40,7 +40,7 @@ Public Class HID_SICL_threaded_iwrite
             bkTMOWkr.StartTimeOut()
         End If
 
-        writeTh.Start()
+        writeTh.Start(buffer)
     End Sub
 
     Friend Function ThreadState() As System.Threading.ThreadState
