@@ -148,7 +148,9 @@ Public Class ReadingWindowsTests
     Public Sub Logger_Offline_OpenSaveAndExit()
         Dim l = Unassigned(Of frmLogger)(main.TabularListToolStripMenuItem)
         Assert.True(l.OpenToolStripMenuItem.Enabled)
-        Dim shown = OpenLog(l, LogFile("0000005,C10001,-20.5", "0000003,C10001,-1", "0000007,C10002,3.25", "0000008,C1,0"), True)
+        Dim file = LogFile("0000005,C10001,-20.5", "0000003,C10001,-1", "0000007,C10002,3.25", "0000008,C1,0")
+        IO.File.WriteAllLines(file, IO.File.ReadAllLines(file).Take(3).Concat({""}).Concat(IO.File.ReadAllLines(file).Skip(3)))
+        Dim shown = OpenLog(l, file, True)                     ' an empty line among the rows is a line that did not match
         Assert.Contains("did not match", shown())
         Assert.Equal({"0000005", "0000007"}, l.lv.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text))
         Assert.Equal("3.25", l.lv.Items(1).SubItems(4).Text)
@@ -159,6 +161,11 @@ Public Class ReadingWindowsTests
         Dim lines = IO.File.ReadAllLines(saved)
         Assert.Equal("PMA-12 Log" & vbTab & "1.1", lines(0))
         Assert.Equal(Rows(l.lv).Select(Function(r) r.Replace("|", vbTab) & vbTab), lines.Skip(2))
+        l.WToolStripMenuItem_Eng.PerformClick()                 ' saved in watts, read back in dBm
+        AnswerFile("Save", saved & "W")
+        l.SaveToolStripMenuItem.PerformClick()
+        OpenLog(l, saved & "W")
+        Assert.Equal({"-20.500", "3.250"}, l.lv.Items.Cast(Of ListViewItem)().Select(Function(i) i.SubItems(4).Text))
 
         l.ExitToolStripMenuItem.PerformClick()
         Assert.True(l.IsDisposed)
@@ -216,8 +223,11 @@ Public Class ReadingWindowsTests
     <Fact>
     Public Sub Logger_PrintAndPreview_GoAsFarAsThePrinter()
         Dim l = Unassigned(Of frmLogger)(main.TabularListToolStripMenuItem)
-        OpenLog(l, LogFile("1,C10001,-1"))
         Dim box = AnswerBox("OK")
+        l.PrintPreviewToolStripMenuItem.PerformClick()
+        Assert.Equal("No items to copy", box())
+        OpenLog(l, LogFile("1,C10001,-1"))
+        box = AnswerBox("OK")
         l.PrintToolStripMenuItem.PerformClick()
         Assert.Equal("No printers are installed.", box())       ' Mono's PrintDocument.Print here: no printer
         Assert.Equal("No printers are installed.", PreviewError(AddressOf l.PrintPreviewToolStripMenuItem.PerformClick))

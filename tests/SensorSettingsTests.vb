@@ -288,6 +288,11 @@ Public Class SensorSettingsTests
         st.CopyServiceInfo = "y"
         Assert.Contains("Serial Number = E10001", Clipboard.GetText())
         Assert.Contains("Maximum Power = 20", Clipboard.GetText())
+        st._fwVer = "2.3.24"                                    ' a two-digit third part
+        Assert.Equal("Upgrade Available", st.SensorFWUpdate)
+        st._fwVer = "0.99"
+        Assert.True(st._fwIsOld())
+        st._fwVer = "1.00.150_SIM"
     End Sub
 
     <Fact>
@@ -336,6 +341,9 @@ Public Class SensorSettingsTests
         Assert.InRange(SensorWindowTests.NextReading(s), -23.5, -22.5)
         s._snsrState.FDOEnabled = False
         Assert.Equal("0", Ask(s, "SENS:CORR:CSET2:STAT?"))
+        s._snsrStateRO.FDOEnabled = True                        ' as the UOP and Recorder Out grid sets it
+        Assert.Equal("1", Ask(s, "SENS:CORR:CSET2:STAT?"))
+        s._snsrStateRO.FDOEnabled = False
     End Sub
 
     <Fact>

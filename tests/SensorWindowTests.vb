@@ -235,6 +235,7 @@ Public Class SensorWindowTests
     <Fact>
     Public Sub CommandLog_OpenedWithTheSensorFromTheTree_ListsWritesAndReads()
         CloseFromTheTree("B10002", Main.ToolStripMenuItem3)
+        Main.tvDeviceList.SelectedNode = Node("B10002").Nodes(1)   ' the serial under the sensor
         Press(Main.tvDeviceList, Keys.Control Or Keys.Alt Or Keys.L)
         Dim s = Sensor("B10002")
         Dim log = Application.OpenForms.OfType(Of frmCommandLog).Single()
@@ -616,6 +617,22 @@ Public Class SensorWindowTests
             For Each f In added
                 f.Close()
             Next
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub OpenLoggerFromTheTree_WithALineUnderTheSensorSelected_IsThatSensors()
+        Sensor("B10002")
+        Dim before = Main.MdiChildren
+        Main.tvDeviceList.SelectedNode = Node("B10002").Nodes(3)   ' the path under the sensor
+        Dim asked = AnswerBox("Open Window", DialogResult.Yes)
+        Main.TabularListToolStripMenuItem.PerformClick()
+        Assert.True(asked())
+        Dim logger = Main.MdiChildren.Except(before).OfType(Of frmLogger).Single()
+        Try
+            Assert.True(CType(logger, IMeasurementSink).Sources.Contains("B10002"))
+        Finally
+            logger.Close()
         End Try
     End Sub
 

@@ -306,6 +306,14 @@ Public Class SimSensorTests
             Measure(sim, 1)
             sim.mnuLogOverwriteEnabled.PerformClick()
             Assert.Equal(2, IO.File.ReadAllLines(file).Length)
+
+            sim.mnuTSContinuous.PerformClick()
+            sim.mnuLogOverwriteEnabled.PerformClick()
+            Dim kept = Answering(Function(box) box.Text = "Log Data to File", Sub(box) box.DialogResult = DialogResult.No)
+            sim.mnuSendDataToFile.PerformClick()
+            Assert.Equal(1, kept())
+            Assert.True(sim.tmrSimGen.Enabled)                  ' still logging, and readings go on
+            sim.mnuLogOverwriteEnabled.PerformClick()
         Finally
             Directory.Delete(dir, True)
         End Try

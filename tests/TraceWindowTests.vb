@@ -181,6 +181,9 @@ Public Class TraceWindowTests
         t.rbContinuous.PerformClick()
         Assert.False(Sensor.mnuTSSingle.Checked Or t.cmdSingleSweep.Enabled)
         Assert.True(NextTrace(t) AndAlso NextTrace(t))
+        t._traceState.INT_CONT_TRIG = False                     ' as the trace window's grid sets it
+        Assert.Equal({"0", "False"}, {Ask("INIT:CONT?"), t._traceState.INT_CONT_TRIG.ToString})
+        t._traceState.INT_CONT_TRIG = True
     End Sub
 
     <Fact>

@@ -234,8 +234,7 @@ Public Class BackgroundTimeOutWorker
 
     ''' <summary>
     ''' Timed out: workInProgress is True and the run was not cancelled. Cancelled by CancelTimeOut:
-    ''' workInProgress is False. A run stopped by CancelImmediately or by the first-run cutoff
-    ''' raises neither event.
+    ''' workInProgress is False. A run stopped by CancelImmediately raises neither event.
     ''' </summary>
     Private Sub _bkWrk_RunWorkerCompleted(ByVal sender As Object, ByVal e As RunWorkerCompletedEventArgs) Handles _bkWrk.RunWorkerCompleted
         If workInProgress Then
@@ -252,9 +251,6 @@ Public Class BackgroundTimeOutWorker
     Private Sub bkWrk_DoWork(ByVal sender As Object, ByVal e As DoWorkEventArgs) Handles _bkWrk.DoWork
         Dim elapsed_ms, sleepInterval, progIncr As Integer
         Dim progressVal As Integer = 0
-        ' Static locals are kept per instance across calls, so only this instance's first run is
-        ' subject to the 2000 ms cutoff.
-        Static firstRun As Boolean = True
 
         If _setupComplete Then
             workInProgress = True
@@ -278,13 +274,6 @@ Public Class BackgroundTimeOutWorker
                 If _cancelNow Then
                     _cancelNow = False
                     _bkWrk.CancelAsync()
-                    Exit Do
-                End If
-                ' On the first run only, the countdown is stopped as cancelled once more than 2000
-                ' ms have elapsed.
-                If firstRun And elapsed_ms > 2000 Then
-                    _bkWrk.CancelAsync()
-                    firstRun = False
                     Exit Do
                 End If
                 System.Threading.Thread.Sleep(sleepInterval)

@@ -472,10 +472,11 @@ Public Class CSensorState
     Protected Sub RefreshStateAfterPropertyChange()
         Dim p As frmMain = Nothing
         p = ChildForm.MdiParent
-        ' The flag is set before ReadSensorState and cleared only after UpdateGUIPropertyValues.
-        ' Setters that test it drop any write made while the state is read back and the grid is
-        ' redrawn, instead of sending it to the sensor.
+        ' The flag is set before ReadSensorState and cleared when the read-back ends, also when it
+        ' stops early or fails. Setters that test it drop any write made while the state is read
+        ' back and the grid is redrawn, instead of sending it to the sensor.
         Thread.VolatileWrite(_refreshingPropertyPage, True)
+        Try
         If IsNothing(p) Then Exit Sub
         _sensorParent.ReadSensorState()
         If IsNothing(p) Then Exit Sub
@@ -483,7 +484,9 @@ Public Class CSensorState
         If IsNothing(_sensorParent) Then Exit Sub
         _sensorParent.UpdateGUIPropertyValues()
 
-        Thread.VolatileWrite(_refreshingPropertyPage, False)
+        Finally
+            Thread.VolatileWrite(_refreshingPropertyPage, False)
+        End Try
 
     End Sub
 
@@ -1038,18 +1041,17 @@ Public Class CSensorState
             If IsNothing(_fwVer) Then
                 rtn = "Ok"
             Else
-                ' The third dot-separated piece must start with three digits, and those three
-                ' characters are compared with 34. For "0.99.128_x" the piece is "128", which is
-                ' at least 34, so the result is "Ok". Fewer than three pieces, including the
-                ' default empty string, gives "Upgrade Available". A third piece shorter than
-                ' three characters throws ArgumentOutOfRangeException. One whose first three
-                ' characters are not an integer throws InvalidCastException; for example
-                ' "0.99.77_x" gives "77_". CopyServiceInfo catches these exceptions, but the grid
+                ' Up to three leading characters of the third dot-separated piece are compared
+                ' with 34. For "0.99.128_x" the piece is "128", which is at least 34, so the
+                ' result is "Ok"; "2.3.24" gives 24, "Upgrade Available". Fewer than three pieces,
+                ' including the default empty string, gives "Upgrade Available". One whose first
+                ' three characters are not an integer throws InvalidCastException; for example
+                ' "0.99.77_x" gives "77_". CopyServiceInfo catches this exception, but the grid
                 ' does not.
                 vrs = _fwVer.Split(".")
                 If vrs.GetUpperBound(0) < 2 Then
                     rtn = "Upgrade Available"
-                ElseIf CInt(vrs(2).Substring(0, 3)) < 34 Then
+                ElseIf CInt(vrs(2).Substring(0, Math.Min(3, vrs(2).Length))) < 34 Then
                     rtn = "Upgrade Available"
                 Else
                     rtn = "Ok"

@@ -378,8 +378,9 @@ Public Class CSensorState_RO
     ''' <summary>
     ''' This getter reads this instance's _fwVer, not the one in _baseSensorState. A Nothing version
     ''' reports "Ok", and fewer than three dot-separated fields report "Upgrade Available".
-    ''' Otherwise the first three characters of the third field are read as a number. For example,
-    ''' "1.2.040" gives 40 and "Ok", while "1.2.033" gives 33 and "Upgrade Available".
+    ''' Otherwise the first three characters of the third field (all of a shorter one) are read as
+    ''' a number. For example, "1.2.040" gives 40 and "Ok", while "1.2.033" gives 33 and "Upgrade
+    ''' Available".
     ''' </summary>
     <System.ComponentModel.Category("Service"), System.ComponentModel.Browsable(True), System.ComponentModel.DisplayName("Sensor FW Update"), ModesAttr(42I), System.ComponentModel.ReadOnly(True), System.ComponentModel.Bindable(False), System.ComponentModel.DefaultValue("Ok"), System.ComponentModel.DesignOnly(False), System.ComponentModel.Description("Indicates the state of the firmware")> Overrides ReadOnly Property SensorFWUpdate() As String
         Get
@@ -390,10 +391,9 @@ Public Class CSensorState_RO
                 If r.GetUpperBound(0) < 2 Then
                     Return "Upgrade Available"
                 End If
-                ' The third field needs at least three characters that form a number. A shorter
-                ' field makes Substring throw ArgumentOutOfRangeException, and non-digits make
-                ' CInt throw InvalidCastException. The getter has no handler for either.
-                n = CInt(r(2).Substring(0, 3))
+                ' Up to three characters of the third field must form a number; non-digits make
+                ' CInt throw InvalidCastException, and the getter has no handler for it.
+                n = CInt(r(2).Substring(0, Math.Min(3, r(2).Length)))
                 If n < 34 Then
                     Return "Upgrade Available"
                 Else
@@ -529,7 +529,7 @@ Public Class CSensorState_RO
         Set(ByVal Value As Boolean)
 
             If _refreshingPropertyPage = False Then
-                _sensorParent.SetCmdMask(ExecStateCmds.TRIG_SOUR Or ExecStateCmds.TRIG_DELAY Or ExecStateCmds.TRIG_DELAY_AUTO)
+                _sensorParent.SetCmdMask(ExecStateCmds.INIT_CONT Or ExecStateCmds.TRIG_SOUR Or ExecStateCmds.TRIG_DELAY Or ExecStateCmds.TRIG_DELAY_AUTO)
                 PrepareToChangeStateInfo()
                 _continuousTrigger = Value
                 _snsrComm.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, "INIT:CONT " & IIf(_continuousTrigger, 1, 0).ToString)
@@ -1013,7 +1013,7 @@ Public Class CSensorState_RO
                 ' The flag is written straight to _baseSensorState, unlike most setters here,
                 ' which write this instance's field.
                 _baseSensorState._FDOEnabled = Value
-                cmd = IIf(_FDOEnabled, "SENS:CORR:CSET2:STAT 1", "SENS:CORR:CSET2:STAT 0")
+                cmd = IIf(Value, "SENS:CORR:CSET2:STAT 1", "SENS:CORR:CSET2:STAT 0")
                 _snsrComm.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, cmd)
                 RefreshStateAfterPropertyChange()
                 RestartAfterChangeStateInfo()

@@ -266,12 +266,12 @@ Public Overrides Property Gain2CorrectionState() As Boolean
         Get
             ' With no firmware version known yet the result is "Ok".
             If Not IsNothing(_fwVer) Then
-                ' The third dot-separated part must start with three digits. Fewer than three
+                ' Up to three leading digits of the third dot-separated part count. Fewer than three
                 ' parts always means "Upgrade Available". Example: "1.2.033" gives 33 < 34, so
                 ' "Upgrade Available"; "1.2.034" gives "Ok".
                 Dim verParts As String() = _fwVer.Split("."c)
                 If verParts.GetUpperBound(0) < 2 Then Return "Upgrade Available"
-                If CInt(verParts(2).Substring(0, 3)) < 34 Then
+                If CInt(verParts(2).Substring(0, Math.Min(3, verParts(2).Length))) < 34 Then
                     Return "Upgrade Available"
                 End If
             End If
@@ -449,8 +449,8 @@ Public Overrides ReadOnly Property FirmwareVersion() As String
         Set(ByVal value As Boolean)
             ' As in Units, writes during a grid refresh are ignored.
             If _refreshingPropertyPage Then Exit Property
-            ' The refresh re-reads only trigger source, trigger delay and auto delay.
-            _sensorParent.SetCmdMask(frmSensor.ExecStateCmds.TRIG_SOUR Or frmSensor.ExecStateCmds.TRIG_DELAY Or frmSensor.ExecStateCmds.TRIG_DELAY_AUTO)
+            ' The refresh re-reads only continuous trigger, trigger source, trigger delay and auto delay.
+            _sensorParent.SetCmdMask(frmSensor.ExecStateCmds.INIT_CONT Or frmSensor.ExecStateCmds.TRIG_SOUR Or frmSensor.ExecStateCmds.TRIG_DELAY Or frmSensor.ExecStateCmds.TRIG_DELAY_AUTO)
             PrepareToChangeStateInfo()
             _continuousTrigger = value
             Dim newTrigger As Boolean = _continuousTrigger

@@ -22,7 +22,8 @@ Public Class PropertiesEditor_SaveRecall
                 dlgSaveRecall.SENSOR = snsrFrm._snsr
                 dlgSaveRecall.STATE = ss
                 dlgSaveRecall.InitRegisterData()
-                If dlgSaveRecall.ShowDialog() = DialogResult.OK Then
+                ' A catalogue that could not be read closes (disposes) the dialog before it shows.
+                If Not dlgSaveRecall.IsDisposed AndAlso dlgSaveRecall.ShowDialog() = DialogResult.OK Then
                     Return dlgSaveRecall.ResultString()
                 Else
                     Return Nothing

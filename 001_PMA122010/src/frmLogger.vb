@@ -973,8 +973,8 @@ bye:
                                         Do 'skip over the flag lines...
                                             restofdata = strm.ReadLine
                                             ' Lines starting with "#" are skipped and are not
-                                            ' counted as missed.
-                                            If restofdata.Substring(0, 1) <> "#" Then
+                                            ' counted as missed; an empty line counts as missed.
+                                            If Not restofdata.StartsWith("#") Then
                                                 blnOKData = False
 
                                                 strDataValues = restofdata.Trim.Split(vbTab)
@@ -1018,7 +1018,10 @@ bye:
                                                             cntr = lviCtr
                                                             Dim item As ListViewItem = l.Items.Add(lviCtr.ToString("0000000"))
                                                             ' The value field is parsed as dBm into Tag, which
-                                                            ' matches the reset of displayUnits to dBm.
+                                                            ' matches the reset of displayUnits to dBm. A value
+                                                            ' saved while watts were shown (engineering or
+                                                            ' scientific form, with an "e") is turned into dBm.
+                                                            If strDataValues(4).ToLower.Contains("e") Then strDataValues(4) = W2dBm(CDbl(strDataValues(4))).ToString("F3")
                                                             item.Tag = CDbl(strDataValues(4))
                                                             item.SubItems.Add(strDataValues(1))
                                                             item.SubItems.Add(strDataValues(2))
@@ -1206,6 +1209,7 @@ bye:
         AddHandler pd.PrintPage, AddressOf pd_PrintPage
         printFont = New Font("Consolas", 8.25)
         strToPrint = LVContentsToPrintedString()
+        If strToPrint = Nothing Then Exit Sub
         linesToPrint = strToPrint.Split(vbCrLf)
         indexOfNextLineToPrint = 0
         pageCntr = 1

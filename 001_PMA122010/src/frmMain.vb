@@ -763,8 +763,8 @@ Public Class frmMain
             'the most likely measurement to be made
             If Not IsNothing(tvDeviceList.SelectedNode) Then
                 Dim nd As TreeNode = Me.tvDeviceList.SelectedNode
+                If Not IsNothing(nd.Parent) Then nd = nd.Parent
                 If FW_Ok(nd) Then
-                    If Not IsNothing(nd.Parent) Then nd = nd.Parent
                     ' If the serial already has an open window, nothing new opens.
                     If Me.MdiChildren.Count > 0 Then
                         'check if its already open
@@ -1109,8 +1109,9 @@ Public Class frmMain
         'Determine which node is selected and find its open sensor window
         If Not IsNothing(tvDeviceList.SelectedNode) Then
             nd = Me.tvDeviceList.SelectedNode
-            ' nd.Nodes(1) is the serial only when nd is a sensor root. The lookup keeps the last
-            ' frmSensor whose devSN equals that trimmed text.
+            If Not IsNothing(nd.Parent) Then nd = nd.Parent
+            ' nd.Nodes(1) of the sensor root is the serial. The lookup keeps the last frmSensor
+            ' whose devSN equals that trimmed text.
             ndID = nd.Nodes(1).Text
             For Each dev As Form In Me.MdiChildren
                 If TypeOf dev Is frmSensor Then

@@ -28,10 +28,9 @@ Public Class frmSetTimeDate
 
                     tmp(0) = tmp(0).Replace(",", "/")
 
-                    pkrDate.Value = tmp(0)
-
                     tmp(1) = tmp(1).Replace(",", ":")
                     Try
+                        pkrDate.Value = tmp(0)
                         If IsDate(tmp(0) & "," & tmp(1)) Then
                             pkrDate.Value = tmp(0) & "," & tmp(1)
                             pkrTime.Value = tmp(0) & "," & tmp(1)

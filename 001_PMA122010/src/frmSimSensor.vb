@@ -933,6 +933,7 @@ AFTER_DIGIT_RESOLUTION:
         mnuLogOverwriteEnabled.Enabled = False
         mnuLogAppendEnabled.Enabled = False
       Else
+        If Not cmdMeas.Enabled Then tmrSimGen.Enabled = True
         Exit Sub
       End If
     End If

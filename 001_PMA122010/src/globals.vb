@@ -197,10 +197,10 @@ Module Globals
                         Return False
                     End If
                 End If
-                ' With a minor part of 99, a third dot-separated part must exist; with any other
-                ' numeric minor part, the version counts as old.
+                ' With a minor part of 99 and a third dot-separated part, that part decides; with
+                ' any other numeric minor part, or none after 99, the version counts as old.
                 If IsNumeric_USA(fwVer(1)) Then
-                    If CInt(fwVer(1)) = 99 Then
+                    If CInt(fwVer(1)) = 99 And fwVer.Length > 2 Then
                         Dim bv() As String = fwVer(2).Split("_")
                         If IsNumeric_USA(bv(0)) Then
                             If CInt(bv(0)) >= 128 Then
