@@ -149,7 +149,8 @@ Public Class ReadingWindowsTests
         Dim l = Unassigned(Of frmLogger)(main.TabularListToolStripMenuItem)
         Assert.True(l.OpenToolStripMenuItem.Enabled)
         Dim file = LogFile("0000005,C10001,-20.5", "0000003,C10001,-1", "0000007,C10002,3.25", "0000008,C1,0")
-        IO.File.WriteAllLines(file, IO.File.ReadAllLines(file).Take(3).Concat({""}).Concat(IO.File.ReadAllLines(file).Skip(3)))
+        Dim written = IO.File.ReadAllLines(file)
+        IO.File.WriteAllLines(file, written.Take(3).Concat({""}).Concat(written.Skip(3)))
         Dim shown = OpenLog(l, file, True)                     ' an empty line among the rows is a line that did not match
         Assert.Contains("did not match", shown())
         Assert.Equal({"0000005", "0000007"}, l.lv.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text))
