@@ -172,11 +172,13 @@ Public Class SensorWindowTests
         Return False
     End Function
 
-    ''' <summary>The next reading the window hands to its sinks (NaN if none comes within ms).</summary>
-    Friend Shared Function NextReading(s As frmSensor, Optional ms As Integer = 3000) As Double
+    ''' <summary>The next reading the window hands to its sinks (NaN if none comes within ms), listened for before first
+    ''' runs, as a reading first starts may come while first still runs.</summary>
+    Friend Shared Function NextReading(s As frmSensor, Optional ms As Integer = 3000, Optional first As Action = Nothing) As Double
         Dim v As Double = Double.NaN
         Dim h As IMeasurementSource.NewDataEventHandler = Sub(src, value) v = value
         AddHandler s.NewData, h
+        If first IsNot Nothing Then first()
         WaitFor(Function() Not Double.IsNaN(v), ms)
         RemoveHandler s.NewData, h
         Return v
@@ -333,14 +335,12 @@ Public Class SensorWindowTests
             Assert.InRange(NextReading(s), -21.0, -19.0)
             ' a reading taken on an external trigger that does not come: the display shows the last one, or none
             s.mnuTSSingle.PerformClick()
-            Press(s.cmdMeasure)
-            Assert.False(Double.IsNaN(NextReading(s)))
+            Assert.False(Double.IsNaN(NextReading(s, first:=Sub() Press(s.cmdMeasure))))
             s.mnuTriggerSourceExternal.PerformClick()
             Press(s.cmdMeasure)
             WaitFor(Function() False, 500)
             Assert.InRange(Shown(s), -21.0, -19.0)
-            s.mnuTriggerSourceImmediate.PerformClick()
-            Assert.False(Double.IsNaN(NextReading(s)))
+            Assert.False(Double.IsNaN(NextReading(s, first:=Sub() s.mnuTriggerSourceImmediate.PerformClick())))
             s.mnuTSClearDisaplyOnStart.PerformClick()
             s.mnuTriggerSourceExternal.PerformClick()
             Press(s.cmdMeasure)
