@@ -611,6 +611,10 @@ Public Class ReadingWindowsTests
         ml.DeleteToolStripMenuItem.PerformClick()
         Assert.Equal(n - 2, ml.lv.Items.Count)
         Assert.Equal("0000003", ml.lv.Items(0).Text)
+        ml.AddBufferedDataToolStripMenuItem.PerformClick()     ' off: resuming drops the buffered rows
+        ml.cmdPause.PerformClick()
+        Assert.True(Wait(Function() ml.lv.Items.Count > n - 2))
+        Assert.Equal(CInt(ml.lv.Items(n - 3).Text) + 1, CInt(ml.lv.Items(n - 2).Text))
     End Sub
 
     <Fact>

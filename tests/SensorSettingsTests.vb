@@ -95,6 +95,13 @@ Public Class SensorSettingsTests
         row.GetType().GetMethod("EditValue").Invoke(row, {view})
     End Sub
 
+    ''' <summary>Whether the window's next state read re-reads the frequency: the command mask that setters narrow
+    ''' for their own refresh and then set back.</summary>
+    Private Shared Function NextReadCoversFrequency(s As frmSensor) As Boolean
+        Dim mask = CType(GetType(frmSensor).GetField("_cmdMask", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(s), frmSensor.ExecStateCmds)
+        Return (mask And frmSensor.ExecStateCmds.FREQ) <> 0
+    End Function
+
     <Fact>
     Public Sub Sense_SettersWriteAndReadBack()
         Dim s = Sensor("E10001")
@@ -107,6 +114,12 @@ Public Class SensorSettingsTests
         Assert.Equal("1", Ask(s, "AVER:SDET?"))
         st.MeasuremntRate = MEASUREMENT_RATE.FAST
         Assert.Equal("FAST", Ask(s, "MRAT?"))
+        st.AverageState = False                                 ' refused at FAST
+        Assert.True(NextReadCoversFrequency(s))
+        s._snsrStateRO.MeasuremntRate = MEASUREMENT_RATE.FAST   ' as the UOP and Recorder Out grid sets it
+        s._snsrStateRO.AverageState = False
+        Assert.True(NextReadCoversFrequency(s))
+        s._snsrStateRO.MeasuremntRate = MEASUREMENT_RATE.NORMAL
         st.MeasuremntRate = MEASUREMENT_RATE.NORMAL
         Assert.Equal(MEASUREMENT_RATE.NORMAL, st.MeasuremntRate)
         st.DutyCycle = 25
@@ -266,7 +279,13 @@ Public Class SensorSettingsTests
         Dim s = Sensor("E10002")
         Dim st = s._snsrState
         st.UOPRecorderOutEnabled = True
-        st.UOPLatency_sec = 2.5
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")   ' a decimal comma
+        Try
+            st.UOPLatency_sec = 2.5
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
         Assert.Equal({"1", "2.5"}, {Ask(s, "UOP:BAS:ROEN?"), Ask(s, "UOP:INT?")})
         Assert.True(st.UOPRecorderOutEnabled)
         Assert.Equal(2.5F, st.UOPLatency_sec)
@@ -292,6 +311,13 @@ Public Class SensorSettingsTests
         Assert.Equal("Upgrade Available", st.SensorFWUpdate)
         st._fwVer = "0.99"
         Assert.True(st._fwIsOld())
+        st._fwVer = "0.99.77_x"                                 ' a two-digit third part with a suffix
+        Assert.Equal("Ok", st.SensorFWUpdate)
+        st.OtherVerionInfo = "x"                                ' any edit re-reads it
+        Assert.Equal("2.01_SIM", st.OtherVerionInfo)
+        Assert.True(NextReadCoversFrequency(s))
+        s._snsrStateRO.OtherVerionInfo = "x"
+        Assert.True(NextReadCoversFrequency(s))
         st._fwVer = "1.00.150_SIM"
     End Sub
 

@@ -381,13 +381,17 @@ Public Class TraceWindowTests
         Try
             sim.mnuModeTrace.PerformClick()
             Dim t As frmTrace = Nothing
-            Assert.True(SensorWindowTests.WaitFor(Function()
+            Dim shown = Function(other As frmTrace) SensorWindowTests.WaitFor(Function()
                                     t = Main.MdiChildren.OfType(Of frmTrace).SingleOrDefault(Function(f) f.frmParent Is Nothing)
-                                    Return t IsNot Nothing AndAlso t.xyDisplay.XyGraph1.Trace.Length > 2
-                                End Function))
+                                    Return t IsNot Nothing AndAlso t IsNot other AndAlso t.xyDisplay.XyGraph1.Trace.Length > 2
+                                End Function)
+            Assert.True(shown(Nothing))
             Assert.Equal(13, t.dgMarkersEtc.Rows.Count)
             Assert.Null(t.pgTrace.SelectedObject)
             Assert.InRange(Covered(t, t.xyDisplay.XyGraph1.TraceColor), 0.001, 0.05)
+            Dim closed = t
+            closed.Close()                                      ' still in Trace mode: the next tick opens a new window
+            Assert.True(shown(closed))
             sim.mnuModeNormal.PerformClick()
             t.Close()
         Finally

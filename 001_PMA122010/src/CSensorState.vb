@@ -797,6 +797,7 @@ Public Class CSensorState
                 'measurement rate is fast - setting the average state will result in an error and possible timeout. Actual average state is normal
                 RefreshStateAfterPropertyChange()
                 RestartAfterChangeStateInfo()
+                _sensorParent.SetCmdMask(ExecStateCmds.SERV_SENS_SNUM Or ExecStateCmds.SERV_SENS_TYPE Or ExecStateCmds.SERV_VERS_SYST Or ExecStateCmds.SERV_VERS_PROC Or ExecStateCmds.OPT Or ExecStateCmds.SERV_SENS_FREQ_MAX Or ExecStateCmds.SERV_SENS_FREQ_MIN Or ExecStateCmds.SERV_SENS_POW_USAB_MAX Or ExecStateCmds.SERV_SENS_POW_USAB_MIN Or ExecStateCmds.AVER_COUN Or ExecStateCmds.AVER_COUN_AUTO Or ExecStateCmds.AVER_STAT Or ExecStateCmds.AVER_SDET Or ExecStateCmds.MRAT Or ExecStateCmds.FREQ Or ExecStateCmds.SENS_POW_AC_RANG Or ExecStateCmds.SENS_POW_AC_RANG_AUTO Or ExecStateCmds.CORR_DCYC Or ExecStateCmds.CORR_DYCC_STAT Or ExecStateCmds.CORR_GAIN2 Or ExecStateCmds.CORR_GAIN2_STAT Or ExecStateCmds.UNIT_POW Or ExecStateCmds.INIT_CONT Or ExecStateCmds.TRIG_SOUR Or ExecStateCmds.TRIG_SLOP Or ExecStateCmds.TRIG_LEV Or ExecStateCmds.TRIG_HYST Or ExecStateCmds.TRIG_DELAY Or ExecStateCmds.TRIG_DELAY_AUTO Or ExecStateCmds.INP_TRIG_IMP Or ExecStateCmds.OUTP_REC_LIM_LOW Or ExecStateCmds.OUTP_REC_LIM_UPP Or ExecStateCmds.OUTP_REC_STAT Or ExecStateCmds.UOP_BAS_ROEN Or ExecStateCmds.SYST_DATE Or ExecStateCmds.SYST_TIME Or ExecStateCmds.OUTP_REC_FC)
                 Exit Property
             End If
 
@@ -1041,17 +1042,15 @@ Public Class CSensorState
             If IsNothing(_fwVer) Then
                 rtn = "Ok"
             Else
-                ' Up to three leading characters of the third dot-separated piece are compared
-                ' with 34. For "0.99.128_x" the piece is "128", which is at least 34, so the
-                ' result is "Ok"; "2.3.24" gives 24, "Upgrade Available". Fewer than three pieces,
-                ' including the default empty string, gives "Upgrade Available". One whose first
-                ' three characters are not an integer throws InvalidCastException; for example
-                ' "0.99.77_x" gives "77_". CopyServiceInfo catches this exception, but the grid
-                ' does not.
+                ' Up to three leading characters of the third dot-separated piece are read as a
+                ' number, up to the first non-digit, and compared with 34. For "0.99.128_x" the
+                ' piece is "128", which is at least 34, so the result is "Ok"; "2.3.24" gives 24,
+                ' "Upgrade Available"; "0.99.77_x" gives "77_", read as 77. Fewer than three
+                ' pieces, including the default empty string, gives "Upgrade Available".
                 vrs = _fwVer.Split(".")
                 If vrs.GetUpperBound(0) < 2 Then
                     rtn = "Upgrade Available"
-                ElseIf CInt(vrs(2).Substring(0, Math.Min(3, vrs(2).Length))) < 34 Then
+                ElseIf Val(vrs(2).Substring(0, Math.Min(3, vrs(2).Length))) < 34 Then
                     rtn = "Upgrade Available"
                 Else
                     rtn = "Ok"
@@ -1116,6 +1115,7 @@ Public Class CSensorState
 
             RefreshStateAfterPropertyChange()
             RestartAfterChangeStateInfo()
+            _sensorParent.SetCmdMask(ExecStateCmds.SERV_SENS_SNUM Or ExecStateCmds.SERV_SENS_TYPE Or ExecStateCmds.SERV_VERS_SYST Or ExecStateCmds.SERV_VERS_PROC Or ExecStateCmds.OPT Or ExecStateCmds.SERV_SENS_FREQ_MAX Or ExecStateCmds.SERV_SENS_FREQ_MIN Or ExecStateCmds.SERV_SENS_POW_USAB_MAX Or ExecStateCmds.SERV_SENS_POW_USAB_MIN Or ExecStateCmds.AVER_COUN Or ExecStateCmds.AVER_COUN_AUTO Or ExecStateCmds.AVER_STAT Or ExecStateCmds.AVER_SDET Or ExecStateCmds.MRAT Or ExecStateCmds.FREQ Or ExecStateCmds.SENS_POW_AC_RANG Or ExecStateCmds.SENS_POW_AC_RANG_AUTO Or ExecStateCmds.CORR_DCYC Or ExecStateCmds.CORR_DYCC_STAT Or ExecStateCmds.CORR_GAIN2 Or ExecStateCmds.CORR_GAIN2_STAT Or ExecStateCmds.UNIT_POW Or ExecStateCmds.INIT_CONT Or ExecStateCmds.TRIG_SOUR Or ExecStateCmds.TRIG_SLOP Or ExecStateCmds.TRIG_LEV Or ExecStateCmds.TRIG_HYST Or ExecStateCmds.TRIG_DELAY Or ExecStateCmds.TRIG_DELAY_AUTO Or ExecStateCmds.INP_TRIG_IMP Or ExecStateCmds.OUTP_REC_LIM_LOW Or ExecStateCmds.OUTP_REC_LIM_UPP Or ExecStateCmds.OUTP_REC_STAT Or ExecStateCmds.UOP_BAS_ROEN Or ExecStateCmds.SYST_DATE Or ExecStateCmds.SYST_TIME Or ExecStateCmds.OUTP_REC_FC)
 
         End Set
     End Property
@@ -1891,9 +1891,9 @@ Public Class CSensorState
             _UOP_Latency = Value
             Dim ss As ReturnStruct
             ' The format "#.000" gives three decimals and no leading zero below 1. For example,
-            ' 0.5 sends "UOP:INT .500" and 12.3456 sends "UOP:INT 12.346". The decimal separator
-            ' follows the current culture.
-            cmd = "UOP:INT " & _UOP_Latency.ToString("#.000")
+            ' 0.5 sends "UOP:INT .500" and 12.3456 sends "UOP:INT 12.346", with a point in any
+            ' culture.
+            cmd = "UOP:INT " & _UOP_Latency.ToString("#.000", Globalization.CultureInfo.InvariantCulture)
             _snsrComm.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, cmd)
             RefreshStateAfterPropertyChange()
             RestartAfterChangeStateInfo()

@@ -271,7 +271,7 @@ Public Overrides Property Gain2CorrectionState() As Boolean
                 ' "Upgrade Available"; "1.2.034" gives "Ok".
                 Dim verParts As String() = _fwVer.Split("."c)
                 If verParts.GetUpperBound(0) < 2 Then Return "Upgrade Available"
-                If CInt(verParts(2).Substring(0, Math.Min(3, verParts(2).Length))) < 34 Then
+                If Val(verParts(2).Substring(0, Math.Min(3, verParts(2).Length))) < 34 Then
                     Return "Upgrade Available"
                 End If
             End If

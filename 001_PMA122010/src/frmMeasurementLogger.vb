@@ -240,9 +240,9 @@ Public Class frmMeasurementLogger
 
             If pausedDataBuffer.Count > 0 Then
                 lv.SuspendLayout()
-                ' If buffered rows are discarded, cntr is reset to the shown row count so
-                ' numbering resumes without a gap. For example, with 10 rows shown and rows 11 to
-                ' 15 buffered, the next row is numbered 11 again.
+                ' If buffered rows are discarded, cntr is reset to the last shown row's index so
+                ' numbering resumes without a gap. For example, with rows up to 10 shown and rows 11
+                ' to 15 buffered, the next row is numbered 11 again.
                 If AddBufferedDataToolStripMenuItem.Checked = True Then
                     For Each pausedLvI As ListViewItem In pausedDataBuffer
                         Dim lvI As ListViewItem = lv.Items.Add(pausedLvI.Text)
@@ -256,7 +256,7 @@ Public Class frmMeasurementLogger
                     Next
                 Else
                     ' Just adjust the counter....
-                    cntr = lv.Items.Count
+                    cntr = If(lv.Items.Count = 0, 0, CInt(lv.Items(lv.Items.Count - 1).Text))
                 End If
                 pausedDataBuffer.Clear()
                 lblCount.Text = lblCount.Tag.ToString & lv.Items.Count.ToString

@@ -604,8 +604,8 @@ AFTER_DIGIT_RESOLUTION:
       _trace = GenerateSimulatedTrace(_traceLength, CSng(_snsrState.SimulatedPower), CSng(_snsrState.Pk2PkSignalNoise))
 
       ' if the trace display form is not opened then add it as a child of the mdi application window
-      If IsNothing(frmTrace) Then
-        ' Created only on the first Trace tick, and later ticks reuse this window.
+      If IsNothing(frmTrace) OrElse frmTrace.IsDisposed Then
+        ' Created on the first Trace tick and after the window was closed; other ticks reuse it.
         frmTrace = New frmTrace
         ' if the calling form is a MDI application form NOT a subordinate measurement display form then add the frmTrace as a child of the MDI parent
         frmTrace.MdiParent = frmMain
